@@ -1,0 +1,158 @@
+Imports System.Text
+
+''' <summary>
+''' Data access for TScanDoc rows of a project and their PDF bytes stored in TDocFile with
+''' objtypeDB=1.
+''' </summary>
+Public Class DataScanDoc
+    Public DocTable As DataTable
+    Public dbTableName As String = "TScanDoc"
+    Private eqName_Prj As String = "Name_Prj" ' nom projet
+    Private av As DataGen
+    Private ConnString As String
+    Public Sub New(ByVal ConnectionString As String)
+        ConnString = ConnectionString
+        av = New DataGen(ConnectionString)
+    End Sub
+
+
+    ''' <summary>
+    ''' Calling this again does nothing, since both fields are set to Nothing.
+    ''' </summary>
+    Public Sub dispose()
+        If IsNothing(DocTable) = False Then
+            DocTable.Clear()
+            DocTable.Dispose()
+
+            DocTable = Nothing
+        End If
+        If IsNothing(av) = False Then
+            av.dispose()
+            av = Nothing
+        End If
+    End Sub
+
+#Region "Annotation Doc"
+    Public Function getScanDoc(ByVal idTScanProjet As Integer) As Boolean
+        DocTable = av.getTable(eqName_Prj, "select * from " & dbTableName & " where fkScanPrj=" & idTScanProjet & " and objtypeDB=1")
+
+        If IsNothing(DocTable) Then
+            Return False
+        End If
+        If DocTable.Rows.Count <= 0 Then
+            Return False
+        End If
+        Return True
+
+    End Function
+
+
+    ' get document pdf
+    Public Function getPdfFile(ByVal idTScanDoc As Integer) As Byte()
+
+        Return av.getObj("fkDocFile=" & idTScanDoc & " and objtypeDB=1")
+    End Function
+
+
+    Public Function getNameFile(ByVal idTScanDoc As Integer) As String
+        Return av.getObj("select nameDocAnote from " & dbTableName & " where fkDocFile=" & idTScanDoc & ";")
+    End Function
+
+    Public Function setNameFile(ByVal idTScanDoc As Integer, ByVal nameFile As String) As Boolean
+        ' Quotes are doubled so the name stays one SQL string literal.
+        If av.update("update " & dbTableName & " set nameDocAnote='" & Replace(nameFile, "'", "''") & "' where fkDocFile=" & idTScanDoc & " and objtypeDB=1") = -1 Then Return False
+        Return True
+
+    End Function
+    Public Function getNbScanDoc(ByVal idTScanProjet As Integer) As String
+        Return av.getInt("select count(id) from " & dbTableName & " where fkScanPrj=" & idTScanProjet & ";")
+    End Function
+#End Region
+
+    ' Insert doc
+    Public Function insertScanDoc(ByVal idTScanProjet As Integer, ByVal Name As String, ByVal ScanFile() As Byte) As Integer
+
+        Dim sql As New StringBuilder
+        sql.Append("insert into " & dbTableName & " (")
+        sql.Append("fkScanPrj, nameDocAnote, dateCreate)")
+        sql.Append(" values (" & idTScanProjet)
+        sql.Append(", '" & Replace(Name, "'", "''") & "'")
+        sql.Append(", datetime('now'))")
+        ' Holds the new row id; a negative value is returned unchanged to the caller.
+        Dim indexInsertedRow As Integer = av.insert(sql.ToString())
+
+        If indexInsertedRow < 0 Then
+            Return indexInsertedRow
+        End If
+
+        ' With no file or an empty array, the record stays without a TDocFile row and its id is
+        ' still returned.
+        If IsNothing(ScanFile) = True Then
+            Return indexInsertedRow
+        End If
+        If ScanFile.Length <= 0 Then
+            Return indexInsertedRow
+        End If
+
+        sql = New StringBuilder
+        sql.Append("insert into TDocFile")
+        sql.Append(" (fkDocFile, objtypeDB, objFile)")
+        sql.Append(" values (" & indexInsertedRow)
+        sql.Append(", 1, @objFile)")
+        ' The bytes go through the @objFile parameter, not into the SQL text.
+        Dim nrow As Integer = av.insertWithFile(sql.ToString(), ScanFile)
+
+        Return indexInsertedRow ' return id
+
+    End Function
+
+#Region "Remove Doc"
+    Public Function removeDocFile(ByVal idTScanProjet As Integer, ByVal sListIdTScanDoc As String) As Boolean
+        ' The id list is pasted into the IN clause, so it must hold only digits, commas and
+        ' spaces; Nothing passes and selects the whole project.
+        If IsIdList(sListIdTScanDoc) = False Then Return False
+
+        Dim sql As New StringBuilder
+        sql.Append("delete from TDocFile")
+        ' if listing element
+        If IsNothing(sListIdTScanDoc) = False Then
+            sql.Append(" where fkDocFile in (" & sListIdTScanDoc & ")")
+        ElseIf idTScanProjet <> -1 Then ' remove all document
+            sql.Append(" where fkDocFile in (select id from TScanDoc")
+            sql.Append(" where fkScanPrj=" & idTScanProjet & ")")
+        End If
+        ' File rows go first: the project branch selects its ids from TScanDoc, which would be
+        ' empty if the records were deleted before.
+        sql.Append(" and objtypeDB=1")
+        av.update(sql.ToString())
+
+        sql = New StringBuilder
+        sql.Append("delete from " & dbTableName)
+        ' if listing element
+        If IsNothing(sListIdTScanDoc) = False Then
+            sql.Append(" where fkDocFile in (" & sListIdTScanDoc & ")")
+        ElseIf idTScanProjet <> -1 Then ' remove all document
+            sql.Append(" where fkScanPrj=" & CStr(idTScanProjet))
+        End If
+        sql.Append(";")
+        ' Only the record delete decides the result; the file delete result is not checked.
+        If av.update(sql.ToString()) = -1 Then
+            Return False
+        End If
+
+        Return True
+
+    End Function
+
+    ' the list of ids may only hold digits, commas and spaces
+    Private Shared Function IsIdList(ByVal sList As String) As Boolean
+        If IsNothing(sList) Then Return True
+        For Each ch As Char In sList
+            If Not (Char.IsDigit(ch) OrElse ch = ","c OrElse ch = " "c) Then Return False
+        Next
+        Return True
+    End Function
+#End Region
+
+
+End Class

@@ -1,0 +1,52 @@
+Imports App.Views
+
+Partial Public Class DlgAnnotationParam
+    Public last_font As Font
+    Public last_ForeColor As Color
+    Public last_BackColor As Color
+    Public last_BackOpac As Integer
+    Public last_BordColor As Color
+    Public last_BordEpais As Integer
+
+    Private view As Projet2LibScan.ViewImage
+
+    Public Sub New()
+        InitializeComponent()
+        AddHandler btnAnnotBackColor.Click, AddressOf btnAnnotBackColor_Click
+        AddHandler tbAnnot.TextChanged, AddressOf tbAnnot_TextChanged
+        AddHandler AnnotFontButton.Click, AddressOf AnnotFontButton_Click
+        AddHandler AnnotForeColorButton.Click, AddressOf AnnotForeColorButton_Click
+        AddHandler AnnotBorderColorButton.Click, AddressOf AnnotBorderColorButton_Click
+        AddHandler hsAnnotOpac.ValueChanged, AddressOf hsAnnotOpac_ValueChanged
+        AddHandler hsAnnotEpais.ValueChanged, AddressOf hsAnnotEpais_ValueChanged
+    End Sub
+
+    Private Sub ButtonAnnotation_Click(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+        MenuCommands.ShowContextHelp(Me, ReadResourceString(2051597195))
+    End Sub
+
+    Private Sub AnnotRemoveButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles AnnotRemoveButton.Click
+        My.Resources.DispatchImageAction(view, 362, 316)
+        last_font = CType(GlobalState.ReadSetting(ScanHelpers.DecryptLookupString(987059942), ReadResourceString(2051597196), ScanHelpers.DecryptLookupString(987059937)), Font)
+        last_ForeColor = CType(GlobalState.ReadSetting(ReadResourceString(2051597194), ScanHelpers.DecryptLookupString(987059941), ReadResourceString(2051597197)), Color)
+        last_BackColor = CType(GlobalState.ReadSetting(ScanHelpers.DecryptLookupString(987059942), ReadResourceString(2051597196), ScanHelpers.DecryptLookupString(987059943)), Color)
+        last_BackOpac = CInt(GlobalState.ReadSetting(ReadResourceString(2051597194), ScanHelpers.DecryptLookupString(987059941), ReadResourceString(2051597201)))
+        last_BordColor = CType(GlobalState.ReadSetting(ScanHelpers.DecryptLookupString(987059942), ReadResourceString(2051597196), ScanHelpers.DecryptLookupString(987059938)), Color)
+        last_BordEpais = CInt(GlobalState.ReadSetting(ReadResourceString(2051597194), ScanHelpers.DecryptLookupString(987059941), ReadResourceString(2051597200)))
+        Me.Close()
+    End Sub
+
+    Private Sub btnQuit_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnQuit.Click
+        Me.Close()
+    End Sub
+
+    Private Sub DlgAnnotationParam_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+        GlobalState.WriteSetting(ScanHelpers.DecryptLookupString(987059942), ReadResourceString(2051597196), ScanHelpers.DecryptLookupString(987059937), New System.Drawing.Font(Me.last_font.FontFamily, Me.last_font.Size, Me.last_font.Style))
+        GlobalState.WriteSetting(ScanHelpers.DecryptLookupString(987059942), ReadResourceString(2051597196), ScanHelpers.DecryptLookupString(987059939), Me.last_ForeColor)
+        GlobalState.WriteSetting(ReadResourceString(2051597194), ScanHelpers.DecryptLookupString(987059941), ReadResourceString(2051597203), Me.last_BackColor)
+        GlobalState.WriteSetting(ScanHelpers.DecryptLookupString(987059942), ReadResourceString(2051597196), ScanHelpers.DecryptLookupString(987059948), Me.last_BackOpac)
+        GlobalState.WriteSetting(ReadResourceString(2051597194), ScanHelpers.DecryptLookupString(987059941), ReadResourceString(2051597199), Me.last_BordColor)
+        GlobalState.WriteSetting(ScanHelpers.DecryptLookupString(987059942), ReadResourceString(2051597196), ScanHelpers.DecryptLookupString(987059949), Me.last_BordEpais)
+        GlobalState.WriteSetting(ReadResourceString(2051597194), ScanHelpers.DecryptLookupString(987059941), ReadResourceString(2051597202), New Drawing.Point(Me.Left, Me.Top))
+    End Sub
+End Class

@@ -1,0 +1,26 @@
+Imports System.Data.Odbc
+Imports System.Data.SQLite
+
+
+Public Class DlgNameInput
+
+    Public Sub New()
+        InitializeComponent()
+        AddHandler btnCancel.Click, AddressOf btnCancel_Click
+    End Sub
+
+    Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
+        Me.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Enter in the name box closes the dialog just as OK does; neither path sets a DialogResult
+    ''' here.
+    ''' </summary>
+    Private Sub tbName_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles NameTextBox.KeyUp
+        If e.KeyCode = Keys.Enter Then
+            Me.Close()
+        End If
+    End Sub
+
+End Class

@@ -1,0 +1,36 @@
+Imports App.Views
+
+Partial Public Class DlgParamOcr
+    Dim m_dataRsx As DataRsx
+    Private m_language As String
+    Private m_defaultLanguage As String
+    Private m_ocrOn As Boolean
+    Private m_defaultOcrOn As Boolean
+
+    Private Sub OnFormClosed(ByVal sender As System.Object, _
+            ByVal e As System.Windows.Forms.FormClosedEventArgs)
+
+    End Sub
+    Private Sub OnFormClosing(ByVal sender As System.Object, _
+        ByVal e As System.ComponentModel.CancelEventArgs)
+        MenuCommands.ShowContextHelp(Me, ScanHelpers.DecryptLookupString(987060090))
+    End Sub
+    ''' <summary>
+    ''' Reloads the saved defaults and makes them the current values too, so the user sees defaults
+    ''' until changing them.
+    ''' </summary>
+    Private Sub DefaultParam_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnDefaultParam.Click
+        m_defaultLanguage = CStr(GlobalState.ReadSetting(DlgAnnotationParam.ReadResourceString(2051597240), ScanHelpers.DecryptLookupString(987060089), DlgAnnotationParam.ReadResourceString(2051597308)))
+        ' CBool throws if the stored setting cannot be converted to a Boolean.
+        m_defaultOcrOn = CBool(GlobalState.ReadSetting(ScanHelpers.DecryptLookupString(987059893), DlgAnnotationParam.ReadResourceString(2051597244), ScanHelpers.DecryptLookupString(987060091)))
+        m_language = m_defaultLanguage
+        m_ocrOn = m_defaultOcrOn
+        DisplayParam()
+    End Sub
+    Private Sub ClickCancel(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
+        ' Set before Close so the caller receives Cancel as the dialog result.
+        Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.Close()
+
+    End Sub
+End Class

@@ -1,0 +1,24 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class DlgWaitPdfOcr
+    Inherits System.Windows.Forms.Form
+
+    'Form remplace la méthode Dispose pour nettoyer la liste des composants.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Requise par le Concepteur Windows Form
+    Private components As System.ComponentModel.IContainer
+
+    Friend WithEvents btnStopOcr As System.Windows.Forms.Button
+    Friend WithEvents lbOut As System.Windows.Forms.Label
+    Friend WithEvents pbar1 As System.Windows.Forms.ProgressBar
+    Friend WithEvents QuitButton As System.Windows.Forms.Button
+End Class
