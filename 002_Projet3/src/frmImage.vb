@@ -68,7 +68,7 @@ Partial Public Class frmImage
     End Function
 
     Friend Shared Function ReadCValue(ByVal values As Projet2LibUtil.CValQ, ByVal name As String, ByRef flag As Boolean, ByRef result As String, ByVal key1 As Integer, ByVal key2 As Integer) As Boolean
-        Return values.vlasu(name, flag, result)
+        Return values.TryValidate(name, flag, result)
     End Function
 
     Friend Shared Function GetColumnByName(ByVal columns As DataGridViewColumnCollection, ByVal name As String, ByVal key1 As Integer, ByVal key2 As Integer) As DataGridViewColumn
