@@ -29,6 +29,16 @@ Public Class CRsd
         Return String.Empty
     End Function
 
+    Public Function ggd7() As String
+        Return String.Empty
+    End Function
+
+    Public ReadOnly Property ggd8 As String
+        Get
+            Return String.Empty
+        End Get
+    End Property
+
     Public Function gkb1() As Byte()
         Return New Byte() {}
     End Function

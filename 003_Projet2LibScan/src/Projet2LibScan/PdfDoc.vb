@@ -468,6 +468,13 @@ Namespace Projet2LibScan
             Return viewer.PdfGetPageTextArea(page, left, top, width, height)
         End Function
 
+        ''' <summary>
+        ''' Start-up hook of the obfuscated build, where it resolved the protected resources. The
+        ''' assembly here holds none, so there is nothing to register.
+        ''' </summary>
+        Friend Shared Sub RegisterResourceResolver()
+        End Sub
+
         Friend Shared Function GetStringLength(ByVal text As String, ByVal key1 As Integer, ByVal key2 As Integer) As Integer
             Return text.Length
         End Function

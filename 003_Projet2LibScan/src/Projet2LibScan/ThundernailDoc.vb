@@ -292,6 +292,14 @@ Public Class ThundernailDoc
         Return rows.Count
     End Function
 
+    ''' <summary>
+    ''' Hidden-text lookup. The texts are not decoded here (README, Hidden strings): it returns
+    ''' Nothing.
+    ''' </summary>
+    Friend Shared Function DecodeString(ByVal id As Integer) As String
+        Return Nothing
+    End Function
+
     Friend Shared Function ToLowerText(ByVal text As String, ByVal key1 As Integer, ByVal key2 As Integer) As String
         Do Until (key2 Xor key1) = 95
         Loop

@@ -1462,5 +1462,48 @@ Public Class ViewDoc
     End Function
 
 #End Region
+
+#Region "helpers"
+    Friend Shared Function ConcatThree(ByVal first As String, ByVal second As String, ByVal third As String, ByVal key1 As Integer, ByVal key2 As Integer) As String
+        Return first & second & third
+    End Function
+
+    Friend Shared Function GetControls(ByVal target As Control, ByVal key1 As Integer, ByVal key2 As Integer) As Control.ControlCollection
+        Return target.Controls
+    End Function
+
+    Friend Shared Function IntToString(ByVal value As Integer, ByVal key1 As Integer, ByVal key2 As Integer) As String
+        Return CStr(value)
+    End Function
+
+    Friend Shared Sub RunPdfCommand(ByVal pdf As GdPicturePDF, ByVal key1 As Integer, ByVal key2 As Integer)
+        ' 90 starts a new empty document, 91 saves the graphics state of the current page before
+        ' drawing, 92 closes the document.
+        Select Case key2 Xor key1
+            Case 90
+                pdf.NewPDF()
+            Case 91
+                pdf.SaveGraphicsState()
+            Case 92
+                pdf.CloseDocument()
+        End Select
+    End Sub
+
+    Friend Shared Sub ScaleImage(ByVal imaging As GdPictureImaging, ByVal imageId As Integer, ByVal percent As Single, ByVal mode As Drawing2D.InterpolationMode, ByVal key1 As Integer, ByVal key2 As Integer)
+        imaging.Scale(imageId, percent, mode)
+    End Sub
+
+    Friend Shared Sub SetDisplayQuality(ByVal viewer As GdViewer, ByVal quality As DisplayQuality, ByVal key1 As Integer, ByVal key2 As Integer)
+        viewer.DisplayQuality = quality
+    End Sub
+
+    Friend Shared Sub SetTwainPixelType(ByVal imaging As GdPictureImaging, ByVal pixelType As TwainPixelType, ByVal key1 As Integer, ByVal key2 As Integer)
+        imaging.TwainSetPixelType(pixelType)
+    End Sub
+
+    Friend Shared Sub ShowTwainSourceDialog(ByVal imaging As GdPictureImaging, ByVal handle As IntPtr, ByVal key1 As Integer, ByVal key2 As Integer)
+        imaging.TwainShowSetupDialogSource(handle)
+    End Sub
+#End Region
 End Class
 End Namespace

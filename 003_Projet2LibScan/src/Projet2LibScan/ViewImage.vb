@@ -1114,5 +1114,40 @@ Public Class ViewImage
 
     End Sub
 
+#Region "helpers"
+    Friend Shared Sub AdjustTone(ByVal imaging As GdPictureImaging, ByVal imageId As Integer, ByVal value As Integer, ByVal key1 As Integer, ByVal key2 As Integer)
+        imaging.SetContrast(imageId, value)
+    End Sub
+
+    Friend Shared Function GetControlHandle(ByVal target As Control, ByVal key1 As Integer, ByVal key2 As Integer) As IntPtr
+        Return target.Handle
+    End Function
+
+    Friend Shared Function LoadPdfFromFile(ByVal pdf As GdPicturePDF, ByVal path As String, ByVal openReadOnly As Boolean, ByVal key1 As Integer, ByVal key2 As Integer) As GdPictureStatus
+        Return pdf.LoadFromFile(path, openReadOnly)
+    End Function
+
+    Friend Shared Function ReadBytesFrom(ByVal reader As IO.BinaryReader, ByVal count As Integer, ByVal key1 As Integer, ByVal key2 As Integer) As Byte()
+        Return reader.ReadBytes(count)
+    End Function
+
+    Friend Shared Sub RotateViewer(ByVal viewer As GdViewer, ByVal rotation As RotateFlipType, ByVal key1 As Integer, ByVal key2 As Integer)
+        viewer.Rotate(rotation)
+    End Sub
+
+    Friend Shared Sub SetControlProperty(ByVal target As Control, ByVal value As Integer, ByVal key1 As Integer, ByVal key2 As Integer)
+        ' 116 sets the width, 117 the height.
+        Select Case key2 Xor key1
+            Case 116
+                target.Width = value
+            Case 117
+                target.Height = value
+        End Select
+    End Sub
+
+    Friend Shared Function SetTwainPaperSize(ByVal imaging As GdPictureImaging, ByVal paperSize As TwainPaperSize, ByVal key1 As Integer, ByVal key2 As Integer) As Boolean
+        Return imaging.TwainSetPaperSize(paperSize)
+    End Function
+#End Region
 End Class
 End Namespace

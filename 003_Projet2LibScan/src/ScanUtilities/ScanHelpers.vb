@@ -35,10 +35,10 @@ Module ScanHelpers
             Dim crsd314 As CRsd = New CRsd
             ' Each check compares a character code with a digit ('1', '8', '7', '8'). The value is
             ' read only if all four match.
-            If (ImagingHelper.GetCharCode(My.MyApplication.GetCharAt(code, 6, 259, 268), 432, 390) = &H31) And _
-                (ImagingHelper.GetCharCode(My.MyApplication.GetCharAt(code, 10, 360, 359), 565, 515) = &H38) And _
-                (ImagingHelper.GetCharCode(My.MyApplication.GetCharAt(code, 19, 146, 157), 595, 613) = &H37) And _
-                (ImagingHelper.GetCharCode(My.MyApplication.GetCharAt(code, 21, 392, 391), 619, 605) = &H38) Then
+            If (ImagingHelper.GetCharCode(Projet2LibScan.ScanViewDoc.GetCharAt(code, 6, 259, 268), 432, 390) = &H31) And _
+                (ImagingHelper.GetCharCode(Projet2LibScan.ScanViewDoc.GetCharAt(code, 10, 360, 359), 565, 515) = &H38) And _
+                (ImagingHelper.GetCharCode(Projet2LibScan.ScanViewDoc.GetCharAt(code, 19, 146, 157), 595, 613) = &H37) And _
+                (ImagingHelper.GetCharCode(Projet2LibScan.ScanViewDoc.GetCharAt(code, 21, 392, 391), 619, 605) = &H38) Then
                 result = Projet2LibScan.ThundernailDoc.ReadRsdValue(crsd314, 1012, 915)
 
             End If
