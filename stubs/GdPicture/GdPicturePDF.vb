@@ -95,6 +95,11 @@ Public Class GdPicturePDF
     Public Sub SetCompressionForColorImage(ByVal compression As PdfCompression)
         Throw New NotImplementedException()
     End Sub
+    ''' <summary>The document as it stands now, saved as PDF bytes (for the viewer); Nothing
+    ''' when no document is open.</summary>
+    Friend Function GetDocumentBytes() As Byte()
+        Throw New NotImplementedException()
+    End Function
     Public Sub EnableCompression(ByVal value As Boolean)
         Throw New NotImplementedException()
     End Sub
