@@ -178,7 +178,7 @@ Partial Public Class CollectionHelper
         Dim dlgQ As DlgQuestion
 
         ' When this check on pdfStream is true, the save dialog is never shown.
-        If FPickImage.G(pdfStream, 899, 946) Then
+        If FPickImage.IsNothingValue(pdfStream, 899, 946) Then
             Exit Sub
         End If
 
@@ -202,7 +202,7 @@ Partial Public Class CollectionHelper
             Exit Sub
         End If
 
-        sFileName = DlgParamPdf.b(dlgSave, 774, 805)
+        sFileName = DlgParamPdf.GetDialogFileName(dlgSave, 774, 805)
         ' The folder is stored as soon as the dialog returns OK, so it is remembered even when the
         ' file is not written afterwards.
         GlobalState.WriteSetting(ScanHelpers.DecryptLookupString(987059893), DlgAnnotationParam.ReadResourceString(2051597245), ScanHelpers.DecryptLookupString(987059894), Path.GetDirectoryName(dlgSave.FileName))
@@ -354,4 +354,172 @@ Partial Public Class CollectionHelper
         doc.SetScanPdfCompress(value)
     End Sub
 
+
+    Private Sub btnConv_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub btnDown_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub btnFirst_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub btnLast_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub btnRotate_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub btnRotation_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub btnSearchNextMC_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub btnSearchNextText_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub btnSearchPrevMC_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub btnSearchPrevText_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub btnSetupPrint_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub btnUp_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub btnZoom100_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub btnZoomBestFit_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub btnZoomMinus_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub btnZoomPlus_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub bw_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub cbSearchMC_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub cms4Item1_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub CollectionHelper_Activated(ByVal sender As Object, ByVal e As EventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub CollectionHelper_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub CollectionHelper_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub CollectionHelper_Load(ByVal sender As Object, ByVal e As EventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub CollectionHelper_Shown(ByVal sender As Object, ByVal e As EventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub dgr1_CellClick(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub dgr1_CellPainting(ByVal sender As Object, ByVal e As DataGridViewCellPaintingEventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub dgr1_MouseHover(ByVal sender As Object, ByVal e As EventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub dgr1_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub dgr1_MouseWheel(ByVal sender As Object, ByVal e As MouseEventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub dgr1_SelectionChanged(ByVal sender As Object, ByVal e As EventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub dlgResizeEnd(ByVal sender As Object, ByVal e As EventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub lbDoc_MouseMove(ByVal sender As Object, ByVal e As MouseEventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub lbDoc_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub lbDoc_QueryContinueDrag(ByVal sender As Object, ByVal e As QueryContinueDragEventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub oViewDoc_DisplayPage(ByVal NewPage As Integer, ByVal PageCount As Integer)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub tbSearchText_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub removeDocument()
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub removeSheets()
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub RotateSheets(ByVal angle As Integer)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub ScanViewerOpen(ByVal withHighlight As Boolean)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub setupPrinter()
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub visuDocument()
+        Throw New NotImplementedException()
+    End Sub
 End Class

@@ -368,4 +368,28 @@ Public Class DataGen
 
     End Function
 
+
+    Friend Shared Sub SetThreadPriority(ByVal thread As System.Threading.Thread, ByVal priority As System.Threading.ThreadPriority, ByVal key1 As Integer, ByVal key2 As Integer)
+        thread.Priority = priority
+    End Sub
+
+    Friend Shared Sub SubscribeFormEvent(ByVal target As Form, ByVal handler As EventHandler, ByVal key1 As Integer, ByVal key2 As Integer)
+        ' 109 subscribes to Load, 110 to Shown, 111 to ResizeEnd.
+        Select Case key2 Xor key1
+            Case 109
+                AddHandler target.Load, handler
+            Case 110
+                AddHandler target.Shown, handler
+            Case 111
+                AddHandler target.ResizeEnd, handler
+        End Select
+    End Sub
+
+    Friend Shared Function ConcatFour(ByVal first As String, ByVal second As String, ByVal third As String, ByVal fourth As String, ByVal key1 As Integer, ByVal key2 As Integer) As String
+        Return first & second & third & fourth
+    End Function
+
+    Friend Shared Sub DisposeDocument(ByVal document As Projet2LibScan.ImgDoc, ByVal key1 As Integer, ByVal key2 As Integer)
+        document.dispose()
+    End Sub
 End Class

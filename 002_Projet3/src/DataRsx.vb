@@ -42,4 +42,20 @@ Public Class DataRsx
    Public Sub setCi(ByVal vci As CultureInfo)
       Me.culture = vci
    End Sub
+
+   Friend Shared Function ColorFromRgb(ByVal red As Integer, ByVal green As Integer, ByVal blue As Integer, ByVal key1 As Integer, ByVal key2 As Integer) As Color
+      Return Color.FromArgb(red, green, blue)
+   End Function
+
+   Friend Shared Function GetRsdValue(ByVal rsd As LibRsd.RsdDocument, ByVal key1 As Integer, ByVal key2 As Integer) As String
+      Return rsd.gsf()
+   End Function
+
+   Friend Shared Sub InitMultiPageScan(ByVal scanDoc As Projet2LibScan.ScanViewDoc, ByVal withFeeder As Boolean, ByVal key1 As Integer, ByVal key2 As Integer)
+      scanDoc.ScanMultiPagesDoc_Init(withFeeder)
+   End Sub
+
+   Friend Shared Function ReadTiffImage(ByVal imgDoc As Projet2LibScan.ImgDoc, ByVal filePath As String, ByVal paperSize As String, ByRef image As Byte(), ByVal key1 As Integer, ByVal key2 As Integer) As Boolean
+      Return imgDoc.getImgTiff(filePath, paperSize, image)
+   End Function
 End Class

@@ -155,4 +155,12 @@ Public Class DataScanDoc
 #End Region
 
 
+
+    Friend Shared Function ComputeObjectOperation(ByVal left As Object, ByVal right As Object, ByVal key1 As Integer, ByVal key2 As Integer) As Object
+        Return Microsoft.VisualBasic.CompilerServices.Operators.ConcatenateObject(left, right)
+    End Function
+
+    Friend Shared Function ConvertToBool(ByVal value As Object, ByVal key1 As Integer, ByVal key2 As Integer) As Boolean
+        Return CBool(value)
+    End Function
 End Class

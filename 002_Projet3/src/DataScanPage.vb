@@ -1494,4 +1494,8 @@ Public Class DataScanPage
         Conn.Close()
         Conn.Dispose()
     End Sub
+
+    Friend Shared Sub AddHelpButtonClickHandler(ByVal target As Form, ByVal handler As System.ComponentModel.CancelEventHandler, ByVal key1 As Integer, ByVal key2 As Integer)
+        AddHandler target.HelpButtonClicked, handler
+    End Sub
 End Class

@@ -37,4 +37,12 @@ Public Class DataScanPageImg
         Return True
     End Function
 
+
+    Friend Shared Sub SetButtonFlatStyle(ByVal button As Button, ByVal style As FlatStyle, ByVal key1 As Integer, ByVal key2 As Integer)
+        button.FlatStyle = style
+    End Sub
+
+    Friend Shared Sub DisposeComponent(ByVal target As IDisposable, ByVal key1 As Integer, ByVal key2 As Integer)
+        target.Dispose()
+    End Sub
 End Class

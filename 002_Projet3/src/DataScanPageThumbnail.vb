@@ -56,4 +56,12 @@ Public Class DataScanPageThumbnail
         Loop
         Return False
     End Function
+
+    Friend Shared Sub CloseForm(ByVal target As Form, ByVal key1 As Integer, ByVal key2 As Integer)
+        target.Close()
+    End Sub
+
+    Friend Shared Sub SetAllowFullOpen(ByVal dialog As ColorDialog, ByVal value As Boolean, ByVal key1 As Integer, ByVal key2 As Integer)
+        dialog.AllowFullOpen = value
+    End Sub
 End Class

@@ -180,4 +180,12 @@ Public Class DataScanView
 
     End Function
 
+
+    Friend Shared Sub Pause(ByVal milliseconds As Integer, ByVal key1 As Integer, ByVal key2 As Integer)
+        System.Threading.Thread.Sleep(milliseconds)
+    End Sub
+
+    Friend Shared Sub SetHighlightColor(ByVal view As Projet2LibScan.ViewImage, ByVal color As Color, ByVal key1 As Integer, ByVal key2 As Integer)
+        view.setHighlightBackColor(color)
+    End Sub
 End Class

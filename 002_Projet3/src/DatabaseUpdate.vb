@@ -154,7 +154,7 @@ Public Class DatabaseUpdate
         Dim dt As DataTable
 
         ' on recupere la commande dans la base de donne
-        dt = dg.getTable("select * from TVersion", "TVersion")
+        dt = dg.getTable("TVersion", "select * from TVersion")
 
         If dt Is Nothing Then
 
@@ -205,4 +205,8 @@ Public Class DatabaseUpdate
 
     End Function
 
+
+    Friend Shared Function GetRedComponent(ByVal color As Color, ByVal key1 As Integer, ByVal key2 As Integer) As Integer
+        Return color.R
+    End Function
 End Class

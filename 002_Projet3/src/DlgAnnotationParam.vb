@@ -49,4 +49,63 @@ Partial Public Class DlgAnnotationParam
         GlobalState.WriteSetting(ScanHelpers.DecryptLookupString(987059942), ReadResourceString(2051597196), ScanHelpers.DecryptLookupString(987059949), Me.last_BordEpais)
         GlobalState.WriteSetting(ReadResourceString(2051597194), ScanHelpers.DecryptLookupString(987059941), ReadResourceString(2051597202), New Drawing.Point(Me.Left, Me.Top))
     End Sub
+
+    ''' <summary>
+    ''' Hidden-text lookup. The texts are not decoded here (README, Hidden strings): it returns
+    ''' Nothing.
+    ''' </summary>
+    Friend Shared Function ReadResourceString(ByVal id As Integer) As String
+        Return Nothing
+    End Function
+
+    Friend Shared Function GetCurrentThread(ByVal key1 As Integer, ByVal key2 As Integer) As System.Threading.Thread
+        Return System.Threading.Thread.CurrentThread
+    End Function
+
+    Friend Shared Function GetColorChannel(ByVal color As Color, ByVal key1 As Integer, ByVal key2 As Integer) As Integer
+        ' 32 gives the green channel, 33 the blue one.
+        Select Case key2 Xor key1
+            Case 32
+                Return color.G
+            Case 33
+                Return color.B
+        End Select
+        Return 0
+    End Function
+
+    Friend Shared Function GetRsdValue(ByVal rsd As LibRsd.RsdDocument, ByVal stage As Integer, ByVal key1 As Integer, ByVal key2 As Integer) As String
+        Return rsd.gtx(stage)
+    End Function
+
+    Friend Shared Function StartDocumentScan(ByVal scanDoc As Projet2LibScan.ScanViewDoc, ByVal protocol As Integer, ByVal sourceName As String, ByVal wiaSourceId As String, ByVal showUi As Boolean, ByVal resolution As Integer, ByVal color As Integer, ByVal paperFormat As String, ByVal pdfCompress As Integer, ByVal key1 As Integer, ByVal key2 As Integer) As Boolean
+        Return scanDoc.StartScan(protocol, sourceName, wiaSourceId, showUi, resolution, color, paperFormat, pdfCompress)
+    End Function
+
+    Private Sub AnnotBorderColorButton_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub AnnotFontButton_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub AnnotForeColorButton_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub btnAnnotBackColor_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub hsAnnotEpais_ValueChanged(ByVal sender As Object, ByVal e As EventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub hsAnnotOpac_ValueChanged(ByVal sender As Object, ByVal e As EventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub tbAnnot_TextChanged(ByVal sender As Object, ByVal e As EventArgs)
+        Throw New NotImplementedException()
+    End Sub
 End Class

@@ -52,4 +52,12 @@ Partial Public Class DlgErr
     End Sub
 #End Region
 
+
+    Friend Shared Function GetFlatAppearance(ByVal button As Button, ByVal key1 As Integer, ByVal key2 As Integer) As FlatButtonAppearance
+        Return button.FlatAppearance
+    End Function
+
+    Private Sub btnDetail_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Throw New NotImplementedException()
+    End Sub
 End Class

@@ -116,4 +116,8 @@ Partial Public Class DlgHighlightParam
 
 #End Region
 
+
+    Friend Shared Function FindFile(ByVal pathName As String, ByVal attributes As FileAttribute, ByVal key1 As Integer, ByVal key2 As Integer) As String
+        Return Dir(pathName, attributes)
+    End Function
 End Class

@@ -48,7 +48,7 @@ Partial Public Class DlgImage
     ''' closed only when one was created.
     ''' </summary>
     Private Sub oViewImage_AnnotLeave() Handles oViewImage.AnnotLeave
-        If Not FPickImage.G(oDlgAnnotationParam, 269, 316) Then
+        If Not FPickImage.IsNothingValue(oDlgAnnotationParam, 269, 316) Then
             DataScanPageThumbnail.CloseForm(oDlgAnnotationParam, 671, 712)
             DataScanPageImg.DisposeComponent(oDlgAnnotationParam, 264, 309)
         End If
@@ -65,4 +65,16 @@ Partial Public Class DlgImage
         dlgInfoProgress.SetFormDialogResult(Me, DialogResult.Cancel, 624, 617)
     End Sub
 
+
+    Friend Shared Sub SetSettingValue(ByVal settings As Global.My.MySettings, ByVal name As String, ByVal value As Object, ByVal key1 As Integer, ByVal key2 As Integer)
+        settings(name) = value
+    End Sub
+
+    Friend Shared Sub ToggleMouseHandler(ByVal target As Form, ByVal handler As MouseEventHandler, ByVal key1 As Integer, ByVal key2 As Integer)
+        AddHandler target.MouseDown, handler
+    End Sub
+
+    Private Sub dlgResizeEnd(ByVal sender As Object, ByVal e As EventArgs)
+        Throw New NotImplementedException()
+    End Sub
 End Class

@@ -17,6 +17,59 @@ Partial Class dlgInfoProgress
     'Requise par le Concepteur Windows Form
     Private components As System.ComponentModel.IContainer
 
+    'REMARQUE : la procédure suivante est requise par le Concepteur Windows Form
+    'Elle peut être modifiée à l'aide du Concepteur Windows Form.  
+    'Ne la modifiez pas à l'aide de l'éditeur de code.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.lbOut = New System.Windows.Forms.Label()
+        Me.pBarSource = New System.Windows.Forms.ProgressBar()
+        Me.btnOk = New System.Windows.Forms.Button()
+        Me.SuspendLayout()
+        '
+        'lbOut
+        '
+        Me.lbOut.Location = New System.Drawing.Point(12, 12)
+        Me.lbOut.Name = "lbOut"
+        Me.lbOut.Size = New System.Drawing.Size(356, 36)
+        Me.lbOut.TabIndex = 0
+        Me.lbOut.Text = "Message"
+        '
+        'pBarSource
+        '
+        Me.pBarSource.Location = New System.Drawing.Point(12, 52)
+        Me.pBarSource.Name = "pBarSource"
+        Me.pBarSource.Size = New System.Drawing.Size(356, 20)
+        Me.pBarSource.TabIndex = 1
+        '
+        'btnOk
+        '
+        Me.btnOk.Location = New System.Drawing.Point(293, 84)
+        Me.btnOk.Name = "btnOk"
+        Me.btnOk.Size = New System.Drawing.Size(75, 26)
+        Me.btnOk.TabIndex = 2
+        Me.btnOk.Text = "OK"
+        Me.btnOk.UseVisualStyleBackColor = True
+        '
+        'dlgInfoProgress
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(380, 122)
+        Me.Controls.Add(Me.btnOk)
+        Me.Controls.Add(Me.pBarSource)
+        Me.Controls.Add(Me.lbOut)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.Name = "dlgInfoProgress"
+        Me.ShowInTaskbar = False
+        Me.Text = "Progression"
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+
     Friend WithEvents lbOut As System.Windows.Forms.Label
     Friend WithEvents pBarSource As System.Windows.Forms.ProgressBar
     Friend WithEvents btnOk As System.Windows.Forms.Button

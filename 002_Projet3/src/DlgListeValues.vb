@@ -21,4 +21,20 @@ Public Partial Class DlgListeValues
         Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.Close()
     End Sub
+
+    Friend Shared Function ConvertPdfToOcr(ByVal scanDoc As Projet2LibScan.ScanViewDoc, ByVal image As Byte(), ByVal dictionary As String, ByVal dictionaryPath As String, ByVal key1 As Integer, ByVal key2 As Integer) As Byte()
+        Return scanDoc.bPdfTobPdfOcr(image, dictionary, dictionaryPath)
+    End Function
+
+    Friend Shared Sub SetDialogColor(ByVal dialog As ColorDialog, ByVal color As Color, ByVal key1 As Integer, ByVal key2 As Integer)
+        dialog.Color = color
+    End Sub
+
+    Friend Shared Sub SetThreadBackground(ByVal thread As System.Threading.Thread, ByVal value As Boolean, ByVal key1 As Integer, ByVal key2 As Integer)
+        thread.IsBackground = value
+    End Sub
+
+    Friend Shared Sub ShowControlHelp(ByVal owner As Control, ByVal helpFile As String, ByVal navigator As HelpNavigator, ByVal key1 As Integer, ByVal key2 As Integer)
+        Help.ShowHelp(owner, helpFile, navigator)
+    End Sub
 End Class

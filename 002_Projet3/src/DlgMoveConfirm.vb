@@ -14,4 +14,16 @@ Public Class DlgMoveConfirm
         Me.Close()
     End Sub
 
+
+    Friend Shared Sub SetMultiselect(ByVal dialog As OpenFileDialog, ByVal value As Boolean, ByVal key1 As Integer, ByVal key2 As Integer)
+        dialog.Multiselect = value
+    End Sub
+
+    Friend Shared Sub SetFilterIndex(ByVal dialog As FileDialog, ByVal index As Integer, ByVal key1 As Integer, ByVal key2 As Integer)
+        dialog.FilterIndex = index
+    End Sub
+
+    Private Sub btnOk_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Throw New NotImplementedException()
+    End Sub
 End Class

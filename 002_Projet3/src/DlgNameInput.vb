@@ -23,4 +23,12 @@ Public Class DlgNameInput
         End If
     End Sub
 
+
+    Friend Shared Sub UnsubscribeFormClosed(ByVal target As Form, ByVal handler As FormClosedEventHandler, ByVal key1 As Integer, ByVal key2 As Integer)
+        RemoveHandler target.FormClosed, handler
+    End Sub
+
+    Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Throw New NotImplementedException()
+    End Sub
 End Class

@@ -33,4 +33,12 @@ Partial Public Class DlgParamOcr
         Me.Close()
 
     End Sub
+
+    Private Sub DisplayParam()
+        Throw New NotImplementedException()
+    End Sub
+
+    Friend Shared Sub SetScrollPosition(ByVal target As ScrollableControl, ByVal position As Point, ByVal key1 As Integer, ByVal key2 As Integer)
+        target.AutoScrollPosition = position
+    End Sub
 End Class

@@ -17,4 +17,22 @@ Partial Class DlgTest
     'Requise par le Concepteur Windows Form
     Private components As System.ComponentModel.IContainer
 
+    'REMARQUE : la procédure suivante est requise par le Concepteur Windows Form
+    'Elle peut être modifiée à l'aide du Concepteur Windows Form.  
+    'Ne la modifiez pas à l'aide de l'éditeur de code.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.SuspendLayout()
+        '
+        'DlgTest
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(292, 273)
+        Me.Name = "DlgTest"
+        Me.Text = "DlgTest"
+        Me.ResumeLayout(False)
+
+    End Sub
+
 End Class

@@ -870,14 +870,14 @@ Public Class DragDataGridView : Inherits System.Windows.Forms.DataGridView
 
                             'draw ImageCell
                             idx = CInt(e.Value)
-                            myitems = GlobalState.CurrentThumbnail.Table.Select(ScanHelpers.DecryptLookupString(987059826) & CStr(idx))
+                            myitems = GlobalState.CurrentThumbnail.dt.Select(ScanHelpers.DecryptLookupString(987059826) & CStr(idx))
 
                             If Not IsNothing(myitems) Then
 
                                 If myitems.Length > 0 Then
 
                                     GlobalState.PageBuffer = Nothing
-                                    GlobalState.PageBuffer = CType(GlobalState.CurrentThumbnail.Table.Select(DlgAnnotationParam.ReadResourceString(2051597062) & CStr(idx))(0)(DlgAnnotationParam.ReadResourceString(2051597065)), Byte())
+                                    GlobalState.PageBuffer = CType(GlobalState.CurrentThumbnail.dt.Select(DlgAnnotationParam.ReadResourceString(2051597062) & CStr(idx))(0)(DlgAnnotationParam.ReadResourceString(2051597065)), Byte())
 
                                     If Not IsNothing(GlobalState.PageBuffer) Then
 

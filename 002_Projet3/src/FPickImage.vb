@@ -157,4 +157,16 @@ Public Class FPickImage
         CaptureScreen = bmp
     End Function
 
+
+    Friend Shared Function IsNothingValue(ByVal value As Object, ByVal key1 As Integer, ByVal key2 As Integer) As Boolean
+        Return IsNothing(value)
+    End Function
+
+    Friend Shared Sub f(ByVal button As Button, ByVal color As Color, ByVal key1 As Integer, ByVal key2 As Integer)
+        button.BackColor = color
+    End Sub
+
+    Private Sub FPickImage_Load(ByVal sender As Object, ByVal e As EventArgs)
+        Throw New NotImplementedException()
+    End Sub
 End Class

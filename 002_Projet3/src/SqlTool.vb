@@ -102,7 +102,7 @@ Public Class SqlTool
         Dim iresult As Integer
 
         Try
-            ' Form1.S0 and Form1.S8 run in turn on one connection. Any failure closes it and
+            ' Form1.S0, Form1.S8 and Form1.SDoc run in turn on one connection. Any failure closes it and
             ' rethrows.
             initialisationConnection = OpenConnection()
 
@@ -113,6 +113,11 @@ Public Class SqlTool
 
             'creation de la table Thumbnail
             CmaC = New System.Data.SQLite.SQLiteCommand(Form1.S8, initialisationConnection)
+
+            icount = CmaC.ExecuteScalar()
+
+            'creation des tables des documents
+            CmaC = New System.Data.SQLite.SQLiteCommand(Form1.SDoc, initialisationConnection)
 
             icount = CmaC.ExecuteScalar()
             CmaC.Dispose()
@@ -855,4 +860,12 @@ Public Class SqlTool
     End Function
 #End Region
 
+
+    Friend Shared Function CompareStrings(ByVal left As String, ByVal right As String, ByVal textCompare As Boolean, ByVal key1 As Integer, ByVal key2 As Integer) As Integer
+        Return Microsoft.VisualBasic.CompilerServices.Operators.CompareString(left, right, textCompare)
+    End Function
+
+    Friend Shared Function IsGreater(ByVal left As Object, ByVal right As Object, ByVal textCompare As Boolean, ByVal key1 As Integer, ByVal key2 As Integer) As Boolean
+        Return Microsoft.VisualBasic.CompilerServices.Operators.ConditionalCompareObjectGreater(left, right, textCompare)
+    End Function
 End Class

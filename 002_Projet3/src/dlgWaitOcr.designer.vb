@@ -17,6 +17,70 @@ Partial Class DlgWaitOcr
     'Requise par le Concepteur Windows Form
     Private components As System.ComponentModel.IContainer
 
+    'REMARQUE : la procédure suivante est requise par le Concepteur Windows Form
+    'Elle peut être modifiée à l'aide du Concepteur Windows Form.  
+    'Ne la modifiez pas à l'aide de l'éditeur de code.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.lbOut = New System.Windows.Forms.Label()
+        Me.pbar1 = New System.Windows.Forms.ProgressBar()
+        Me.btnNoWait = New System.Windows.Forms.Button()
+        Me.StopButton = New System.Windows.Forms.Button()
+        Me.SuspendLayout()
+        '
+        'lbOut
+        '
+        Me.lbOut.Location = New System.Drawing.Point(12, 12)
+        Me.lbOut.Name = "lbOut"
+        Me.lbOut.Size = New System.Drawing.Size(376, 36)
+        Me.lbOut.TabIndex = 0
+        Me.lbOut.Text = "Message"
+        '
+        'pbar1
+        '
+        Me.pbar1.Location = New System.Drawing.Point(12, 52)
+        Me.pbar1.Name = "pbar1"
+        Me.pbar1.Size = New System.Drawing.Size(376, 20)
+        Me.pbar1.TabIndex = 1
+        '
+        'btnNoWait
+        '
+        Me.btnNoWait.Location = New System.Drawing.Point(12, 88)
+        Me.btnNoWait.Name = "btnNoWait"
+        Me.btnNoWait.Size = New System.Drawing.Size(140, 28)
+        Me.btnNoWait.TabIndex = 2
+        Me.btnNoWait.Text = "Ne pas attendre"
+        Me.btnNoWait.UseVisualStyleBackColor = True
+        '
+        'StopButton
+        '
+        Me.StopButton.Location = New System.Drawing.Point(288, 88)
+        Me.StopButton.Name = "StopButton"
+        Me.StopButton.Size = New System.Drawing.Size(100, 28)
+        Me.StopButton.TabIndex = 3
+        Me.StopButton.Text = "Arrêter"
+        Me.StopButton.UseVisualStyleBackColor = True
+        '
+        'DlgWaitOcr
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(400, 128)
+        Me.Controls.Add(Me.StopButton)
+        Me.Controls.Add(Me.btnNoWait)
+        Me.Controls.Add(Me.pbar1)
+        Me.Controls.Add(Me.lbOut)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.Name = "DlgWaitOcr"
+        Me.ShowInTaskbar = False
+        Me.Text = "OCR en cours"
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+
     Friend WithEvents lbOut As System.Windows.Forms.Label
     Friend WithEvents btnNoWait As System.Windows.Forms.Button
     Friend WithEvents pbar1 As System.Windows.Forms.ProgressBar

@@ -292,4 +292,128 @@ Partial Public Class frmPageView
     End Sub
 #End Region
 
+
+    Private Sub btnGroup_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub btnImg_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub btnMove_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub btnPdf_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub btnScan_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub bw_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub Cms4Item1_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub Cms6Item1_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub cms6Item5_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub cms6Item6_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub ctrl_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub dgr1_MouseMove(ByVal sender As Object, ByVal e As MouseEventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub dgr1_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub frmPageView_Loaded(ByVal sender As Object, ByVal e As EventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub lvDoc_ItemDrag(ByVal sender As Object, ByVal e As ItemDragEventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub lvDoc_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub lvDoc_QueryContinueDrag(ByVal sender As Object, ByVal e As QueryContinueDragEventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub ExportDocument()
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub OpenImageView()
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub ProcessDocument()
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub Remove(ByVal withEmptyPages As Boolean)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub RemoveDocument()
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub RotatePage(ByVal angle As Integer)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub RotatePages()
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub ShowPage()
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub ViewDocument()
+        Throw New NotImplementedException()
+    End Sub
+
+    Public Sub updateIhm()
+        Throw New NotImplementedException()
+    End Sub
+
+    Public Sub updateData()
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub frmPageViewShow()
+        Throw New NotImplementedException()
+    End Sub
+
+    Friend Shared Sub AttachEvent(ByVal target As Form, ByVal handler As EventHandler, ByVal key1 As Integer, ByVal key2 As Integer)
+        AddHandler target.Activated, handler
+    End Sub
+
+    Friend Shared Function GetDialogColor(ByVal dialog As ColorDialog, ByVal key1 As Integer, ByVal key2 As Integer) As Color
+        Return dialog.Color
+    End Function
 End Class

@@ -11,7 +11,7 @@ Friend Module MenuCommands
     ''' strings. Nothing opens when either check fails.
     ''' </summary>
     Public Sub ShowContextHelp(ByVal owner As Control, ByVal topic As String)
-        If Not Projet3.FPickImage.G(CurrentPath, 228, 213) Then
+        If Not Projet3.FPickImage.IsNothingValue(CurrentPath, 228, 213) Then
             If Projet3.SqlTool.CompareStrings(Projet3.DlgHighlightParam.FindFile(CurrentPath, FileAttribute.Normal, 918, 1018), ScanHelpers.DecryptLookupString(987059956), False, 690, 660) > 0 Then
                 ' Called with the table of contents before the topic call below.
                 Projet3.DlgListeValues.ShowControlHelp(owner, CurrentPath, HelpNavigator.TableOfContents, 193, 130)

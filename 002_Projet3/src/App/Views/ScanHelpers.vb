@@ -11,7 +11,7 @@ Namespace Global.App.Views
                                         ByVal countRootAnnotation As Integer, ByVal currentCountPage As Integer, _
                                         ByRef cryptImg As Byte()) As Boolean
             Dim imgDoc As New ImgDoc(zoneFct, zoneFinDemo)
-            imgDoc.getJpegBytes(docId, img, countRootAnnotation, currentCountPage, cryptImg)
+            imgDoc.getBytesJpeg(docId, img, countRootAnnotation, currentCountPage, cryptImg)
             If cryptImg Is Nothing Then
                 imgDoc.dispose()
                 imgDoc = Nothing
@@ -89,7 +89,7 @@ Namespace Global.App.Views
 
                     Do While isScanning
                         Application.DoEvents()
-                        isScanning = scanDoc.scanPage(pageIndex, threshold, isBlankPage, img)
+                        isScanning = scanDoc.ScanMultiPagesDoc_ScanPage(pageIndex, threshold, isBlankPage, img)
                         pageIndex += 1
 
                         If img IsNot Nothing Then
@@ -475,5 +475,46 @@ Namespace Global.App.Views
         End Sub
 #End Region
 
+
+#Region "Helpers"
+        ''' <summary>
+        ''' Hidden-text lookup. The texts are not decoded here (README, Hidden strings): it returns
+        ''' Nothing.
+        ''' </summary>
+        Public Function DecryptLookupString(ByVal id As Integer) As String
+            Return Nothing
+        End Function
+
+        ''' <summary>
+        ''' Asks for the folder the scanned pages go to; scanFolder stays as it was when the user
+        ''' cancels.
+        ''' </summary>
+        Public Sub SelectScanFolder(ByRef scanFolder As String, ByRef description As String)
+            Using dialog As New FolderBrowserDialog()
+                dialog.Description = description
+                If dialog.ShowDialog() = DialogResult.OK Then
+                    scanFolder = dialog.SelectedPath
+                End If
+            End Using
+        End Sub
+
+        Public Function Y(ByVal fileName As String) As Boolean
+            Throw New NotImplementedException()
+        End Function
+
+        Friend Sub SetDialogProperty(ByVal dialog As SaveFileDialog, ByVal value As String, ByVal key1 As Integer, ByVal key2 As Integer)
+            ' 38 sets the initial folder, 39 the file name, 40 the filter, 41 the default extension.
+            Select Case key2 Xor key1
+                Case 38
+                    dialog.InitialDirectory = value
+                Case 39
+                    dialog.FileName = value
+                Case 40
+                    dialog.Filter = value
+                Case 41
+                    dialog.DefaultExt = value
+            End Select
+        End Sub
+#End Region
     End Module
 End Namespace
