@@ -397,16 +397,41 @@ Partial Public Class frmPageView
         Throw New NotImplementedException()
     End Sub
 
+    ''' <summary>
+    ''' Texts of the window in the language of the user interface.
+    ''' </summary>
     Public Sub updateIhm()
-        Throw New NotImplementedException()
+        Rsx = New DataRsx(GetType(frmPageView).Namespace, Me.Name, GetType(frmPageView).Assembly, Globalization.CultureInfo.CurrentUICulture)
+        lbLang.Text = Globalization.CultureInfo.CurrentUICulture.TwoLetterISOLanguageName.ToUpperInvariant()
     End Sub
 
+    ''' <summary>
+    ''' Reloads the project's thumbnails, page grid and grouped documents.
+    ''' </summary>
     Public Sub updateData()
-        Throw New NotImplementedException()
+        viewReady = False
+        GlobalState.CurrentThumbnail.getScanPageThumbnail(GlobalState.DocumentIndex)
+        dataScan.getScanView(GlobalState.DocumentIndex)
+        dgr1.DataSource = dataScan.Table
+        lvDoc.Items.Clear()
+        If dataDoc.getScanDoc(GlobalState.DocumentIndex) Then
+            For Each row As DataRow In dataDoc.DocTable.Rows
+                lvDoc.Items.Add(CStr(row("nameDocAnote")))
+            Next
+        End If
+        viewReady = True
     End Sub
 
+    ''' <summary>
+    ''' First display: opens the project's data on the program's database, then fills the view.
+    ''' </summary>
     Private Sub frmPageViewShow()
-        Throw New NotImplementedException()
+        dataImg = New DataScanPageImg(GlobalState.PdfFilePath)
+        dataScan = New DataScanView(GlobalState.PdfFilePath)
+        dataDoc = New DataScanDoc(GlobalState.PdfFilePath)
+        GlobalState.CurrentThumbnail = New DataScanPageThumbnail(GlobalState.PdfFilePath)
+        updateIhm()
+        updateData()
     End Sub
 
     Friend Shared Sub AttachEvent(ByVal target As Form, ByVal handler As EventHandler, ByVal key1 As Integer, ByVal key2 As Integer)

@@ -162,6 +162,7 @@ Public Class GdViewer
         If ImageStore.Item(imageId) Is Nothing Then Return GdPictureStatus.InvalidParameter
         If _kind = SourceKind.ImageId AndAlso _imageId = imageId Then
             ' The same image again (after an edit): annotations and regions stay.
+            ClearPages()
             ShowPage(1)
             Return GdPictureStatus.OK
         End If
@@ -201,6 +202,8 @@ Public Class GdViewer
                 RaiseEvent PageChanged()
                 RaiseEvent PageDisplayed()
             End If
+        ElseIf _kind = SourceKind.ImageId Then
+            ClearPages()
         End If
         UpdateCanvas()
     End Sub
@@ -489,10 +492,11 @@ Public Class GdViewer
         Dim annotation As New AnnotationText With {
             .Text = text, .ForeColor = foreColor, .FontName = fontName, .FontStyle = fontStyle, .FontSize = fontSize,
             .HasBorder = hasBorder, .Stroke = hasBorder, .StrokeColor = strokeColor, .FillColor = fillColor, .BorderWidth = borderWidth}
-        ' The text measured in its font, in inches, plus the padding on each side.
+        ' The text measured in its font, in inches, a tenth wider so that it does not wrap when
+        ' drawn at another scale, plus the padding on each side.
         Using bmp As New Bitmap(1, 1), g As Graphics = Graphics.FromImage(bmp), font As New Font(fontName, fontSize, fontStyle, GraphicsUnit.Point)
             Dim size As SizeF = g.MeasureString(text, font)
-            annotation.Width = size.Width / g.DpiX + 2 * TextPadding
+            annotation.Width = size.Width * 1.1F / g.DpiX + 2 * TextPadding
             annotation.Height = size.Height / g.DpiY + 2 * TextPadding
         End Using
         AddAtCentre(annotation)
@@ -537,27 +541,22 @@ Public Class GdViewer
         Dim page As Bitmap = PageImage(_page)
         If page Is Nothing Then Return GdPictureStatus.GenericError
         If _annotations.Count = 0 Then Return GdPictureStatus.OK
-        ' An indexed image (1 or 8 bpp) cannot be drawn on: the annotations go on a 24 bpp copy.
-        Dim target As Bitmap = page
-        If (page.PixelFormat And PixelFormat.Indexed) <> 0 Then
-            target = New Bitmap(page.Width, page.Height, PixelFormat.Format24bppRgb)
-            target.SetResolution(page.HorizontalResolution, page.VerticalResolution)
-            Using g As Graphics = Graphics.FromImage(target)
-                g.DrawImage(page, 0, 0, page.Width, page.Height)
-            End Using
-        End If
+        ' The page with its annotations is a new 32 bpp image: an indexed image cannot be drawn
+        ' on, and libgdiplus spoils a 24 bpp image it draws on for a later in-place RotateFlip.
+        Dim target As New Bitmap(page.Width, page.Height, PixelFormat.Format32bppArgb)
+        target.SetResolution(page.HorizontalResolution, page.VerticalResolution)
         Using g As Graphics = Graphics.FromImage(target)
+            g.DrawImage(page, 0, 0, page.Width, page.Height)
             For Each a As Annotation In _annotations
                 DrawAnnotation(g, a, target.HorizontalResolution, target.VerticalResolution)
             Next
         End Using
-        If target IsNot page Then
-            If _kind = SourceKind.ImageId Then
-                ImageStore.Replace(_imageId, target)
-            Else
-                _pages(_page) = target
-                page.Dispose()
-            End If
+        If _kind = SourceKind.ImageId Then
+            ImageStore.Replace(_imageId, target)
+            ClearPages()
+        Else
+            _pages(_page) = target
+            page.Dispose()
         End If
         _burned.Add(_page)
         _annotations.Clear()
@@ -831,10 +830,14 @@ Public Class GdViewer
     ''' <summary>The image of a page (1-based), decoded or rendered on first use, or Nothing.</summary>
     Private Function PageImage(ByVal page As Integer) As Bitmap
         If page < 1 OrElse page > _pageCount Then Return Nothing
-        If _kind = SourceKind.ImageId Then Return ImageStore.Item(_imageId)
         Dim image As Bitmap = Nothing
         If _pages.TryGetValue(page, image) Then Return image
-        If _kind = SourceKind.ImageBytes Then
+        If _kind = SourceKind.ImageId Then
+            ' A copy, taken again by DisplayFromGdPictureImage and Redraw: once libgdiplus has
+            ' drawn a 24 bpp bitmap, an in-place RotateFlip of it crashes.
+            Dim source As Bitmap = ImageStore.Item(_imageId)
+            If source IsNot Nothing Then image = CType(source.Clone(), Bitmap)
+        ElseIf _kind = SourceKind.ImageBytes Then
             If FrameCount(_image) > 1 Then _image.SelectActiveFrame(FrameDimension.Page, page - 1)
             image = New Bitmap(_image)
             ' An image that names no resolution (some JPEGs) is taken as 96 dpi.
