@@ -133,10 +133,9 @@ Namespace Projet2LibScan
 #Region "Image to PDF Doc"
 
         ''' <summary>
-        ''' bPdf is passed ByVal, so the array reassigned inside is not seen by the caller. pass is
-        ''' never assigned, so the result is False.
+        ''' bPdf receives a one-page PDF showing the image; True when the image could be decoded.
         ''' </summary>
-        Function ImgToPdf(ByVal bImg() As Byte, ByVal bPdf() As Byte) As Boolean
+        Function ImgToPdf(ByVal bImg() As Byte, ByRef bPdf() As Byte) As Boolean
             ' convert image to pdf
 
             Dim idBmp As Integer
@@ -173,6 +172,7 @@ Namespace Projet2LibScan
 
                 document.CloseDocument()
                 document = Nothing
+                pass = True
 
             End If
             imaging.ReleaseGdPictureImage(idBmp)

@@ -806,7 +806,7 @@ Public Class ViewDoc
     Public Sub initSearchMC(ByVal McText As String)
         lastSearchedText = McText
         ' Single quotes are doubled so the text can sit inside the quoted filter literal.
-        Me.alSearchText = Me.tableHighLight.Select(Me.noRectangle & "= '" & Replace(McText, "'", "''") & "'", Me.noRectangle)
+        Me.alSearchText = Me.tableHighLight.Select("search= '" & Replace(McText, "'", "''") & "'")
         If Me.alSearchText.Length > 0 Then
             currentSearchItem = 0
             showSearchMC()
@@ -1162,7 +1162,7 @@ Public Class ViewDoc
 
             ' Single quotes are doubled so the cleaned text can sit inside the quoted filter
             ' literal.
-            Me.alSearchText = Me.tableHighLight.Select(Me.noRectangle & "= '" & Replace(cleanText(lastSearchedText), "'", "''", 1, -1, CompareMethod.Binary) & "'", Me.noRectangle)
+            Me.alSearchText = Me.tableHighLight.Select("search= '" & Replace(cleanText(lastSearchedText), "'", "''", 1, -1, CompareMethod.Binary) & "'")
 
             If Me.tableHighLight.Rows.Count > 0 Then
                 If code = 1 Then
