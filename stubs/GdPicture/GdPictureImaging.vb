@@ -181,9 +181,11 @@ Partial Public Class GdPictureImaging
         Return Edit(imageId, Function(b) Rotated(b, turn, False))
     End Function
     Public Function RotateFlip(ByVal imageId As Integer, ByVal rotation As RotateFlipType) As GdPictureStatus
+        ' The turn is made on a copy: libgdiplus crashes turning in place a bitmap it has drawn.
         Return Edit(imageId, Function(b)
-                                 b.RotateFlip(rotation)
-                                 Return b
+                                 Dim turned = CType(b.Clone(), Bitmap)
+                                 turned.RotateFlip(rotation)
+                                 Return turned
                              End Function)
     End Function
     Public Function Resize(ByVal imageId As Integer, ByVal width As Integer, ByVal height As Integer, ByVal mode As InterpolationMode) As GdPictureStatus

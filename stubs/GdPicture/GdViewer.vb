@@ -62,7 +62,7 @@ Public Class GdViewer
     Private Enum SourceKind
         None
         ImageBytes  ' image bytes: one page per frame
-        ImageId     ' an ImageStore id, shown live
+        ImageId     ' an ImageStore id, copied again by DisplayFromGdPictureImage and Redraw
         PdfBytes    ' PDF bytes
         PdfObject   ' a GdPicturePDF, read again by Redraw
     End Enum
@@ -106,6 +106,11 @@ Public Class GdViewer
     Private ReadOnly _annotations As New List(Of Annotation)
     Private _selected As Integer = -1
 
+    ' The current page scaled to the zoom, when the zoom is below 1: drawn at each paint.
+    Private _scaled As Bitmap
+    Private _scaledFrom As Bitmap
+    Private _scaledZoom As Double
+
     Private _drag As DragKind
     Private _dragFrom As Point
     Private _dragScroll As Point
@@ -129,17 +134,17 @@ Public Class GdViewer
 #Region "Document"
     Public Function DisplayFromByteArray(ByVal data As Byte()) As GdPictureStatus
         If data Is Nothing OrElse data.Length = 0 Then Return GdPictureStatus.InvalidParameter
+        Dim count As Integer
         Try
             If data.Length > 4 AndAlso data(0) = AscW("%"c) AndAlso data(1) = AscW("P"c) AndAlso data(2) = AscW("D"c) AndAlso data(3) = AscW("F"c) Then
                 ' The page count comes from a GdPicturePDF; pages are rendered from the bytes.
                 Dim pdf As New GdPicturePDF
                 If pdf.LoadFromStream(New MemoryStream(data)) <> GdPictureStatus.OK Then Return GdPictureStatus.GenericError
-                Dim count As Integer = pdf.GetPageCount()
+                count = pdf.GetPageCount()
                 pdf.CloseDocument()
                 Unload()
                 _kind = SourceKind.PdfBytes
                 _pdfBytes = data
-                Open(count)
             Else
                 Dim stream As New MemoryStream(data)
                 Dim img As Image = Image.FromStream(stream)
@@ -147,12 +152,13 @@ Public Class GdViewer
                 _kind = SourceKind.ImageBytes
                 _image = img
                 _imageStream = stream
-                Open(FrameCount(img))
+                count = FrameCount(img)
             End If
-            Return GdPictureStatus.OK
         Catch ex As Exception
             Return GdPictureStatus.GenericError
         End Try
+        Open(count)
+        Return GdPictureStatus.OK
     End Function
     Public Function DisplayFromFile(ByVal path As String) As GdPictureStatus
         If Not File.Exists(path) Then Return GdPictureStatus.InvalidParameter
@@ -289,10 +295,9 @@ Public Class GdViewer
         Dim w As Integer = Math.Max(1, CInt(image.Width * scale))
         Dim h As Integer = Math.Max(1, CInt(image.Height * scale))
         Dim thumb As New Bitmap(width, height, PixelFormat.Format24bppRgb)
-        Using g As Graphics = Graphics.FromImage(thumb)
+        Using g As Graphics = Graphics.FromImage(thumb), scaled As Bitmap = ScaledCopy(image, w, h)
             g.Clear(backColor)
-            g.InterpolationMode = InterpolationMode.HighQualityBicubic
-            g.DrawImage(image, (width - w) \ 2, (height - h) \ 2, w, h)
+            g.DrawImageUnscaled(scaled, (width - w) \ 2, (height - h) \ 2)
         End Using
         Return thumb
     End Function
@@ -651,10 +656,22 @@ Public Class GdViewer
         If page Is Nothing Then Return
         Dim g As Graphics = e.Graphics
         Dim z As Single = CSng(Zoom)
-        g.InterpolationMode = InterpolationMode.HighQualityBicubic
         g.PixelOffsetMode = PixelOffsetMode.Half
         g.Transform = DocumentToScreen(page)
-        g.DrawImage(page, 0, 0, page.Width, page.Height)
+        If z < 1 Then
+            ' Reduced once per page and zoom, then drawn about one to one.
+            If _scaled Is Nothing OrElse _scaledFrom IsNot page OrElse _scaledZoom <> z Then
+                If _scaled IsNot Nothing Then _scaled.Dispose()
+                _scaled = ScaledCopy(page, Math.Max(1, CInt(page.Width * z)), Math.Max(1, CInt(page.Height * z)))
+                _scaledFrom = page
+                _scaledZoom = z
+            End If
+            g.InterpolationMode = InterpolationMode.Bilinear
+            g.DrawImage(_scaled, New RectangleF(0, 0, page.Width, page.Height))
+        Else
+            g.InterpolationMode = InterpolationMode.HighQualityBicubic
+            g.DrawImage(page, 0, 0, page.Width, page.Height)
+        End If
         g.PixelOffsetMode = PixelOffsetMode.Default
         ' Regions: a see-through fill, and a border whose width is in screen pixels.
         For Each r As ViewerRegion In _regions
@@ -792,6 +809,9 @@ Public Class GdViewer
             page.Dispose()
         Next
         _pages.Clear()
+        If _scaled IsNot Nothing Then _scaled.Dispose()
+        _scaled = Nothing
+        _scaledFrom = Nothing
         _burned.Clear()
         _words.Clear()
     End Sub
@@ -857,6 +877,30 @@ Public Class GdViewer
         Next
         _pages(page) = image
         Return image
+    End Function
+
+    ''' <summary>A copy of an image at another size. A large reduction starts by halving with a
+    ''' plain filter: libgdiplus's high-quality filters are slow on a whole scanned page.</summary>
+    Private Shared Function ScaledCopy(ByVal source As Bitmap, ByVal width As Integer, ByVal height As Integer) As Bitmap
+        Dim current As Bitmap = source
+        While current.Width >= 4 * width AndAlso current.Height >= 4 * height
+            Dim half As New Bitmap(current.Width \ 2, current.Height \ 2, PixelFormat.Format32bppArgb)
+            Using g As Graphics = Graphics.FromImage(half)
+                g.InterpolationMode = InterpolationMode.Bilinear
+                g.PixelOffsetMode = PixelOffsetMode.Half
+                g.DrawImage(current, 0, 0, half.Width, half.Height)
+            End Using
+            If current IsNot source Then current.Dispose()
+            current = half
+        End While
+        Dim result As New Bitmap(width, height, PixelFormat.Format32bppArgb)
+        Using g As Graphics = Graphics.FromImage(result)
+            g.InterpolationMode = InterpolationMode.HighQualityBicubic
+            g.PixelOffsetMode = PixelOffsetMode.Half
+            g.DrawImage(current, 0, 0, width, height)
+        End Using
+        If current IsNot source Then current.Dispose()
+        Return result
     End Function
 
     Private Function DisplayRotation() As Integer
