@@ -189,7 +189,7 @@ Partial Public Class CollectionHelper
         dlgSave.CheckPathExists = True
         Form1.SetFileDialogOptions(dlgSave, True, 758, 648)
         DlgMoveConfirm.SetFilterIndex(dlgSave, 1, 886, 831)
-        ScanHelpers.SetDialogProperty(dlgSave, My.MyApplication.ConvertToString(GlobalState.ReadSetting(DlgAnnotationParam.ReadResourceString(2051597240), ScanHelpers.DecryptLookupString(987059914), DlgAnnotationParam.ReadResourceString(2051597243)), 775, 851), 600, 638)
+        ScanHelpers.SetDialogProperty(dlgSave, Global.My.MyApplication.ConvertToString(GlobalState.ReadSetting(DlgAnnotationParam.ReadResourceString(2051597240), ScanHelpers.DecryptLookupString(987059914), DlgAnnotationParam.ReadResourceString(2051597243)), 775, 851), 600, 638)
         ' sDefaultFileName starts as Nothing, so no name is proposed unless it has been set
         ' elsewhere in the class.
         ScanHelpers.SetDialogProperty(dlgSave, sDefaultFileName, 113, 86)
