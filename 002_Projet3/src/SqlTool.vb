@@ -41,9 +41,12 @@ Public Class SqlTool
         ' Each step skips a field left Nothing, so dispose works whether or not vdbGetDataSet
         ' or beginTransact was used. The transaction is disposed before oBeginConnection is
         ' closed.
+        ' The WithEvents field is cleared first: clearing it unhooks RowUpdated, which a disposed
+        ' adapter refuses.
         If Not oDataAdapter Is Nothing Then
-            oDataAdapter.Dispose()
+            Dim adapter As System.Data.SQLite.SQLiteDataAdapter = oDataAdapter
             oDataAdapter = Nothing
+            adapter.Dispose()
         End If
 
         If Not oTransaction Is Nothing Then
@@ -443,9 +446,9 @@ Public Class SqlTool
             ' unique column.
             emybn = New System.Data.SQLite.SQLiteCommandBuilder(oDataAdapter)
 
-            ' Fill(DataSet) names the new table "Table", so the tablename later passed to
-            ' vdbUpdateDataset must match that name.
-            oDataAdapter.Fill(eDs)
+            ' The new table takes the name given, which the caller passes again to
+            ' vdbUpdateDataset.
+            oDataAdapter.Fill(eDs, datasetname)
 
             eDs.DataSetName = datasetname
         Catch ex As Exception
@@ -768,10 +771,10 @@ Public Class SqlTool
             exeTransactOk = True
 
         Catch exSql As Exception
-            exeTransactOk = True
+            exeTransactOk = False
         End Try
 
-        Return exeTransactOk
+        Return If(exeTransactOk, 1, -1)
 
     End Function
 

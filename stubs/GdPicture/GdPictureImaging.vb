@@ -203,8 +203,19 @@ Partial Public Class GdPictureImaging
         Return Edit(imageId, Function(b)
                                  Dim area = Rectangle.Intersect(New Rectangle(left, top, width, height), New Rectangle(0, 0, b.Width, b.Height))
                                  If area.IsEmpty Then Throw New ArgumentException("The crop rectangle lies outside the image.")
-                                 Return b.Clone(area, b.PixelFormat)
+                                 Return Part(b, area)
                              End Function, False)
+    End Function
+    ''' <summary>
+    ''' A copy of an area of an image, made from its pixels: libgdiplus clones a 1 bpp area wrongly when its
+    ''' left edge is not on a byte.
+    ''' </summary>
+    Private Shared Function Part(ByVal image As Bitmap, ByVal area As Rectangle) As Bitmap
+        Dim px = Pixels(image), pp(area.Width * area.Height - 1) As Integer
+        For y = 0 To area.Height - 1
+            Array.Copy(px, (area.Y + y) * image.Width + area.X, pp, y * area.Width, area.Width)
+        Next
+        Return FromPixels(pp, area.Width, area.Height, image, If(image.PixelFormat = PixelFormat.Format1bppIndexed, 1, Classify(pp)))
     End Function
     ''' <summary>
     ''' Finds the skew of the text lines (projection profile of the dark pixels, within 10 degrees either way) and
@@ -370,7 +381,7 @@ Partial Public Class GdPictureImaging
                     Dim area = Rectangle.Intersect(_roi, New Rectangle(0, 0, image.Width, image.Height))
                     If area.IsEmpty Then Return GdPictureStatus.OK
                     Dim px = Pixels(image)
-                    Using part = image.Clone(area, image.PixelFormat), done = operation(part)
+                    Using piece = Part(image, area), done = operation(piece)
                         If done.Size <> area.Size Then
                             For y = area.Top To area.Bottom - 1
                                 For x = area.Left To area.Right - 1

@@ -1004,8 +1004,10 @@ Public Class ViewDoc
         Dim lastCurrentSearchItem As Integer = currentSearchItem
         Me.oGdViewer.RemoveRegionByName(Me.noRectangle)
         Dim resultSearchText As Boolean = True
-        ' Code 0 always restarts from page 1, scanning forward.
+        ' Code 0 always restarts from page 1, scanning forward, for the text given.
         If code = 0 Then
+            lastSearchedText = searchedText
+            lastEntire = entireW
             resultSearchText = initSearchText(1, entireW, 1)
         Else
             ' A changed text or whole-word mode invalidates the collected results, so the scan
