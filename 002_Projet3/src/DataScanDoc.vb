@@ -50,7 +50,7 @@ Public Class DataScanDoc
     ' get document pdf
     Public Function getPdfFile(ByVal idTScanDoc As Integer) As Byte()
 
-        Return av.getObj("fkDocFile=" & idTScanDoc & " and objtypeDB=1")
+        Return av.getObj("select objFile from TDocFile where fkDocFile=" & idTScanDoc & " and objtypeDB=1")
     End Function
 
 
@@ -77,7 +77,7 @@ Public Class DataScanDoc
         sql.Append("fkScanPrj, nameDocAnote, dateCreate)")
         sql.Append(" values (" & idTScanProjet)
         sql.Append(", '" & Replace(Name, "'", "''") & "'")
-        sql.Append(", datetime('now'))")
+        sql.Append(", datetime('now')); select last_insert_rowid()")
         ' Holds the new row id; a negative value is returned unchanged to the caller.
         Dim indexInsertedRow As Integer = av.insert(sql.ToString())
 
@@ -98,8 +98,8 @@ Public Class DataScanDoc
         sql.Append("insert into TDocFile")
         sql.Append(" (fkDocFile, objtypeDB, objFile)")
         sql.Append(" values (" & indexInsertedRow)
-        sql.Append(", 1, @objFile)")
-        ' The bytes go through the @objFile parameter, not into the SQL text.
+        sql.Append(", 1, @FileContent)")
+        ' The bytes go through the @FileContent parameter, not into the SQL text.
         Dim nrow As Integer = av.insertWithFile(sql.ToString(), ScanFile)
 
         Return indexInsertedRow ' return id

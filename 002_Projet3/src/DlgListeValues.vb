@@ -3,6 +3,11 @@ Public Partial Class DlgListeValues
     Dim liste As ArrayList
     Dim index As Integer
 
+    Public Sub New(ByVal liste As ArrayList)
+        InitializeComponent()
+        Me.liste = liste
+    End Sub
+
     Private Sub frmDlgListeValues_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         ' Drops the list reference whenever the form closes.
         liste = Nothing

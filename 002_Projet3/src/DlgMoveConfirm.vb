@@ -24,6 +24,8 @@ Public Class DlgMoveConfirm
     End Sub
 
     Private Sub btnOk_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Throw New NotImplementedException()
+        replaceEmptyPages = chkEmpty.Checked
+        Me.DialogResult = Windows.Forms.DialogResult.OK
+        Me.Close()
     End Sub
 End Class

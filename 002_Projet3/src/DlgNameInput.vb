@@ -28,7 +28,11 @@ Public Class DlgNameInput
         RemoveHandler target.FormClosed, handler
     End Sub
 
+    ''' <summary>
+    ''' Closes without a name, which the caller reads as cancelled.
+    ''' </summary>
     Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Throw New NotImplementedException()
+        NameTextBox.Text = String.Empty
+        Me.Close()
     End Sub
 End Class

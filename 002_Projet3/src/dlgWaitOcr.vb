@@ -24,6 +24,45 @@ Public Class DlgWaitOcr
     Public EndOfOcr As Boolean
 
     ''' <summary>
+    ''' Waits for the pages of the id list (ids separated by commas) that still wait for text
+    ''' recognition; the bar counts them as they are done.
+    ''' </summary>
+    Public Sub New(ByVal listIdTScanPage As String)
+        InitializeComponent()
+        NumWord = listIdTScanPage
+        max = GlobalState.ScanDocument.getNbPageToOcr(NumWord)
+        pbar1.Maximum = max
+        bw = New System.ComponentModel.BackgroundWorker()
+        bw.WorkerReportsProgress = True
+    End Sub
+
+    Private Sub DlgWaitOcr_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+        bw.RunWorkerAsync()
+    End Sub
+
+    Private Sub bw_ProgressChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles bw.ProgressChanged
+        pbar1.Value = Math.Min(e.ProgressPercentage, pbar1.Maximum)
+    End Sub
+
+    ''' <summary>
+    ''' The wait is over: the pages are done, the worker has ended or the user stopped waiting.
+    ''' Only Stop leaves EndOfOcr False.
+    ''' </summary>
+    Private Sub bw_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bw.RunWorkerCompleted
+        EndOfOcr = Not OcrCanceled
+        Me.Close()
+    End Sub
+
+    Private Sub btnNoWait_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnNoWait.Click
+        bExitOnCancel = True
+    End Sub
+
+    Private Sub StopButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles StopButton.Click
+        OcrCanceled = True
+        bExitOnCancel = True
+    End Sub
+
+    ''' <summary>
     ''' Runs on the worker thread. The loop ends once GlobalState._workerPending is set, no pages
     ''' remain, or bExitOnCancel is set; if max is zero or less the body never runs.
     ''' </summary>

@@ -131,6 +131,8 @@ Partial Public Class frmPageView
 #Region "table view"
     Private WithEvents dgr1 As DragDataGridView
     Private viewReady As Boolean
+    'pages taken for a move
+    Private movedPages As ArrayList
 #End Region
 
 #Region "Events"
@@ -293,24 +295,171 @@ Partial Public Class frmPageView
 #End Region
 
 
+    ''' <summary>
+    ''' Groups the selected pages into one PDF document named by the user: once their text is
+    ''' recognised (or the user stops waiting), the pages' PDFs are merged in page order, stamped,
+    ''' stored and given to the new document.
+    ''' </summary>
     Private Sub btnGroup_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Throw New NotImplementedException()
+        Dim pages As ArrayList = getSelectedPages()
+        Dim sIn As String
+        Dim name As String
+        Dim ocrDone As Boolean
+        Dim pdfs As New ArrayList
+        Dim bPdf As Byte() = Nothing
+        Dim bImg As Byte() = Nothing
+        Dim bDoc As Byte() = Nothing
+        Dim i As Integer
+        Dim idTScanDoc As Integer
+        Dim pdfDoc As Projet2LibScan.PdfDoc
+
+        If pages.Count = 0 Then
+            Exit Sub
+        End If
+        Dim dlgName As New DlgNameInput()
+        dlgName.ShowDialog(Me)
+        name = dlgName.NameTextBox.Text.Trim()
+        dlgName.Dispose()
+        If name = String.Empty Then
+            Exit Sub
+        End If
+
+        ' The document's pages are recognised first.
+        sIn = String.Join(",", pages.ToArray())
+        GlobalState.ScanDocument.setPrio(sIn, 1)
+        GlobalState.StartWorker()
+        Dim dlgWait As New DlgWaitOcr(sIn)
+        dlgWait.ShowDialog(Me)
+        ocrDone = dlgWait.EndOfOcr
+        dlgWait.Dispose()
+        If Not ocrDone Then
+            Exit Sub
+        End If
+
+        ' A recognised page gives its text PDF, any other its image made a PDF.
+        pdfDoc = New Projet2LibScan.PdfDoc(zoneFct(), zoneFinDemo())
+        For Each page As Object In pages
+            If Not GlobalState.ScanDocument.getPdfText(CInt(page), bPdf) Then
+                GlobalState.ScanDocument.getPdfImg(CInt(page), bImg)
+                If IsNothing(bImg) OrElse Not pdfDoc.ImgToPdf(bImg, bPdf) Then
+                    bPdf = Nothing
+                End If
+            End If
+            If Not IsNothing(bPdf) Then
+                pdfs.Add(bPdf)
+            End If
+            bPdf = Nothing
+            bImg = Nothing
+        Next
+        If pdfs.Count > 0 Then
+            pdfDoc.initToMerge(pdfs.Count)
+            For i = 0 To pdfs.Count - 1
+                pdfDoc.addPdfToMerge(i + 1, CType(pdfs(i), Byte()))
+            Next
+            pdfDoc.MergePdf(pdfCompress(), bDoc)
+        End If
+        pdfDoc.dispose()
+        If IsNothing(bDoc) Then
+            Exit Sub
+        End If
+
+        ScanHelpers.ApplyPdfTextStamp(bDoc)
+        idTScanDoc = dataDoc.insertScanDoc(GlobalState.DocumentIndex, name, bDoc)
+        If idTScanDoc > 0 Then
+            GlobalState.ScanDocument.setIdTScanDoc(pages, idTScanDoc)
+        End If
+        bDoc = Nothing
+        GC.Collect()
+        updateData()
     End Sub
 
+    ''' <summary>
+    ''' Imports image files as pages of the current side; the files that could not be read are
+    ''' listed.
+    ''' </summary>
     Private Sub btnImg_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Throw New NotImplementedException()
+        Dim side As Integer = currentSide()
+        Dim pages As Integer = GlobalState.ScanDocument.getNbScanPage(GlobalState.DocumentIndex, side, False)
+        Dim failedFiles As ArrayList = ScanHelpers.PickFilesToList(Me, 1, pages, side, GlobalState.ScanDocument.getNbScanPage(GlobalState.DocumentIndex, side, True), Nothing, String.Empty)
+        If failedFiles.Count > 0 Then
+            Dim dlg As New DlgListeValues(failedFiles)
+            dlg.ShowDialog(Me)
+            dlg.Dispose()
+        End If
+        updateData()
     End Sub
 
+    ''' <summary>
+    ''' Starts a move of the selected pages: the insertion marker follows the mouse until a click
+    ''' in the grid places them.
+    ''' </summary>
     Private Sub btnMove_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Throw New NotImplementedException()
+        startMove()
+        dgr1.CursorInsertbyDef = selectProgresse
     End Sub
 
+    ''' <summary>
+    ''' Imports the pages of a PDF file after the pages of the current side. A page that has text
+    ''' keeps it, so it needs no recognition.
+    ''' </summary>
     Private Sub btnPdf_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Throw New NotImplementedException()
+        Dim dlgOpen As New OpenFileDialog()
+        Dim fileName As String
+        If dlgOpen.ShowDialog(Me) <> DialogResult.OK Then
+            dlgOpen.Dispose()
+            Exit Sub
+        End If
+        fileName = dlgOpen.FileName
+        dlgOpen.Dispose()
+
+        Dim side As Integer = currentSide()
+        Dim pageNumber As Integer = GlobalState.ScanDocument.getNbScanPage(GlobalState.DocumentIndex, side, True) + 1
+        Dim paperSize As String = CStr(GlobalState.ReadSetting(ScanHelpers.DecryptLookupString(987059893), DlgAnnotationParam.ReadResourceString(2051597244), ScanHelpers.DecryptLookupString(987059859)))
+        Dim hasText As Boolean
+        Dim imgDocId As Integer
+        Dim idTScanPage As Integer
+        Dim numPage As Integer
+        Dim bImg As Byte() = Nothing
+        Dim bJpeg As Byte() = Nothing
+        Dim bThumbnail As Byte() = Nothing
+        Dim bPdf As Byte() = Nothing
+        Dim thumbnailDoc As Projet2LibScan.ThundernailDoc
+        Dim pdfDoc As New Projet2LibScan.PdfDoc(zoneFct(), zoneFinDemo())
+
+        Me.Cursor = Cursors.WaitCursor
+        For numPage = 1 To pdfDoc.getPdfImg_Init(fileName)
+            If pdfDoc.getPdfImg_Page(numPage, hasText, paperSize, bImg) AndAlso ScanHelpers.TryOpenImageDoc(zoneFct(), zoneFinDemo(), imgDocId, bImg, 591, 836, bJpeg) Then
+                thumbnailDoc = New Projet2LibScan.ThundernailDoc(zoneFct(), zoneFinDemo(), bImg)
+                thumbnailDoc.getFirstThumbnail(bThumbnail)
+                thumbnailDoc.dispose()
+                idTScanPage = GlobalState.ScanDocument.insertScanPage(GlobalState.DocumentIndex, -1, 0, pageNumber, 1, side, bImg, bJpeg, bThumbnail)
+                If hasText AndAlso idTScanPage >= 0 AndAlso pdfDoc.getPdfImgText_Page(numPage, hasText, bPdf) Then
+                    If GlobalState.ScanDocument.setPdfText(idTScanPage, bPdf) Then
+                        GlobalState.ScanDocument.setOcr(idTScanPage, 1)
+                    End If
+                End If
+                pageNumber += 1
+            End If
+            bImg = Nothing
+            bJpeg = Nothing
+            bThumbnail = Nothing
+            bPdf = Nothing
+        Next
+        pdfDoc.getPdfImg_End()
+        pdfDoc.dispose()
+        Me.Cursor = Cursors.Default
+        GlobalState.StartWorker()
+        updateData()
     End Sub
 
+    ''' <summary>
+    ''' Scans more pages after those of the current side, as the main window does.
+    ''' </summary>
     Private Sub btnScan_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Throw New NotImplementedException()
+        Dim side As Integer = currentSide()
+        Dim pages As Integer = GlobalState.ScanDocument.getNbScanPage(GlobalState.DocumentIndex, side, False)
+        ScanHelpers.RunScanSession(Me, Me.Handle, pages, side, GlobalState.ScanDocument.getNbScanPage(GlobalState.DocumentIndex, side, True), Nothing, String.Empty)
+        updateData()
     End Sub
 
     Private Sub bw_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
@@ -337,32 +486,99 @@ Partial Public Class frmPageView
         Throw New NotImplementedException()
     End Sub
 
+    ''' <summary>
+    ''' Dragging the selected pages starts their move.
+    ''' </summary>
     Private Sub dgr1_MouseMove(ByVal sender As Object, ByVal e As MouseEventArgs)
-        Throw New NotImplementedException()
+        If e.Button = MouseButtons.Left And dgr1.SelectedToDrag And Not selectProgresse Then
+            startMove()
+        End If
     End Sub
 
+    ''' <summary>
+    ''' Where a move is in progress, the pages go before (upper half) or after (lower half) the
+    ''' page under the marker, once the user confirms it.
+    ''' </summary>
     Private Sub dgr1_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs)
-        Throw New NotImplementedException()
+        Dim side As Integer
+        If Not selectProgresse Then
+            Exit Sub
+        End If
+        If dgr1.RowOver >= 0 And dgr1.CursorUpDown > 0 Then
+            Dim dlg As New DlgMoveConfirm()
+            If dlg.ShowDialog(Me) = DialogResult.OK Then
+                For side = 1 To 2
+                    If (dgr1.SelectedRectoVerso And side) = side Then
+                        GlobalState.ScanDocument.MovePages(dlg.replaceEmptyPages, movedPages.Count, side, dgr1.CursorUpDown, GlobalState.DocumentIndex, dgr1.RowOver + 1, movedPages)
+                    End If
+                Next
+            End If
+            dlg.Dispose()
+        End If
+        selectProgresse = False
+        movedPages = Nothing
+        dgr1.CursorInsertbyDef = False
+        dgr1.endCursorInsert()
+        updateData()
     End Sub
 
+    ''' <summary>
+    ''' Once the window shows: the grid draws the pages' thumbnails and lets them be dragged, and
+    ''' the current page is shown.
+    ''' </summary>
     Private Sub frmPageView_Loaded(ByVal sender As Object, ByVal e As EventArgs)
-        Throw New NotImplementedException()
+        dgr1.enableDrawPicture = True
+        dgr1.DragDropAllowed = True
+        ShowPage()
     End Sub
 
+    ''' <summary>
+    ''' A document dragged out of the list is dropped as its PDF file, named after it.
+    ''' </summary>
     Private Sub lvDoc_ItemDrag(ByVal sender As Object, ByVal e As ItemDragEventArgs)
-        Throw New NotImplementedException()
+        Dim item As ListViewItem = CType(e.Item, ListViewItem)
+        Dim fileName As String = IO.Path.Combine(IO.Path.GetTempPath(), item.Text & ".pdf")
+        Dim bPdf As Byte() = dataDoc.getPdfFile(CInt(item.Tag))
+        If IsNothing(bPdf) Then
+            Exit Sub
+        End If
+        ScanHelpers.WriteBytesToFile(bPdf, fileName)
+        lvDoc.DoDragDrop(New DataObject(DataFormats.FileDrop, New String() {fileName}), DragDropEffects.Copy)
     End Sub
 
-    Private Sub lvDoc_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs)
-        Throw New NotImplementedException()
-    End Sub
-
+    ''' <summary>
+    ''' Escape cancels the drag; a release where nothing takes the file drops nothing.
+    ''' </summary>
     Private Sub lvDoc_QueryContinueDrag(ByVal sender As Object, ByVal e As QueryContinueDragEventArgs)
-        Throw New NotImplementedException()
+        If e.EscapePressed Then
+            e.Action = DragAction.Cancel
+        ElseIf (e.KeyState And 1) = 0 And _ItemDropEffect = DragDropEffects.None Then
+            e.Action = DragAction.Cancel
+        End If
     End Sub
 
+    ''' <summary>
+    ''' The right button opens the documents' menu.
+    ''' </summary>
+    Private Sub lvDoc_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs)
+        If e.Button = MouseButtons.Right Then
+            cms4.Show(lvDoc, e.Location)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Asks where to write the selected document, then writes its PDF there.
+    ''' </summary>
     Private Sub ExportDocument()
-        Throw New NotImplementedException()
+        If lvDoc.SelectedItems.Count = 0 Then
+            Exit Sub
+        End If
+        Dim dlgSave As New SaveFileDialog()
+        dlgSave.FileName = lvDoc.SelectedItems(0).Text
+        If dlgSave.ShowDialog(Me) = DialogResult.OK Then
+            ExportPdfPage(dlgSave.FileName, CInt(lvDoc.SelectedItems(0).Tag))
+        End If
+        dlgSave.Dispose()
     End Sub
 
     Private Sub OpenImageView()
@@ -373,24 +589,85 @@ Partial Public Class frmPageView
         Throw New NotImplementedException()
     End Sub
 
+    ''' <summary>
+    ''' Removes the selected pages. With withEmptyPages each leaves an empty page in its place;
+    ''' otherwise the pages after them move up.
+    ''' </summary>
     Private Sub Remove(ByVal withEmptyPages As Boolean)
-        Throw New NotImplementedException()
+        Dim pages As ArrayList = getSelectedPages()
+        If pages.Count = 0 Then
+            Exit Sub
+        End If
+        If withEmptyPages Then
+            GlobalState.ScanDocument.eraseScanPage(GlobalState.DocumentIndex, pages)
+        Else
+            GlobalState.ScanDocument.removeScanPage(GlobalState.DocumentIndex, pages)
+            GlobalState.ScanDocument.orderIndView(GlobalState.DocumentIndex)
+        End If
+        updateData()
     End Sub
 
+    ''' <summary>
+    ''' Removes the selected documents: their files, then their pages.
+    ''' </summary>
     Private Sub RemoveDocument()
-        Throw New NotImplementedException()
+        Dim ids As New ArrayList
+        For Each item As ListViewItem In lvDoc.SelectedItems
+            ids.Add(item.Tag)
+        Next
+        If ids.Count = 0 Then
+            Exit Sub
+        End If
+        dataDoc.removeDocFile(GlobalState.DocumentIndex, String.Join(",", ids.ToArray()))
+        For Each id As Object In ids
+            GlobalState.ScanDocument.removeDocScanPage(CInt(id))
+        Next
+        updateData()
     End Sub
 
+    ''' <summary>
+    ''' Turns the selected pages by angle degrees and stores them again, thumbnails included.
+    ''' </summary>
     Private Sub RotatePage(ByVal angle As Integer)
-        Throw New NotImplementedException()
+        Dim bImg As Byte() = Nothing
+        Dim bRotated As Byte() = Nothing
+        Dim imgDoc As New Projet2LibScan.ImgDoc(zoneFct(), zoneFinDemo())
+        For Each page As Object In getSelectedPages()
+            dataImg.getScanPageImg(CInt(page), bImg)
+            If Not IsNothing(bImg) Then
+                imgDoc.rotateImg(bImg, angle, 0, 0, bRotated)
+                ScanHelpers.UpdateScanPageImage(CInt(page), bRotated, Nothing)
+            End If
+            bImg = Nothing
+            bRotated = Nothing
+        Next
+        imgDoc.dispose()
+        updateData()
     End Sub
 
+    ''' <summary>
+    ''' The angles to turn the selected pages by, under the button.
+    ''' </summary>
     Private Sub RotatePages()
-        Throw New NotImplementedException()
+        cms2.Show(btnRotate, New Point(0, btnRotate.Height))
     End Sub
 
+    ''' <summary>
+    ''' Shows the page of the current cell fitted to PictureBox1; a place without a page shows
+    ''' nothing.
+    ''' </summary>
     Private Sub ShowPage()
-        Throw New NotImplementedException()
+        Dim bImg As Byte() = Nothing
+        Dim page As Image = Nothing
+        PictureBox1.Image = Nothing
+        If IsNothing(dgr1.CurrentCell) OrElse IsDBNull(dgr1.CurrentCell.Value) OrElse CInt(dgr1.CurrentCell.Value) <= 0 Then
+            Exit Sub
+        End If
+        currentIndex = dgr1.CurrentCell.RowIndex
+        dataImg.getScanPageImg(CInt(dgr1.CurrentCell.Value), bImg)
+        If ScanHelpers.TryResizeImage(bImg, PictureBox1.Width, PictureBox1.Height, page) Then
+            PictureBox1.Image = page
+        End If
     End Sub
 
     Private Sub ViewDocument()
@@ -410,15 +687,15 @@ Partial Public Class frmPageView
     ''' </summary>
     Public Sub updateData()
         viewReady = False
-        GlobalState.CurrentThumbnail.getScanPageThumbnail(GlobalState.DocumentIndex)
-        dataScan.getScanView(GlobalState.DocumentIndex)
-        dgr1.DataSource = dataScan.Table
         lvDoc.Items.Clear()
         If dataDoc.getScanDoc(GlobalState.DocumentIndex) Then
             For Each row As DataRow In dataDoc.DocTable.Rows
-                lvDoc.Items.Add(CStr(row("nameDocAnote")))
+                lvDoc.Items.Add(CStr(row("nameDocAnote"))).Tag = row("id")
             Next
         End If
+        GlobalState.CurrentThumbnail.getScanPageThumbnail(GlobalState.DocumentIndex)
+        dataScan.getScanView(GlobalState.DocumentIndex)
+        dgr1.DataSource = dataScan.Table
         viewReady = True
     End Sub
 
@@ -433,6 +710,60 @@ Partial Public Class frmPageView
         updateIhm()
         updateData()
     End Sub
+
+    ''' <summary>
+    ''' Ids of the selected pages in page order (row, then recto before verso); a cell without a
+    ''' page gives none. sides tells the columns they are in: 1 recto, 2 verso, 3 both.
+    ''' </summary>
+    Private Function getSelectedPages(Optional ByRef sides As Integer = 0) As ArrayList
+        Dim cells As New SortedList
+        sides = 0
+        For Each cell As DataGridViewCell In dgr1.SelectedCells
+            If Not IsDBNull(cell.Value) AndAlso CInt(cell.Value) > 0 Then
+                cells.Add(cell.RowIndex * dgr1.ColumnCount + cell.ColumnIndex, cell.Value)
+                sides = sides Or (cell.ColumnIndex + 1)
+            End If
+        Next
+        Return New ArrayList(cells.Values)
+    End Function
+
+    ''' <summary>
+    ''' Takes the selected pages for a move; the marker then follows their side.
+    ''' </summary>
+    Private Sub startMove()
+        Dim sides As Integer
+        movedPages = getSelectedPages(sides)
+        selectProgresse = movedPages.Count > 0
+        dgr1.SelectedRectoVerso = sides
+    End Sub
+
+    ''' <summary>
+    ''' The side of the current cell (1 recto, 2 verso), where new pages go; recto when there is none.
+    ''' </summary>
+    Private Function currentSide() As Integer
+        If IsNothing(dgr1.CurrentCell) Then
+            Return 1
+        End If
+        Return dgr1.CurrentCell.ColumnIndex + 1
+    End Function
+
+    ''' <summary>
+    ''' The two licence strings the library is made with, read as the scan helpers read them.
+    ''' </summary>
+    Private Function zoneFct() As String
+        Return CStr(GlobalState.ReadSetting(ScanHelpers.DecryptLookupString(987059893), DlgAnnotationParam.ReadResourceString(2051597244), ScanHelpers.DecryptLookupString(987059889)))
+    End Function
+
+    Private Function zoneFinDemo() As String
+        Return CStr(GlobalState.ReadSetting(DlgAnnotationParam.ReadResourceString(2051597240), ScanHelpers.DecryptLookupString(987059890), DlgAnnotationParam.ReadResourceString(2051597247)))
+    End Function
+
+    ''' <summary>
+    ''' The PDF compression the OCR worker uses, from the same setting.
+    ''' </summary>
+    Private Function pdfCompress() As Integer
+        Return ScanHelpers.CalculateZoomLevel(ViewHelpers.ConvertToInt(GlobalState.ReadSetting(DlgAnnotationParam.ReadResourceString(2051597240), ScanHelpers.DecryptLookupString(987060089), DlgAnnotationParam.ReadResourceString(2051596800)), 700, 668))
+    End Function
 
     Friend Shared Sub AttachEvent(ByVal target As Form, ByVal handler As EventHandler, ByVal key1 As Integer, ByVal key2 As Integer)
         AddHandler target.Activated, handler

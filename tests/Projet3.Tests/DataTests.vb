@@ -92,7 +92,7 @@ Public Class DataTests
     <Fact>
     Public Sub GroupedDocumentIsCountedAndRemovedWithItsProject()
         Dim docs As New DataScanDoc(db.ConnectionString)
-        ' The records are stored, quotes in the name included; a plain INSERT gives no id back.
+        ' The records are stored, quotes in the name included.
         docs.insertScanDoc(3, "Facture d'eau", Nothing)
         docs.insertScanDoc(3, "vide", Nothing)
         docs.insertScanDoc(4, "autre", Nothing)

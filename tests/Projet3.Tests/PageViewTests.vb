@@ -1,0 +1,228 @@
+Imports System.IO
+Imports System.Reflection
+Imports App.Views
+Imports Projet3
+Imports Xunit
+
+''' <summary>
+''' Closes each window of type T that opens while a modal loop runs, and counts them: a test's
+''' stand-in for the user who answers a dialog.
+''' </summary>
+Friend Class DialogCloser(Of T As Form)
+    Implements IDisposable
+
+    Private ReadOnly timer As New Timer() With {.Interval = 100}
+    Private ReadOnly answer As Action(Of T)
+    Public Closed As Integer
+
+    Public Sub New(Optional ByVal answer As Action(Of T) = Nothing)
+        Me.answer = answer
+        AddHandler timer.Tick, AddressOf Tick
+        timer.Start()
+    End Sub
+
+    Private Sub Tick(ByVal sender As Object, ByVal e As EventArgs)
+        For Each open As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+            If TypeOf open Is T AndAlso open.Modal Then
+                Closed += 1
+                If answer Is Nothing Then
+                    open.Close()
+                Else
+                    answer(CType(open, T))
+                End If
+            End If
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        timer.Dispose()
+    End Sub
+End Class
+
+''' <summary>
+''' The page view's document jobs (issue 7), on a database the program's own code creates, with
+''' frmPageView opened as frmMain.goViewPdf opens it.
+''' </summary>
+Public Class PageViewTests
+    Implements IDisposable
+
+    Private ReadOnly db As New ProgramDatabase()
+    Private ReadOnly pdf As Byte() = MakePdf()
+    Private view As frmPageView
+
+    Public Sub New()
+        GlobalState.PdfFilePath = db.ConnectionString
+        GlobalState.ScanDocument = New DataScanPage(db.ConnectionString)
+        GlobalState.DocumentIndex = 1
+        GlobalState.PageViewForm = Nothing
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If view IsNot Nothing Then view.Dispose()
+        GlobalState.ScanDocument = Nothing
+        db.Dispose()
+    End Sub
+
+    Private Shared Function MakePdf() As Byte()
+        Using document As New PdfSharp.Pdf.PdfDocument(), ms As New MemoryStream()
+            document.AddPage()
+            document.Save(ms)
+            Return ms.ToArray()
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' goViewPdf's steps: a new page view, loaded as its Load handler (frmPageView_Open) loads it,
+    ''' raised here without Show. Its page grid is read with hidden SQL, so the loading stops
+    ''' there, after the documents list is filled.
+    ''' </summary>
+    Private Function OpenPageView() As frmPageView
+        view = New frmPageView()
+        view.Dock = DockStyle.Fill
+        view.ActionCode = 0
+        Dim onLoad As MethodInfo = GetType(Form).GetMethod("OnLoad", BindingFlags.Instance Or BindingFlags.NonPublic)
+        Dim failure = Assert.Throws(Of TargetInvocationException)(Sub() onLoad.Invoke(view, New Object() {EventArgs.Empty}))
+        Assert.IsType(Of NullReferenceException)(failure.InnerException)
+        ' Mono's list keeps its selection once it has a window.
+        Assert.NotEqual(IntPtr.Zero, view.lvDoc.Handle)
+        Return view
+    End Function
+
+    ''' <summary>
+    ''' A click on a control of the view, which is loaded but not shown.
+    ''' </summary>
+    Private Shared Sub Click(ByVal button As Control)
+        GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(button, New Object() {EventArgs.Empty})
+    End Sub
+
+    Private Sub Export(ByVal fileName As String, ByVal idTScanDoc As Integer)
+        GetType(frmPageView).GetMethod("ExportPdfPage", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(view, New Object() {fileName, idTScanDoc})
+    End Sub
+
+    Private Function Count(ByVal sql As String) As Integer
+        Return CInt(New DataGen(db.ConnectionString).getInt(sql))
+    End Function
+
+    <Fact>
+    Public Sub DocumentsListShowsWhatGroupingStored()
+        Dim docs As New DataScanDoc(db.ConnectionString)
+        Dim id As Integer = docs.insertScanDoc(1, "Facture d'eau", pdf)
+        docs.insertScanDoc(2, "autre projet", pdf)
+        Assert.Equal(pdf, docs.getPdfFile(id))
+        Assert.Equal("Facture d'eau", docs.getNameFile(id))
+
+        OpenPageView()
+        Dim item As ListViewItem = Assert.Single(view.lvDoc.Items.Cast(Of ListViewItem)())
+        Assert.Equal("Facture d'eau", item.Text)
+        Assert.Equal(id, CInt(item.Tag))
+    End Sub
+
+    <Fact>
+    Public Sub ExportWritesTheStoredPdf()
+        Dim id As Integer = New DataScanDoc(db.ConnectionString).insertScanDoc(1, "Facture", pdf)
+        OpenPageView()
+        Dim target As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".pdf")
+        Try
+            Export(target, id)
+            Assert.Equal(pdf, File.ReadAllBytes(target))
+        Finally
+            File.Delete(target)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub RemovedDocumentIsGoneWithItsFile()
+        Dim docs As New DataScanDoc(db.ConnectionString)
+        docs.insertScanDoc(1, "garder", pdf)
+        docs.insertScanDoc(1, "enlever", pdf)
+        OpenPageView()
+        view.lvDoc.Items(1).Selected = True
+        ' The file and the record go first; the document's pages are then found with hidden SQL,
+        ' where the job stops.
+        Dim failure = Assert.Throws(Of TargetInvocationException)(Sub() Click(view.btnDocRemove))
+        Assert.IsType(Of NullReferenceException)(failure.InnerException)
+        Assert.Equal(1, Count("select count(*) from TScanDoc"))
+        Assert.Equal("garder", CStr(New DataGen(db.ConnectionString).getObj("select nameDocAnote from TScanDoc")))
+        Assert.Equal(1, Count("select count(*) from TDocFile"))
+    End Sub
+
+    <Fact>
+    Public Sub ExportOverAFileAlreadyThere()
+        Dim id As Integer = New DataScanDoc(db.ConnectionString).insertScanDoc(1, "Facture", pdf)
+        OpenPageView()
+        Dim target As String = Path.GetTempFileName()
+        Try
+            ' A file no one holds open is replaced.
+            File.WriteAllBytes(target, New Byte(9999) {})
+            Assert.True(ScanHelpers.Y(target))
+            Export(target, id)
+            Assert.Equal(pdf, File.ReadAllBytes(target))
+
+            ' One held open is left as it is, and the user is told.
+            File.WriteAllBytes(target, New Byte() {1, 2, 3})
+            Using held As New FileStream(target, FileMode.Open, FileAccess.Read, FileShare.None)
+                Assert.False(ScanHelpers.Y(target))
+                Using closer As New DialogCloser(Of DlgQuestion)()
+                    Export(target, id)
+                    Assert.Equal(1, closer.Closed)
+                End Using
+            End Using
+            Assert.Equal(New Byte() {1, 2, 3}, File.ReadAllBytes(target))
+        Finally
+            File.Delete(target)
+        End Try
+        Assert.True(ScanHelpers.Y(target))
+    End Sub
+
+    <Fact>
+    Public Sub NothingSelectedDoesNothing()
+        Call New DataScanDoc(db.ConnectionString).insertScanDoc(1, "Facture", pdf)
+        OpenPageView()
+        ' No document, no page: no dialog opens and nothing is removed.
+        Using closer As New DialogCloser(Of Form)()
+            Click(view.btnDocRemove)
+            Click(view.btnExport)
+            Click(view.btnGroup)
+            Click(view.btnMove)
+            Click(view.btnRemove)
+            Assert.Equal(0, closer.Closed)
+        End Using
+        Assert.Equal(1, Count("select count(*) from TScanDoc"))
+        Assert.Equal(1, Count("select count(*) from TDocFile"))
+    End Sub
+
+    <Fact>
+    Public Sub NameAndMoveDialogsTellCancelFromOk()
+        ' Grouping reads the name: Cancel leaves none.
+        Using dlg As New DlgNameInput()
+            dlg.Show()
+            dlg.NameTextBox.Text = "Facture"
+            dlg.btnCancel.PerformClick()
+            Assert.Equal("", dlg.NameTextBox.Text)
+        End Using
+        Using dlg As New DlgNameInput()
+            dlg.Show()
+            dlg.NameTextBox.Text = "Facture"
+            dlg.btnOk.PerformClick()
+            Assert.Equal("Facture", dlg.NameTextBox.Text)
+        End Using
+
+        ' The move reads OK and whether empty pages stay behind.
+        Using dlg As New DlgMoveConfirm()
+            Using closer As New DialogCloser(Of DlgMoveConfirm)(Sub(d)
+                                                                     d.chkEmpty.Checked = True
+                                                                     d.btnOk.PerformClick()
+                                                                 End Sub)
+                Assert.Equal(DialogResult.OK, dlg.ShowDialog())
+            End Using
+            Assert.True(dlg.replaceEmptyPages)
+        End Using
+        Using dlg As New DlgMoveConfirm()
+            Using closer As New DialogCloser(Of DlgMoveConfirm)(Sub(d) d.btnCancel.PerformClick())
+                Assert.Equal(DialogResult.Cancel, dlg.ShowDialog())
+            End Using
+            Assert.False(dlg.replaceEmptyPages)
+        End Using
+    End Sub
+
+End Class
