@@ -15,6 +15,31 @@ Partial Public Class DlgWaitPdfOcr
     Public m_bFilePdfOcr() As Byte
     Private zz_Buf() As Byte
     Dim m_recDataRsx As DataRsx
+
+    ''' <summary>
+    ''' Makes a searchable PDF/A of bPdf once the dialog shows; the result is in m_bFilePdfOcr.
+    ''' </summary>
+    Public Sub New(ByVal bPdf() As Byte)
+        InitializeComponent()
+        zz_Buf = bPdf
+        AddHandler Me.FormClosing, AddressOf DlgWaitPdfOcr_FormClosing
+    End Sub
+
+    ''' <summary>
+    ''' The text of each page is recognised with the OCR worker's dictionary; the bar follows the
+    ''' pages and btnStopOcr stops. The dialog closes when the document is done.
+    ''' </summary>
+    Private Sub DlgWaitPdfOcr_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+        m_imgDoc_Cur = New Projet2LibScan.ImgDoc(CStr(App.Views.GlobalState.ReadSetting(App.Views.ScanHelpers.DecryptLookupString(987059893), DlgAnnotationParam.ReadResourceString(2051597244), App.Views.ScanHelpers.DecryptLookupString(987059889))), _
+                                                 CStr(App.Views.GlobalState.ReadSetting(DlgAnnotationParam.ReadResourceString(2051597240), App.Views.ScanHelpers.DecryptLookupString(987059890), DlgAnnotationParam.ReadResourceString(2051597247))))
+        m_imgDoc_Cur.getPdfaFromPdf(zz_Buf, _
+            Global.My.MyApplication.ConvertToString(App.Views.GlobalState.ReadSetting(DlgAnnotationParam.ReadResourceString(2051597240), App.Views.ScanHelpers.DecryptLookupString(987060089), DlgAnnotationParam.ReadResourceString(2051596875)), 55, 99), _
+            Global.My.MyApplication.ConvertToString(App.Views.GlobalState.ReadSetting(App.Views.ScanHelpers.DecryptLookupString(987059893), DlgAnnotationParam.ReadResourceString(2051597244), App.Views.ScanHelpers.DecryptLookupString(987060023)), 451, 407), _
+            lbOut, pbar1, btnStopOcr, lbOut.Text, CInt(Global.My.MySettings.Default.App_Ocr_PdfTempo), m_bFilePdfOcr)
+        zz_Buf = Nothing
+        Projet3.DataScanPageThumbnail.CloseForm(Me, 587, 540)
+    End Sub
+
     Private Sub DlgWaitPdfOcr_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
     End Sub

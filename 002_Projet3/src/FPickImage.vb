@@ -166,7 +166,24 @@ Public Class FPickImage
         button.BackColor = color
     End Sub
 
+    ''' <summary>
+    ''' The form covers the screen with a picture of it, taken once the other forms are hidden when
+    ''' HideScreen is set, so that the part chosen with the mouse is copied from that picture.
+    ''' </summary>
     Private Sub FPickImage_Load(ByVal sender As Object, ByVal e As EventArgs)
-        Throw New NotImplementedException()
+        If HideScreen Then
+            For i As Integer = 0 To forms.Count - 1
+                If forms(i).Name <> Me.Name Then
+                    forms(i).Opacity = 0
+                End If
+            Next
+            Application.DoEvents()
+        End If
+        Me.BackgroundImage = CaptureScreen()
+        Me.FormBorderStyle = FormBorderStyle.None
+        Me.StartPosition = FormStartPosition.Manual
+        Me.Bounds = Screen.PrimaryScreen.Bounds
+        Me.TopMost = True
+        Me.Cursor = Cursors.Cross
     End Sub
 End Class

@@ -373,14 +373,18 @@ Partial Public Class frmPageView
         updateData()
     End Sub
 
-    ''' <summary>
-    ''' Imports image files as pages of the current side; the files that could not be read are
-    ''' listed.
-    ''' </summary>
     Private Sub btnImg_Click(ByVal sender As Object, ByVal e As EventArgs)
+        importImages(1)
+    End Sub
+
+    ''' <summary>
+    ''' Image files chosen in a file dialog (1) or copied to the clipboard (0) become pages of the
+    ''' current side; the files that could not be read are listed.
+    ''' </summary>
+    Private Sub importImages(ByVal fromDialog As Integer)
         Dim side As Integer = currentSide()
         Dim pages As Integer = GlobalState.ScanDocument.getNbScanPage(GlobalState.DocumentIndex, side, False)
-        Dim failedFiles As ArrayList = ScanHelpers.PickFilesToList(Me, 1, pages, side, GlobalState.ScanDocument.getNbScanPage(GlobalState.DocumentIndex, side, True), Nothing, String.Empty)
+        Dim failedFiles As ArrayList = ScanHelpers.PickFilesToList(Me, fromDialog, pages, side, GlobalState.ScanDocument.getNbScanPage(GlobalState.DocumentIndex, side, True), Nothing, String.Empty)
         If failedFiles.Count > 0 Then
             Dim dlg As New DlgListeValues(failedFiles)
             dlg.ShowDialog(Me)
@@ -414,25 +418,17 @@ Partial Public Class frmPageView
 
         Dim side As Integer = currentSide()
         Dim pageNumber As Integer = GlobalState.ScanDocument.getNbScanPage(GlobalState.DocumentIndex, side, True) + 1
-        Dim paperSize As String = CStr(GlobalState.ReadSetting(ScanHelpers.DecryptLookupString(987059893), DlgAnnotationParam.ReadResourceString(2051597244), ScanHelpers.DecryptLookupString(987059859)))
         Dim hasText As Boolean
-        Dim imgDocId As Integer
         Dim idTScanPage As Integer
         Dim numPage As Integer
         Dim bImg As Byte() = Nothing
-        Dim bJpeg As Byte() = Nothing
-        Dim bThumbnail As Byte() = Nothing
         Dim bPdf As Byte() = Nothing
-        Dim thumbnailDoc As Projet2LibScan.ThundernailDoc
         Dim pdfDoc As New Projet2LibScan.PdfDoc(zoneFct(), zoneFinDemo())
 
         Me.Cursor = Cursors.WaitCursor
         For numPage = 1 To pdfDoc.getPdfImg_Init(fileName)
-            If pdfDoc.getPdfImg_Page(numPage, hasText, paperSize, bImg) AndAlso ScanHelpers.TryOpenImageDoc(zoneFct(), zoneFinDemo(), imgDocId, bImg, 591, 836, bJpeg) Then
-                thumbnailDoc = New Projet2LibScan.ThundernailDoc(zoneFct(), zoneFinDemo(), bImg)
-                thumbnailDoc.getFirstThumbnail(bThumbnail)
-                thumbnailDoc.dispose()
-                idTScanPage = GlobalState.ScanDocument.insertScanPage(GlobalState.DocumentIndex, -1, 0, pageNumber, 1, side, bImg, bJpeg, bThumbnail)
+            If pdfDoc.getPdfImg_Page(numPage, hasText, paperSize(), bImg) Then
+                idTScanPage = addPage(bImg, side, pageNumber)
                 If hasText AndAlso idTScanPage >= 0 AndAlso pdfDoc.getPdfImgText_Page(numPage, hasText, bPdf) Then
                     If GlobalState.ScanDocument.setPdfText(idTScanPage, bPdf) Then
                         GlobalState.ScanDocument.setOcr(idTScanPage, 1)
@@ -441,8 +437,6 @@ Partial Public Class frmPageView
                 pageNumber += 1
             End If
             bImg = Nothing
-            bJpeg = Nothing
-            bThumbnail = Nothing
             bPdf = Nothing
         Next
         pdfDoc.getPdfImg_End()
@@ -462,28 +456,117 @@ Partial Public Class frmPageView
         updateData()
     End Sub
 
+    ''' <summary>
+    ''' Reads the pages' tables once, one step of bwCount at a time, so that the pages then show
+    ''' without waiting. vwr shows the steps and may stop it between two.
+    ''' </summary>
     Private Sub bw_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
-        Throw New NotImplementedException()
+        Dim cache As New DataScanPage(GlobalState.PdfFilePath)
+        Try
+            bwIndex = 0
+            Do While bwIndex < bwCount And Not vwr.arret
+                Select Case bwIndex
+                    Case 0
+                        cache.initCache(vwr.pBarSource, 0)
+                    Case 1
+                        cache.initCacheImg(vwr.pBarSource, 0)
+                    Case 2
+                        cache.initCacheThumbnail(vwr.pBarSource, 0)
+                    Case 3
+                        cache.initCachePdfImg(vwr.pBarSource, 0)
+                    Case 4
+                        cache.initCachePdfText(vwr.pBarSource, 0)
+                End Select
+                bwIndex += 1
+                bw.ReportProgress(bwIndex)
+            Loop
+        Finally
+            cache.dispose()
+        End Try
     End Sub
 
+    Private Sub bw_ProgressChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles bw.ProgressChanged
+        vwr.pBarSource.Value = e.ProgressPercentage
+    End Sub
+
+    Private Sub bw_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bw.RunWorkerCompleted
+        bwRunning = False
+        vwr.Close()
+        vwr.Dispose()
+        vwr = Nothing
+    End Sub
+
+    ''' <summary>
+    ''' Renames the selected document.
+    ''' </summary>
     Private Sub Cms4Item1_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Throw New NotImplementedException()
+        Dim name As String
+        If lvDoc.SelectedItems.Count = 0 Then
+            Exit Sub
+        End If
+        Dim idTScanDoc As Integer = CInt(lvDoc.SelectedItems(0).Tag)
+        Dim dlg As New DlgNameInput()
+        dlg.NameTextBox.Text = dataDoc.getNameFile(idTScanDoc)
+        dlg.ShowDialog(Me)
+        name = dlg.NameTextBox.Text.Trim()
+        dlg.Dispose()
+        If name <> String.Empty Then
+            dataDoc.setNameFile(idTScanDoc, name)
+            updateData()
+        End If
     End Sub
 
+    ''' <summary>
+    ''' A part of the screen, chosen with the mouse, becomes a page of the current side.
+    ''' </summary>
     Private Sub Cms6Item1_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Throw New NotImplementedException()
+        Dim bImg As Byte() = Nothing
+        Dim side As Integer = currentSide()
+        Dim pick As New FPickImage(Application.OpenForms)
+        pick.HideScreen = True
+        pick.ShowDialog(Me)
+        If IsNothing(pick.vBitmap) Then
+            Exit Sub
+        End If
+        Dim imgDoc As New Projet2LibScan.ImgDoc(zoneFct(), zoneFinDemo())
+        If imgDoc.getImgCapture(pick.vBitmap, paperSize(), bImg) Then
+            addPage(bImg, side, GlobalState.ScanDocument.getNbScanPage(GlobalState.DocumentIndex, side, True) + 1)
+            GlobalState.StartWorker()
+        End If
+        imgDoc.dispose()
+        updateData()
     End Sub
 
+    ''' <summary>
+    ''' The image files copied to the clipboard become pages, as btnImg's files do.
+    ''' </summary>
     Private Sub cms6Item5_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Throw New NotImplementedException()
+        importImages(0)
     End Sub
 
+    ''' <summary>
+    ''' Removes the selected pages and leaves an empty page in the place of each.
+    ''' </summary>
     Private Sub cms6Item6_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Throw New NotImplementedException()
+        If Not viewProgresse Then
+            Remove(True)
+        End If
     End Sub
 
+    ''' <summary>
+    ''' The right button opens the documents' menu over the documents' controls, the pages' menu
+    ''' elsewhere.
+    ''' </summary>
     Private Sub ctrl_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs)
-        Throw New NotImplementedException()
+        If e.Button <> MouseButtons.Right Then
+            Exit Sub
+        End If
+        Dim ctrl As Control = CType(sender, Control)
+        If ctrl.Parent Is gpDoc Then
+            cms4.Show(ctrl, e.Location)
+        Else
+            cms6.Show(ctrl, e.Location)
+        End If
     End Sub
 
     ''' <summary>
@@ -530,6 +613,15 @@ Partial Public Class frmPageView
         dgr1.enableDrawPicture = True
         dgr1.DragDropAllowed = True
         ShowPage()
+        If Not bwRunning Then
+            bwRunning = True
+            bwCount = 5
+            vwr = New dlgInfoProgress()
+            vwr.pBarSource.Maximum = bwCount
+            vwr.Show(Me)
+            bw.WorkerReportsProgress = True
+            bw.RunWorkerAsync()
+        End If
     End Sub
 
     ''' <summary>
@@ -585,8 +677,22 @@ Partial Public Class frmPageView
         Throw New NotImplementedException()
     End Sub
 
+    ''' <summary>
+    ''' Makes a searchable PDF/A of the selected document, its text recognised again page by page,
+    ''' and adds it to the documents under the same name.
+    ''' </summary>
     Private Sub ProcessDocument()
-        Throw New NotImplementedException()
+        If lvDoc.SelectedItems.Count = 0 Then
+            Exit Sub
+        End If
+        Dim item As ListViewItem = lvDoc.SelectedItems(0)
+        Dim dlg As New DlgWaitPdfOcr(dataDoc.getPdfFile(CInt(item.Tag)))
+        dlg.ShowDialog(Me)
+        If Not IsNothing(dlg.m_bFilePdfOcr) AndAlso dlg.m_bFilePdfOcr.Length > 0 Then
+            dataDoc.insertScanDoc(GlobalState.DocumentIndex, item.Text, dlg.m_bFilePdfOcr)
+            updateData()
+        End If
+        dlg.Dispose()
     End Sub
 
     ''' <summary>
@@ -756,6 +862,30 @@ Partial Public Class frmPageView
 
     Private Function zoneFinDemo() As String
         Return CStr(GlobalState.ReadSetting(DlgAnnotationParam.ReadResourceString(2051597240), ScanHelpers.DecryptLookupString(987059890), DlgAnnotationParam.ReadResourceString(2051597247)))
+    End Function
+
+    ''' <summary>
+    ''' The paper size pages are made to, the setting PickFilesToList reads.
+    ''' </summary>
+    Private Function paperSize() As String
+        Return CStr(GlobalState.ReadSetting(ScanHelpers.DecryptLookupString(987059893), DlgAnnotationParam.ReadResourceString(2051597244), ScanHelpers.DecryptLookupString(987059859)))
+    End Function
+
+    ''' <summary>
+    ''' Stores a page image as a new page of the side at place pageNumber, with its JPEG and
+    ''' thumbnail, as the scan does; gives the new page's id, or -1 when the image cannot be read.
+    ''' </summary>
+    Private Function addPage(ByVal bImg As Byte(), ByVal side As Integer, ByVal pageNumber As Integer) As Integer
+        Dim imgDocId As Integer
+        Dim bJpeg As Byte() = Nothing
+        Dim bThumbnail As Byte() = Nothing
+        If Not ScanHelpers.TryOpenImageDoc(zoneFct(), zoneFinDemo(), imgDocId, bImg, 591, 836, bJpeg) Then
+            Return -1
+        End If
+        Dim thumbnailDoc As New Projet2LibScan.ThundernailDoc(zoneFct(), zoneFinDemo(), bImg)
+        thumbnailDoc.getFirstThumbnail(bThumbnail)
+        thumbnailDoc.dispose()
+        Return GlobalState.ScanDocument.insertScanPage(GlobalState.DocumentIndex, -1, 0, pageNumber, 1, side, bImg, bJpeg, bThumbnail)
     End Function
 
     ''' <summary>

@@ -225,4 +225,68 @@ Public Class PageViewTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub RenamedDocumentKeepsItsFile()
+        Dim docs As New DataScanDoc(db.ConnectionString)
+        Dim id As Integer = docs.insertScanDoc(1, "Facture", pdf)
+        OpenPageView()
+        view.lvDoc.Items(0).Selected = True
+        ' The name box opens on the document's name; OK keeps what the user typed.
+        Dim shown As String = Nothing
+        Using closer As New DialogCloser(Of DlgNameInput)(Sub(d)
+                                                               shown = d.NameTextBox.Text
+                                                               d.NameTextBox.Text = "Facture d'eau"
+                                                               d.btnOk.PerformClick()
+                                                           End Sub)
+            ' The list is filled again, then the refresh stops at the pages' hidden SQL.
+            Assert.Throws(Of NullReferenceException)(Sub() view.Cms4Item1.PerformClick())
+        End Using
+        Assert.Equal("Facture", shown)
+        Assert.Equal("Facture d'eau", docs.getNameFile(id))
+        Assert.Equal("Facture d'eau", view.lvDoc.Items(0).Text)
+        Assert.Equal(pdf, docs.getPdfFile(id))
+
+        ' Cancel leaves the name.
+        view.lvDoc.Items(0).Selected = True
+        Using closer As New DialogCloser(Of DlgNameInput)(Sub(d) d.btnCancel.PerformClick())
+            view.Cms4Item1.PerformClick()
+        End Using
+        Assert.Equal("Facture d'eau", docs.getNameFile(id))
+    End Sub
+
+    <Fact>
+    Public Sub ProcessedDocumentIsAddedAsItsPdfA()
+        Dim docs As New DataScanDoc(db.ConnectionString)
+        Dim id As Integer = docs.insertScanDoc(1, "Facture", pdf)
+        OpenPageView()
+        view.lvDoc.Items(0).Selected = True
+        ' DlgWaitPdfOcr makes the PDF/A page by page, then closes by itself; the refresh stops at
+        ' the pages' hidden SQL once the list is filled again.
+        Assert.Throws(Of NullReferenceException)(Sub() view.cms4Item5.PerformClick())
+        Assert.Equal(2, view.lvDoc.Items.Count)
+        Assert.All(view.lvDoc.Items.Cast(Of ListViewItem)(), Sub(item) Assert.Equal("Facture", item.Text))
+        Dim made As Byte() = docs.getPdfFile(CInt(view.lvDoc.Items(1).Tag))
+        Using document = PdfSharp.Pdf.IO.PdfReader.Open(New MemoryStream(made), PdfSharp.Pdf.IO.PdfDocumentOpenMode.Import)
+            Assert.Equal(1, document.PageCount)
+        End Using
+        Assert.Equal(pdf, docs.getPdfFile(id))
+    End Sub
+
+    <Fact>
+    Public Sub RightButtonOpensTheMenuOfItsGroup()
+        OpenPageView()
+        Dim mouseDown As MethodInfo = GetType(Control).GetMethod("OnMouseDown", BindingFlags.Instance Or BindingFlags.NonPublic)
+        Dim right As New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0)
+        mouseDown.Invoke(view.btnExport, New Object() {right})
+        Assert.True(view.cms4.Visible)
+        Assert.False(view.cms6.Visible)
+        view.cms4.Close()
+        mouseDown.Invoke(view.btnRemove, New Object() {right})
+        Assert.True(view.cms6.Visible)
+        view.cms6.Close()
+        ' The left button opens none.
+        mouseDown.Invoke(view.PictureBox1, New Object() {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+        Assert.False(view.cms6.Visible)
+    End Sub
+
 End Class
