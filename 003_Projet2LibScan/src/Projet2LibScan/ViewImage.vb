@@ -754,7 +754,7 @@ Public Class ViewImage
 
         If i >= 0 Then
             oText = Me.oGdViewer.GetAnnotationFromIdx(i)
-            ' Same centre-to-corner conversion as in getAnnotationsBounds.
+            ' Centre to corner as in getAnnotationsBounds, then times the zoom.
             oLeft = (oText.Left - oText.Width / 2) * Me.oGdViewer.HorizontalResolution * Me.oGdViewer.Zoom
             oTop = (oText.Top - oText.Height / 2) * Me.oGdViewer.VerticalResolution * Me.oGdViewer.Zoom
             oWidth = oText.Width * Me.oGdViewer.HorizontalResolution * Me.oGdViewer.Zoom
@@ -1041,8 +1041,8 @@ Public Class ViewImage
     End Function
     ''' <summary>
     ''' Left and Top are treated as the centre of the annotation: subtracting half the size gives
-    ''' the top-left corner. Multiplying by resolution and zoom gives pixels at the current zoom.
-    ''' Example: Left=2, Width=1, resolution 96, zoom 1 gives x=(2-0.5)*96=144 and w=96.
+    ''' the top-left corner. Multiplying by the resolution gives pixels of the image, whatever the
+    ''' zoom. Example: Left=2, Width=1, resolution 96 gives x=(2-0.5)*96=144 and w=96.
     ''' </summary>
     Public Function getAnnotationsBounds(ByRef xMin As Integer, ByRef yMin As Integer, ByRef xMAx As Integer, ByRef yMAx As Integer) As Boolean
         Dim noAnnot As Integer
@@ -1058,10 +1058,10 @@ Public Class ViewImage
             Dim y As Integer
             For i = 0 To noAnnot - 1
                 annot = Me.oGdViewer.GetAnnotationFromIdx(i)
-                x = (annot.Left - annot.Width / 2) * Me.oGdViewer.HorizontalResolution * Me.oGdViewer.Zoom
-                y = (annot.Top - annot.Height / 2) * Me.oGdViewer.VerticalResolution * Me.oGdViewer.Zoom
-                w = annot.Width * Me.oGdViewer.HorizontalResolution * Me.oGdViewer.Zoom
-                h = annot.Height * Me.oGdViewer.VerticalResolution * Me.oGdViewer.Zoom
+                x = (annot.Left - annot.Width / 2) * Me.oGdViewer.HorizontalResolution
+                y = (annot.Top - annot.Height / 2) * Me.oGdViewer.VerticalResolution
+                w = annot.Width * Me.oGdViewer.HorizontalResolution
+                h = annot.Height * Me.oGdViewer.VerticalResolution
                 ' The first annotation seeds all four bounds, and the later ones only widen them.
                 If i = 0 Then
                     xMin = x
