@@ -114,6 +114,7 @@ Partial Class DlgAnnotationParam
         '
         'hsAnnotOpac
         '
+        Me.hsAnnotOpac.Maximum = 264
         Me.hsAnnotOpac.Location = New System.Drawing.Point(108, 176)
         Me.hsAnnotOpac.Name = "hsAnnotOpac"
         Me.hsAnnotOpac.Size = New System.Drawing.Size(200, 20)
@@ -157,6 +158,7 @@ Partial Class DlgAnnotationParam
         '
         'hsAnnotEpais
         '
+        Me.hsAnnotEpais.Maximum = 59
         Me.hsAnnotEpais.Location = New System.Drawing.Point(108, 236)
         Me.hsAnnotEpais.Name = "hsAnnotEpais"
         Me.hsAnnotEpais.Size = New System.Drawing.Size(200, 20)
@@ -212,6 +214,7 @@ Partial Class DlgAnnotationParam
         Me.Controls.Add(Me.tbAnnot)
         Me.Controls.Add(Me.lbTexte)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.HelpButton = True
         Me.MaximizeBox = False
         Me.MinimizeBox = False
         Me.Name = "DlgAnnotationParam"

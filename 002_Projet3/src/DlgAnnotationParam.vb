@@ -19,6 +19,35 @@ Partial Public Class DlgAnnotationParam
         AddHandler AnnotBorderColorButton.Click, AddressOf AnnotBorderColorButton_Click
         AddHandler hsAnnotOpac.ValueChanged, AddressOf hsAnnotOpac_ValueChanged
         AddHandler hsAnnotEpais.ValueChanged, AddressOf hsAnnotEpais_ValueChanged
+        AddHandler Me.FormClosing, AddressOf DlgAnnotationParam_FormClosing
+        AddHandler Me.HelpButtonClicked, AddressOf ButtonAnnotation_Click
+    End Sub
+
+    ''' <summary>
+    ''' Opens on the view's selected annotation: its text and style fill the window, and each
+    ''' control then changes that annotation.
+    ''' </summary>
+    Public Sub New(ByRef oViewImage As Projet2LibScan.ViewImage)
+        Me.New()
+        view = oViewImage
+        Dim sText As String = ""
+        Dim sFontName As String = Nothing
+        Dim fFontSize As Single
+        Dim oFontStyle As FontStyle
+        view.getAnnotationText(sText)
+        view.getAnnotationFont(sFontName, fFontSize, oFontStyle)
+        last_font = New Font(sFontName, fFontSize, oFontStyle)
+        view.getAnnotationForeColor(last_ForeColor)
+        view.getAnnotationBackColor(last_BackColor)
+        view.getAnnotationBackOpac(last_BackOpac)
+        view.getAnnotationBordColor(last_BordColor)
+        view.getAnnotationBordEpais(last_BordEpais)
+        tbAnnot.Text = sText
+        hsAnnotOpac.Value = last_BackOpac
+        hsAnnotEpais.Value = last_BordEpais
+        showColor(AnnotForeColorButton, last_ForeColor)
+        showColor(btnAnnotBackColor, last_BackColor)
+        showColor(AnnotBorderColorButton, last_BordColor)
     End Sub
 
     Private Sub ButtonAnnotation_Click(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
@@ -82,30 +111,77 @@ Partial Public Class DlgAnnotationParam
     End Function
 
     Private Sub AnnotBorderColorButton_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Throw New NotImplementedException()
+        If pickColor(last_BordColor) Then
+            view.setAnnotationBordColor(last_BordColor)
+            showColor(AnnotBorderColorButton, last_BordColor)
+        End If
     End Sub
 
     Private Sub AnnotFontButton_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Throw New NotImplementedException()
+        Dim oFontDialog As New FontDialog
+        oFontDialog.Font = last_font
+        If oFontDialog.ShowDialog(Me) = DialogResult.OK Then
+            last_font = oFontDialog.Font
+            view.setAnnotationFont(last_font.Name, last_font.Size, last_font.Style)
+        End If
+        oFontDialog.Dispose()
     End Sub
 
     Private Sub AnnotForeColorButton_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Throw New NotImplementedException()
+        If pickColor(last_ForeColor) Then
+            view.setAnnotationForeColor(last_ForeColor)
+            showColor(AnnotForeColorButton, last_ForeColor)
+        End If
     End Sub
 
     Private Sub btnAnnotBackColor_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Throw New NotImplementedException()
+        If pickColor(last_BackColor) Then
+            view.setAnnotationBackColor(last_BackOpac, last_BackColor)
+            showColor(btnAnnotBackColor, last_BackColor)
+        End If
     End Sub
 
+    ''' <summary>
+    ''' Border width in hundredths of an inch; 0 is no border.
+    ''' </summary>
     Private Sub hsAnnotEpais_ValueChanged(ByVal sender As Object, ByVal e As EventArgs)
-        Throw New NotImplementedException()
+        last_BordEpais = hsAnnotEpais.Value
+        ThicknessValueLabel.Text = CStr(last_BordEpais)
+        view.setAnnotationBordEpais(last_BordEpais)
     End Sub
 
+    ''' <summary>
+    ''' Opacity of the background, from 0 (none) to 255.
+    ''' </summary>
     Private Sub hsAnnotOpac_ValueChanged(ByVal sender As Object, ByVal e As EventArgs)
-        Throw New NotImplementedException()
+        last_BackOpac = hsAnnotOpac.Value
+        OpacityValueLabel.Text = CStr(last_BackOpac)
+        view.setAnnotationBackColor(last_BackOpac, last_BackColor)
     End Sub
 
     Private Sub tbAnnot_TextChanged(ByVal sender As Object, ByVal e As EventArgs)
-        Throw New NotImplementedException()
+        view.setAnnotationText(tbAnnot.Text)
+    End Sub
+
+    ''' <summary>
+    ''' Asks for a colour, starting from oColor; True, with oColor changed, on OK.
+    ''' </summary>
+    Private Function pickColor(ByRef oColor As Color) As Boolean
+        Dim oColorDialog As New ColorDialog
+        oColorDialog.AllowFullOpen = True
+        oColorDialog.Color = oColor
+        pickColor = oColorDialog.ShowDialog(Me) = DialogResult.OK
+        If pickColor Then
+            oColor = oColorDialog.Color
+        End If
+        oColorDialog.Dispose()
+    End Function
+
+    ''' <summary>
+    ''' The button shows the colour, with a caption that stays readable on it.
+    ''' </summary>
+    Private Sub showColor(ByVal oButton As Button, ByVal oColor As Color)
+        oButton.BackColor = oColor
+        oButton.ForeColor = GlobalState.GetContrastingColor(oColor)
     End Sub
 End Class
