@@ -352,6 +352,9 @@ Partial Class DlgImage
         Me.Controls.Add(Me.GroupBox3)
         Me.Controls.Add(Me.GroupBox2)
         Me.Controls.Add(Me.GroupBox1)
+        Me.HelpButton = True
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
         Me.Name = "DlgImage"
         Me.Text = "Image"
         Me.GroupBox1.ResumeLayout(False)
