@@ -365,8 +365,30 @@ Partial Public Class frmPageView
         Throw New NotImplementedException()
     End Sub
 
+    ''' <summary>
+    ''' Opens the image editor on the page of the current grid cell, which holds the page's id.
+    ''' On OK the edited page is stored (with its annotated image apart) and the view reloaded.
+    ''' </summary>
     Private Sub OpenImageView()
-        Throw New NotImplementedException()
+        Dim idTScanPage As Integer
+        Dim bImage() As Byte = Nothing
+
+        ' An empty cell (a recto without its verso) or a page with no image opens nothing.
+        If dgr1.CurrentCell Is Nothing OrElse IsDBNull(dgr1.CurrentCell.Value) Then
+            Return
+        End If
+        idTScanPage = CInt(dgr1.CurrentCell.Value)
+        dataImg.getScanPageImg(idTScanPage, bImage)
+        If bImage Is Nothing Then
+            Return
+        End If
+
+        Using oDlgImage As New DlgImage(bImage)
+            If oDlgImage.ShowDialog(Me) = DialogResult.OK Then
+                ScanHelpers.UpdateScanPageImage(idTScanPage, oDlgImage.bPageImg, oDlgImage.bAnnotImg)
+                updateData()
+            End If
+        End Using
     End Sub
 
     Private Sub ProcessDocument()
