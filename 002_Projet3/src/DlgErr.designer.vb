@@ -34,17 +34,19 @@ Partial Class DlgErr
         '
         Me.lbMes1.Location = New System.Drawing.Point(12, 12)
         Me.lbMes1.Name = "lbMes1"
-        Me.lbMes1.Size = New System.Drawing.Size(396, 40)
+        Me.lbMes1.Size = New System.Drawing.Size(536, 86)
         Me.lbMes1.TabIndex = 0
         Me.lbMes1.Text = "Message"
         '
         'lbMes2
         '
-        Me.lbMes2.Location = New System.Drawing.Point(12, 56)
+        Me.lbMes2.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.lbMes2.Location = New System.Drawing.Point(12, 150)
         Me.lbMes2.Name = "lbMes2"
-        Me.lbMes2.Size = New System.Drawing.Size(396, 40)
+        Me.lbMes2.Size = New System.Drawing.Size(536, 220)
         Me.lbMes2.TabIndex = 1
         Me.lbMes2.Text = "Détail"
+        Me.lbMes2.Visible = False
         '
         'btnDetail
         '
@@ -57,7 +59,7 @@ Partial Class DlgErr
         '
         'OK_Button
         '
-        Me.OK_Button.Location = New System.Drawing.Point(308, 110)
+        Me.OK_Button.Location = New System.Drawing.Point(448, 110)
         Me.OK_Button.Name = "OK_Button"
         Me.OK_Button.Size = New System.Drawing.Size(100, 28)
         Me.OK_Button.TabIndex = 3
@@ -68,7 +70,7 @@ Partial Class DlgErr
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(420, 150)
+        Me.ClientSize = New System.Drawing.Size(560, 150)
         Me.Controls.Add(Me.OK_Button)
         Me.Controls.Add(Me.btnDetail)
         Me.Controls.Add(Me.lbMes2)

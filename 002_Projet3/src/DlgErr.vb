@@ -36,6 +36,13 @@ Partial Public Class DlgErr
         AddHandler btnDetail.Click, AddressOf btnDetail_Click
     End Sub
 
+    '--------------------------------------------------------------------------------------
+    Public Sub New(ByVal message As String, ByVal detail As String)
+        Me.New()
+        lbMes1.Text = message
+        lbMes2.Text = detail
+    End Sub
+
 #End Region
 
 #Region "Méthodes privées"
@@ -50,14 +57,22 @@ Partial Public Class DlgErr
         ' The result is set first so the dialog closes with OK.
         Me.Close()
     End Sub
+
+    '--------------------------------------------------------------------------------------
+    Private Sub btnDetail_Click(ByVal sender As Object, ByVal e As EventArgs)
+        ' The details lie below the buttons: the dialog grows to show them, then goes back to the
+        ' size it had in Load.
+        lbMes2.Visible = Not lbMes2.Visible
+        If lbMes2.Visible Then
+            Me.Size = New Size(iInitWidth, iInitHeight + lbMes2.Height + 12)
+        Else
+            Me.Size = New Size(iInitWidth, iInitHeight)
+        End If
+    End Sub
 #End Region
 
 
     Friend Shared Function GetFlatAppearance(ByVal button As Button, ByVal key1 As Integer, ByVal key2 As Integer) As FlatButtonAppearance
         Return button.FlatAppearance
     End Function
-
-    Private Sub btnDetail_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Throw New NotImplementedException()
-    End Sub
 End Class

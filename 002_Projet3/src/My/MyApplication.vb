@@ -37,6 +37,17 @@ Namespace My
                 New DataRsx(GetType(frmMain).Namespace, GetType(frmMain).Name, GetType(frmMain).Assembly, Globalization.CultureInfo.CurrentUICulture))
         End Sub
 
+        ''' <summary>
+        ''' An error that no code caught is shown in DlgErr, its message and its details, and the
+        ''' program goes on.
+        ''' </summary>
+        Private Sub MyApplication_UnhandledException(ByVal sender As Object, ByVal e As UnhandledExceptionEventArgs) Handles Me.UnhandledException
+            Using dlg As New DlgErr(e.Exception.Message, e.Exception.ToString())
+                dlg.ShowDialog()
+            End Using
+            e.ExitApplication = False
+        End Sub
+
         Friend Shared Sub AddFormClosingHandler(ByVal target As Form, ByVal handler As FormClosingEventHandler, ByVal key1 As Integer, ByVal key2 As Integer)
             AddHandler target.FormClosing, handler
         End Sub
