@@ -156,6 +156,7 @@ Partial Class DlgParamOcr
         Me.Controls.Add(Me.lbLangValue)
         Me.Controls.Add(Me.lbLang)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
+        Me.HelpButton = True
         Me.MaximizeBox = False
         Me.MinimizeBox = False
         Me.Name = "DlgParamOcr"

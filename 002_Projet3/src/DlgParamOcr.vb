@@ -12,7 +12,7 @@ Partial Public Class DlgParamOcr
 
     End Sub
     Private Sub OnFormClosing(ByVal sender As System.Object, _
-        ByVal e As System.ComponentModel.CancelEventArgs)
+        ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.HelpButtonClicked
         MenuCommands.ShowContextHelp(Me, ScanHelpers.DecryptLookupString(987060090))
     End Sub
     ''' <summary>
@@ -34,8 +34,41 @@ Partial Public Class DlgParamOcr
 
     End Sub
 
+    ''' <summary>
+    ''' The OCR language is the one the OCR worker reads its dictionary name from; the code names no
+    ''' setting for OCR on or off but its default's.
+    ''' </summary>
+    Private Sub DlgParamOcr_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        m_language = CStr(GlobalState.ReadSetting(DlgAnnotationParam.ReadResourceString(2051597240), ScanHelpers.DecryptLookupString(987060089), DlgAnnotationParam.ReadResourceString(2051596875)))
+        m_ocrOn = CBool(GlobalState.ReadSetting(ScanHelpers.DecryptLookupString(987059893), DlgAnnotationParam.ReadResourceString(2051597244), ScanHelpers.DecryptLookupString(987060091)))
+        DisplayParam()
+    End Sub
+
+    ''' <summary>
+    ''' The languages are the dictionaries found in the OCR worker's dictionary folder.
+    ''' </summary>
+    Private Sub btnLang_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnLang.Click
+        Using dlg As New DlgListeValues()
+            dlg.liste = GlobalState.ListPdfFiles(CStr(GlobalState.ReadSetting(ScanHelpers.DecryptLookupString(987059893), DlgAnnotationParam.ReadResourceString(2051597244), ScanHelpers.DecryptLookupString(987060023))))
+            If dlg.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK AndAlso dlg.ListBox1.SelectedItem IsNot Nothing Then
+                m_language = CStr(dlg.ListBox1.SelectedItem)
+            End If
+        End Using
+        DisplayParam()
+    End Sub
+
+    Private Sub ClickOk(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
+        m_ocrOn = rbOn.Checked
+        GlobalState.WriteSetting(DlgAnnotationParam.ReadResourceString(2051597240), ScanHelpers.DecryptLookupString(987060089), DlgAnnotationParam.ReadResourceString(2051596875), m_language)
+        GlobalState.WriteSetting(ScanHelpers.DecryptLookupString(987059893), DlgAnnotationParam.ReadResourceString(2051597244), ScanHelpers.DecryptLookupString(987060091), m_ocrOn)
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
+        Me.Close()
+    End Sub
+
     Private Sub DisplayParam()
-        Throw New NotImplementedException()
+        lbLangValue.Text = m_language
+        rbOn.Checked = m_ocrOn
+        rbOff.Checked = Not m_ocrOn
     End Sub
 
     Friend Shared Sub SetScrollPosition(ByVal target As ScrollableControl, ByVal position As Point, ByVal key1 As Integer, ByVal key2 As Integer)

@@ -31,8 +31,11 @@ Partial Public Class frmMain
         majNpPages()
     End Sub
 
-    Private Sub goParamOcr(sender As System.Object, e As System.EventArgs)
+    Private Sub goParamOcr(sender As System.Object, e As System.EventArgs) Handles PictureBox3.Click, PictureBox5.Click
         Me.AutoScrollPosition = New Drawing.Point(0, 0)
+        Using dlg As New DlgParamOcr()
+            dlg.ShowDialog(Me)
+        End Using
     End Sub
 
     Private Sub goViewPdf(ByVal sender As Object, ByVal e As EventArgs) Handles btnViewScan.Click, PictureBox4.Click
