@@ -118,6 +118,7 @@ Partial Class DlgAbout
         Me.Controls.Add(Me.LbProductName)
         Me.Controls.Add(Me.pb1)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.HelpButton = True
         Me.MaximizeBox = False
         Me.MinimizeBox = False
         Me.Name = "DlgAbout"

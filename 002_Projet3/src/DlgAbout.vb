@@ -17,11 +17,26 @@ Public Class DlgAbout
        
     End Sub
 
-    Private Sub ShowHelp(ByVal sender As Object, ByVal e As CancelEventArgs)
+    ''' <summary>
+    ''' The program's name and version, and what else its assembly says of it.
+    ''' </summary>
+    Private Sub DlgAbout_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+        Dim info As New ApplicationServices.AssemblyInfo(GetType(DlgAbout).Assembly)
+        sApp = info.ProductName
+        sVer = info.Version.ToString()
+        LbProductName.Text = sApp
+        lbVersion.Text = sVer
+        LbCopyright.Text = info.Copyright
+        LbCompany.Text = info.CompanyName
+        lbDescription.Text = info.Description
+        LbInstall.Text = info.DirectoryPath
+    End Sub
+
+    Private Sub ShowHelp(ByVal sender As Object, ByVal e As CancelEventArgs) Handles MyBase.HelpButtonClicked
         MenuCommands.ShowContextHelp(Me, DlgAnnotationParam.ReadResourceString(2051597183))
     End Sub
 
-    Private Sub CloseDialog(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub CloseDialog(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Click, pb1.Click
         DataScanPageThumbnail.CloseForm(Me, 745, 702)
     End Sub
 

@@ -38,6 +38,12 @@ Partial Public Class frmMain
         End Using
     End Sub
 
+    Private Sub goAbout(ByVal sender As Object, ByVal e As EventArgs) Handles PictureBox6.Click, LbTitre.Click
+        Using dlg As New DlgAbout()
+            dlg.ShowDialog(Me)
+        End Using
+    End Sub
+
     Private Sub goViewPdf(ByVal sender As Object, ByVal e As EventArgs) Handles btnViewScan.Click, PictureBox4.Click
         GlobalState.ScanDocument.verifPages(GlobalState.DocumentIndex)
         GlobalState.RetryCount = 1
