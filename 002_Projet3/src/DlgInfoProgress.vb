@@ -10,7 +10,7 @@ Public Class dlgInfoProgress
     ''' </summary>
     Public arret As Boolean
 
-    Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
         ' Only records the request; the dialog stays open and the job decides when to stop.
         arret = True
     End Sub
