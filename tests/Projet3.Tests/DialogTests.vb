@@ -1,0 +1,251 @@
+Imports System.IO
+Imports System.Reflection
+Imports App.Views
+Imports Projet3
+Imports Xunit
+
+''' <summary>
+''' The dialogs of issue 10, opened from the controls and events that open them in the program, on
+''' a database created by the program's own code.
+''' </summary>
+Public Class DialogTests
+    Implements IDisposable
+
+    Private ReadOnly db As New ProgramDatabase()
+
+    Public Sub New()
+        GlobalState.PdfFilePath = db.ConnectionString
+        GlobalState.ScanDocument = New DataScanPage(db.ConnectionString)
+        GlobalState.DocumentIndex = 1
+        GlobalState.PageViewForm = Nothing
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        GlobalState.ScanDocument = Nothing
+        db.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' Once a modal dialog of type T is up, runs use on it from the dialog's own message loop. An
+    ''' error there closes the dialog and is thrown again when Check is called.
+    ''' </summary>
+    Private Class WhenShown(Of T As Form)
+        Private failure As Exception
+
+        Public Sub New(ByVal use As Action(Of T))
+            Dim timer As New Timer() With {.Interval = 50}
+            AddHandler timer.Tick,
+                Sub()
+                    Dim dlg As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible)
+                    If dlg Is Nothing Then Return
+                    timer.Dispose()
+                    Try
+                        use(dlg)
+                    Catch ex As Exception
+                        failure = ex
+                        dlg.Close()
+                    End Try
+                End Sub
+            timer.Start()
+        End Sub
+
+        Public Sub Check()
+            If failure IsNot Nothing Then Throw New Exception("in the dialog", failure)
+        End Sub
+    End Class
+
+    Private Shared Sub ClickOn(ByVal target As Control)
+        GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(target, New Object() {EventArgs.Empty})
+    End Sub
+
+    Private Shared Function Field(ByVal target As Object, ByVal name As String) As Object
+        Return target.GetType().GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(target)
+    End Function
+
+    <Fact>
+    Public Sub UnhandledErrorShowsDlgErrAndTheProgramGoesOn()
+        Dim app As New Global.Projet3.My.MyApplication()
+        Dim message As String = Nothing, details As String = Nothing
+        Dim dialog As New WhenShown(Of DlgErr)(
+            Sub(dlg)
+                message = dlg.lbMes1.Text
+                details = dlg.lbMes2.Text
+                dlg.OK_Button.PerformClick()
+            End Sub)
+        Try
+            Using main As New frmMain()
+                main.Show()
+                ' Visualiser stops at hidden SQL; the message loop hands what it throws to the
+                ' application's thread-exception event, as here.
+                Dim failure As Exception = Assert.Throws(Of NullReferenceException)(Sub() main.btnViewScan.PerformClick())
+                Application.OnThreadException(failure)
+                dialog.Check()
+                Assert.Equal(failure.Message, message)
+                Assert.Contains("NullReferenceException", details)
+                Assert.Contains("frmMain.goViewPdf", details)
+                ' The program did not end: its window is still there.
+                Assert.True(main.Visible)
+                main.Close()
+            End Using
+        Finally
+            RemoveHandler app.UnhandledException, CType([Delegate].CreateDelegate(GetType(ApplicationServices.UnhandledExceptionEventHandler), app, "MyApplication_UnhandledException"), ApplicationServices.UnhandledExceptionEventHandler)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub OcrSettingsTakeTheChosenLanguageAndOcrState()
+        ' The dictionary folder and the dictionaries' file pattern are hidden, so the language list
+        ' is what Dir finds in the current folder.
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "Projet3Dict_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(folder)
+        File.WriteAllText(Path.Combine(folder, "eng.traineddata"), "")
+        File.WriteAllText(Path.Combine(folder, "fra.traineddata"), "")
+        Dim currentFolder As String = Environment.CurrentDirectory
+        Environment.CurrentDirectory = folder
+        Dim languages As String() = Nothing, chosen As String = Nothing, ocrOn As Boolean, result As DialogResult
+        Try
+            Using main As New frmMain()
+                main.Show()
+                Dim dialog As New WhenShown(Of DlgParamOcr)(
+                    Sub(dlg)
+                        Dim list As New WhenShown(Of DlgListeValues)(
+                            Sub(values)
+                                languages = values.ListBox1.Items.Cast(Of String)().OrderBy(Function(s) s).ToArray()
+                                values.ListBox1.SelectedItem = "fra"
+                                values.btnOk.PerformClick()
+                            End Sub)
+                        dlg.btnLang.PerformClick()
+                        list.Check()
+                        chosen = dlg.lbLangValue.Text
+                        dlg.rbOn.Checked = True
+                        dlg.OK_Button.PerformClick()
+                        result = dlg.DialogResult
+                        ocrOn = CBool(Field(dlg, "m_ocrOn"))
+                        Assert.Equal(chosen, Field(dlg, "m_language"))
+                    End Sub)
+                ClickOn(main.PictureBox3)
+                dialog.Check()
+                main.Close()
+            End Using
+        Finally
+            Environment.CurrentDirectory = currentFolder
+            Directory.Delete(folder, True)
+        End Try
+        Assert.Equal(New String() {"eng", "fra"}, languages)
+        Assert.Equal("fra", chosen)
+        Assert.True(ocrOn)
+        Assert.Equal(DialogResult.OK, result)
+
+        ' The choice is written under hidden setting names, so nothing is kept: the next opening
+        ' shows no language and OCR off again.
+        Using dlg As New DlgParamOcr()
+            dlg.Show()
+            Assert.Equal("", dlg.lbLangValue.Text)
+            Assert.True(dlg.rbOff.Checked)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AboutBoxShowsTheProgramsVersion()
+        Dim name As String = Nothing, version As String = Nothing
+        Dim dialog As New WhenShown(Of DlgAbout)(
+            Sub(dlg)
+                name = dlg.LbProductName.Text
+                version = dlg.lbVersion.Text
+                dlg.Button1.PerformClick()
+            End Sub)
+        Using main As New frmMain()
+            main.Show()
+            ClickOn(main.LbTitre)
+            dialog.Check()
+            main.Close()
+        End Using
+        Assert.Equal("Projet3", name)
+        Assert.Equal(GetType(frmMain).Assembly.GetName().Version.ToString(), version)
+    End Sub
+
+    <Fact>
+    Public Sub ListDialogShowsItsList()
+        ' As the page view shows the files it could not import.
+        Dim files As New ArrayList From {"scan1.tif", "notes.txt"}
+        Dim shown As Object() = Nothing
+        Dim dialog As New WhenShown(Of DlgListeValues)(
+            Sub(dlg)
+                shown = dlg.ListBox1.Items.Cast(Of Object)().ToArray()
+                dlg.btnOk.PerformClick()
+            End Sub)
+        Using dlg As New DlgListeValues()
+            dlg.liste = files
+            Assert.Equal(DialogResult.OK, dlg.ShowDialog())
+            dialog.Check()
+        End Using
+        Assert.Equal(files.ToArray(), shown)
+    End Sub
+
+    <Fact>
+    Public Sub RulesOfTheDialogs()
+        ' DlgErr: the details show below the buttons on demand, and hide again at the first size.
+        Using dlg As New DlgErr("message", "details")
+            dlg.Show()
+            Dim first As Size = dlg.Size
+            Assert.False(dlg.lbMes2.Visible)
+            dlg.btnDetail.PerformClick()
+            Assert.True(dlg.lbMes2.Visible)
+            Assert.True(dlg.Height > first.Height + dlg.lbMes2.Height)
+            dlg.btnDetail.PerformClick()
+            Assert.False(dlg.lbMes2.Visible)
+            Assert.Equal(first, dlg.Size)
+        End Using
+
+        ' DlgListeValues: Supprimer takes the selected value out of the list and tells the caller;
+        ' with none selected it does nothing; Cancel clears that and answers Cancel.
+        Using dlg As New DlgListeValues()
+            Dim values As New ArrayList From {"a", "b", "c"}
+            dlg.liste = values
+            dlg.Show()
+            dlg.SupprimerToolStripMenuItem.PerformClick()
+            Assert.False(dlg.supItem)
+            Assert.Equal(3, dlg.ListBox1.Items.Count)
+            dlg.ListBox1.SelectedIndex = 1
+            dlg.SupprimerToolStripMenuItem.PerformClick()
+            Assert.True(dlg.supItem)
+            Assert.Equal(New Object() {"a", "c"}, dlg.ListBox1.Items.Cast(Of Object)().ToArray())
+            Assert.Equal(New Object() {"a", "c"}, values.ToArray())
+            dlg.btnCancel.PerformClick()
+            Assert.False(dlg.supItem)
+            Assert.Equal(DialogResult.Cancel, dlg.DialogResult)
+        End Using
+
+        ' DlgParamOcr: the defaults replace what was chosen (their names are hidden: no language,
+        ' OCR off); Cancel answers Cancel.
+        Using dlg As New DlgParamOcr()
+            dlg.Show()
+            dlg.rbOn.Checked = True
+            dlg.btnDefaultParam.PerformClick()
+            Assert.True(dlg.rbOff.Checked)
+            Assert.False(CBool(Field(dlg, "m_ocrOn")))
+            dlg.Cancel_Button.PerformClick()
+            Assert.Equal(DialogResult.Cancel, dlg.DialogResult)
+        End Using
+
+        ' DlgInfo: only mode 2 closes by itself when the user goes elsewhere.
+        Dim onDeactivate As MethodInfo = GetType(Form).GetMethod("OnDeactivate", BindingFlags.Instance Or BindingFlags.NonPublic)
+        For Each mode As Integer In New Integer() {1, 2}
+            Using info As New DlgInfo("done", mode)
+                info.Show()
+                Assert.Equal("done", info.lbOut.Text)
+                onDeactivate.Invoke(info, New Object() {EventArgs.Empty})
+                Assert.Equal(mode <> 2, info.Visible)
+            End Using
+        Next
+
+        ' dlgInfoProgress: its button only asks the running job to stop.
+        Using progress As New dlgInfoProgress()
+            progress.Show()
+            progress.btnOk.PerformClick()
+            Assert.True(progress.arret)
+            Assert.True(progress.Visible)
+        End Using
+    End Sub
+
+End Class
