@@ -386,7 +386,8 @@ Partial Public Class frmPageView
         Dim pages As Integer = GlobalState.ScanDocument.getNbScanPage(GlobalState.DocumentIndex, side, False)
         Dim failedFiles As ArrayList = ScanHelpers.PickFilesToList(Me, fromDialog, pages, side, GlobalState.ScanDocument.getNbScanPage(GlobalState.DocumentIndex, side, True), Nothing, String.Empty)
         If failedFiles.Count > 0 Then
-            Dim dlg As New DlgListeValues(failedFiles)
+            Dim dlg As New DlgListeValues()
+            dlg.liste = failedFiles
             dlg.ShowDialog(Me)
             dlg.Dispose()
         End If
