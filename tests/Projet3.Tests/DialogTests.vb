@@ -9,54 +9,7 @@ Imports Xunit
 ''' a database created by the program's own code.
 ''' </summary>
 Public Class DialogTests
-    Implements IDisposable
-
-    Private ReadOnly db As New ProgramDatabase()
-
-    Public Sub New()
-        GlobalState.PdfFilePath = db.ConnectionString
-        GlobalState.ScanDocument = New DataScanPage(db.ConnectionString)
-        GlobalState.DocumentIndex = 1
-        GlobalState.PageViewForm = Nothing
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        GlobalState.ScanDocument = Nothing
-        db.Dispose()
-    End Sub
-
-    ''' <summary>
-    ''' Once a modal dialog of type T is up, runs use on it from the dialog's own message loop. An
-    ''' error there closes the dialog and is thrown again when Check is called.
-    ''' </summary>
-    Private Class WhenShown(Of T As Form)
-        Private failure As Exception
-
-        Public Sub New(ByVal use As Action(Of T))
-            Dim timer As New Timer() With {.Interval = 50}
-            AddHandler timer.Tick,
-                Sub()
-                    Dim dlg As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible)
-                    If dlg Is Nothing Then Return
-                    timer.Dispose()
-                    Try
-                        use(dlg)
-                    Catch ex As Exception
-                        failure = ex
-                        dlg.Close()
-                    End Try
-                End Sub
-            timer.Start()
-        End Sub
-
-        Public Sub Check()
-            If failure IsNot Nothing Then Throw New Exception("in the dialog", failure)
-        End Sub
-    End Class
-
-    Private Shared Sub ClickOn(ByVal target As Control)
-        GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(target, New Object() {EventArgs.Empty})
-    End Sub
+    Inherits OnProgramDatabase
 
     Private Shared Function Field(ByVal target As Object, ByVal name As String) As Object
         Return target.GetType().GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(target)
@@ -123,7 +76,7 @@ Public Class DialogTests
                         ocrOn = CBool(Field(dlg, "m_ocrOn"))
                         Assert.Equal(chosen, Field(dlg, "m_language"))
                     End Sub)
-                ClickOn(main.PictureBox3)
+                Raise(main.PictureBox3, "OnClick", EventArgs.Empty)
                 dialog.Check()
                 main.Close()
             End Using
@@ -156,7 +109,7 @@ Public Class DialogTests
             End Sub)
         Using main As New frmMain()
             main.Show()
-            ClickOn(main.LbTitre)
+            Raise(main.LbTitre, "OnClick", EventArgs.Empty)
             dialog.Check()
             main.Close()
         End Using

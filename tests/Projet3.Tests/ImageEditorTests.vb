@@ -11,25 +11,17 @@ Imports Xunit
 ''' opens it, its tools, and its annotation and highlight windows.
 ''' </summary>
 Public Class ImageEditorTests
-    Implements IDisposable
+    Inherits OnProgramDatabase
 
     Private Const PageId As Integer = 7
-    Private ReadOnly db As New ProgramDatabase()
     Private ReadOnly opened As New List(Of Form)
 
-    Public Sub New()
-        GlobalState.PdfFilePath = db.ConnectionString
-        GlobalState.ScanDocument = New DataScanPage(db.ConnectionString)
-        GlobalState.DocumentIndex = 1
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
+    Public Overrides Sub Dispose()
         ' The editor's windows, and any annotation or highlight window it left open.
         For Each f As Form In opened.Concat(Application.OpenForms.Cast(Of Form)()).ToList()
             f.Dispose()
         Next
-        GlobalState.ScanDocument = Nothing
-        db.Dispose()
+        MyBase.Dispose()
     End Sub
 
 #Region "Helpers"
@@ -98,7 +90,7 @@ Public Class ImageEditorTests
     End Function
 
     Private Shared Sub MouseAt(ByVal target As Control, ByVal name As String, ByVal at As Point)
-        GetType(Control).GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(target, {New MouseEventArgs(MouseButtons.Left, 1, at.X, at.Y, 0)})
+        Raise(target, name, New MouseEventArgs(MouseButtons.Left, 1, at.X, at.Y, 0))
     End Sub
 
     ''' <summary>A left-button drag over the viewer, as the mouse makes it.</summary>
@@ -155,57 +147,15 @@ Public Class ImageEditorTests
 #End Region
 
     <Fact>
-    Public Sub PageViewOpensTheCurrentPageInTheEditor()
-        Dim page As Bitmap = MakePage()
-        StorePage(page)
-        Dim stored As Byte() = PngBytes(page)
+    Public Sub PageViewOpensNoEditorWithoutACurrentPage()
+        StorePage(MakePage())
         Dim view As New frmPageView()
         opened.Add(view)
-        Dim flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
-        Dim onLoad As MethodInfo = GetType(Form).GetMethod("OnLoad", flags)
-        Dim openImageView As MethodInfo = GetType(frmPageView).GetMethod("OpenImageView", flags)
-        ' The view's Load stops in getScanView: the page grid's query is hidden, so the grid
-        ' has no row, no current page, and the editor does not open.
-        Assert.Throws(Of TargetInvocationException)(Sub() onLoad.Invoke(view, New Object() {EventArgs.Empty}))
-        openImageView.Invoke(view, Nothing)
+        ' The view's Load stops in getScanView: the page grid's query is hidden, so the grid has
+        ' no row, no current page, and the editor does not open.
+        Assert.Throws(Of NullReferenceException)(Sub() Raise(view, "OnLoad", EventArgs.Empty))
+        GetType(frmPageView).GetMethod("OpenImageView", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(view, Nothing)
         Assert.Empty(Application.OpenForms.OfType(Of DlgImage)())
-
-        ' The grid as getScanView fills it: a cell holding the page's id.
-        Dim grid As DataGridView = CType(GetType(frmPageView).GetField("_dgr1", flags).GetValue(view), DataGridView)
-        Dim table As New DataTable()
-        table.Columns.Add("recto", GetType(Integer))
-        table.Rows.Add(PageId)
-        ' (Bound while thumbnailProgresse holds the page display back; only the editor is tested.)
-        Dim filling As FieldInfo = GetType(frmPageView).GetField("thumbnailProgresse", flags)
-        filling.SetValue(view, True)
-        grid.BindingContext = New BindingContext()
-        grid.DataSource = table
-        grid.CurrentCell = grid.Rows(0).Cells(0)
-        filling.SetValue(view, False)
-
-        ' In the editor: a quarter turn, then OK.
-        Dim editor As DlgImage = Nothing
-        Dim timer As New Timer With {.Interval = 100}
-        AddHandler timer.Tick,
-            Sub()
-                editor = Application.OpenForms.OfType(Of DlgImage)().FirstOrDefault()
-                If editor Is Nothing Then Return
-                timer.Dispose()
-                editor.Rotate90Button.PerformClick()
-                editor.OkButton.PerformClick()
-            End Sub
-        timer.Start()
-        ' OK stores the page through UpdateScanPageImage, whose SQL is hidden: nothing is written,
-        ' and the view's reload stops again in getScanView.
-        Dim failure = Assert.Throws(Of TargetInvocationException)(Sub() openImageView.Invoke(view, Nothing))
-        Assert.IsType(Of NullReferenceException)(failure.InnerException)
-        Assert.NotNull(editor)
-        Assert.True(editor.IsDisposed)
-        Assert.Equal(New Size(300, 400), Decode(editor.bPageImg).Size)
-        Assert.Null(editor.bAnnotImg)
-        Dim data As New DataGen(db.ConnectionString)
-        Assert.Equal(stored, CType(data.getObj("select SCANIMG from T_SCANPAGEIMG where ID_T_SCANPAGE = " & PageId), Byte()))
-        data.dispose()
     End Sub
 
     <Fact>

@@ -7,50 +7,12 @@ Imports App.Views
 Imports Projet3
 Imports Xunit
 
-' GlobalState is shared by every job, so the tests run one at a time.
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
-
-''' <summary>
-''' A database file created by the program's own code, as its start creates it (SqlTool.initDB).
-''' </summary>
-Friend Class ProgramDatabase
-    Implements IDisposable
-
-    Public ReadOnly FilePath As String = Path.Combine(Path.GetTempPath(), "Projet3Tests_" & Guid.NewGuid().ToString("N") & ".db")
-    Public ReadOnly ConnectionString As String = "Data Source=" & FilePath
-
-    Public Sub New()
-        Dim tool As New SqlTool(ConnectionString)
-        tool.initDB()
-        tool.dispose()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        File.Delete(FilePath)
-    End Sub
-End Class
-
 ''' <summary>
 ''' The main window's jobs (issue 4), started on a database as My.MyApplication's Startup leaves it
 ''' once the database is chosen: the project's pages on it, project 1.
 ''' </summary>
 Public Class MainWindowTests
-    Implements IDisposable
-
-    Private ReadOnly db As New ProgramDatabase()
-
-    Public Sub New()
-        GlobalState.PdfFilePath = db.ConnectionString
-        GlobalState.ScanDocument = New DataScanPage(db.ConnectionString)
-        GlobalState.DocumentIndex = 1
-        GlobalState.PageViewForm = Nothing
-        GlobalState.ProcessingFlag = Nothing
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        GlobalState.ScanDocument = Nothing
-        db.Dispose()
-    End Sub
+    Inherits OnProgramDatabase
 
     Private Shared Function UiLanguage() As String
         Return CultureInfo.CurrentUICulture.TwoLetterISOLanguageName.ToUpperInvariant()
@@ -159,9 +121,7 @@ Public Class MainWindowTests
         ' data on the program's database, the language label, the thumbnails. The page grid's
         ' query is hidden, so the loading stops in getScanView.
         Dim view As New frmPageView()
-        Dim onLoad As MethodInfo = GetType(Form).GetMethod("OnLoad", BindingFlags.Instance Or BindingFlags.NonPublic)
-        Dim failure = Assert.Throws(Of TargetInvocationException)(Sub() onLoad.Invoke(view, New Object() {EventArgs.Empty}))
-        Assert.IsType(Of NullReferenceException)(failure.InnerException)
+        Assert.Throws(Of NullReferenceException)(Sub() Raise(view, "OnLoad", EventArgs.Empty))
         Assert.Equal(UiLanguage(), view.lbLang.Text)
         Assert.NotNull(GlobalState.CurrentThumbnail.dt)
         ' Closing the viewer releases its data.

@@ -5,62 +5,18 @@ Imports Projet3
 Imports Xunit
 
 ''' <summary>
-''' Closes each window of type T that opens while a modal loop runs, and counts them: a test's
-''' stand-in for the user who answers a dialog.
-''' </summary>
-Friend Class DialogCloser(Of T As Form)
-    Implements IDisposable
-
-    Private ReadOnly timer As New Timer() With {.Interval = 100}
-    Private ReadOnly answer As Action(Of T)
-    Public Closed As Integer
-
-    Public Sub New(Optional ByVal answer As Action(Of T) = Nothing)
-        Me.answer = answer
-        AddHandler timer.Tick, AddressOf Tick
-        timer.Start()
-    End Sub
-
-    Private Sub Tick(ByVal sender As Object, ByVal e As EventArgs)
-        For Each open As Form In Application.OpenForms.Cast(Of Form)().ToArray()
-            If TypeOf open Is T AndAlso open.Modal Then
-                Closed += 1
-                If answer Is Nothing Then
-                    open.Close()
-                Else
-                    answer(CType(open, T))
-                End If
-            End If
-        Next
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        timer.Dispose()
-    End Sub
-End Class
-
-''' <summary>
 ''' The page view's document jobs (issue 7), on a database the program's own code creates, with
 ''' frmPageView opened as frmMain.goViewPdf opens it.
 ''' </summary>
 Public Class PageViewTests
-    Implements IDisposable
+    Inherits OnProgramDatabase
 
-    Private ReadOnly db As New ProgramDatabase()
     Private ReadOnly pdf As Byte() = MakePdf()
     Private view As frmPageView
 
-    Public Sub New()
-        GlobalState.PdfFilePath = db.ConnectionString
-        GlobalState.ScanDocument = New DataScanPage(db.ConnectionString)
-        GlobalState.DocumentIndex = 1
-        GlobalState.PageViewForm = Nothing
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
+    Public Overrides Sub Dispose()
         If view IsNot Nothing Then view.Dispose()
-        GlobalState.ScanDocument = Nothing
-        db.Dispose()
+        MyBase.Dispose()
     End Sub
 
     Private Shared Function MakePdf() As Byte()
@@ -80,20 +36,11 @@ Public Class PageViewTests
         view = New frmPageView()
         view.Dock = DockStyle.Fill
         view.ActionCode = 0
-        Dim onLoad As MethodInfo = GetType(Form).GetMethod("OnLoad", BindingFlags.Instance Or BindingFlags.NonPublic)
-        Dim failure = Assert.Throws(Of TargetInvocationException)(Sub() onLoad.Invoke(view, New Object() {EventArgs.Empty}))
-        Assert.IsType(Of NullReferenceException)(failure.InnerException)
+        Assert.Throws(Of NullReferenceException)(Sub() Raise(view, "OnLoad", EventArgs.Empty))
         ' Mono's list keeps its selection once it has a window.
         Assert.NotEqual(IntPtr.Zero, view.lvDoc.Handle)
         Return view
     End Function
-
-    ''' <summary>
-    ''' A click on a control of the view, which is loaded but not shown.
-    ''' </summary>
-    Private Shared Sub Click(ByVal button As Control)
-        GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(button, New Object() {EventArgs.Empty})
-    End Sub
 
     Private Sub Export(ByVal fileName As String, ByVal idTScanDoc As Integer)
         GetType(frmPageView).GetMethod("ExportPdfPage", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(view, New Object() {fileName, idTScanDoc})
@@ -139,8 +86,7 @@ Public Class PageViewTests
         view.lvDoc.Items(1).Selected = True
         ' The file and the record go first; the document's pages are then found with hidden SQL,
         ' where the job stops.
-        Dim failure = Assert.Throws(Of TargetInvocationException)(Sub() Click(view.btnDocRemove))
-        Assert.IsType(Of NullReferenceException)(failure.InnerException)
+        Assert.Throws(Of NullReferenceException)(Sub() Raise(view.btnDocRemove, "OnClick", EventArgs.Empty))
         Assert.Equal(1, Count("select count(*) from TScanDoc"))
         Assert.Equal("garder", CStr(New DataGen(db.ConnectionString).getObj("select nameDocAnote from TScanDoc")))
         Assert.Equal(1, Count("select count(*) from TDocFile"))
@@ -162,9 +108,9 @@ Public Class PageViewTests
             File.WriteAllBytes(target, New Byte() {1, 2, 3})
             Using held As New FileStream(target, FileMode.Open, FileAccess.Read, FileShare.None)
                 Assert.False(ScanHelpers.Y(target))
-                Using closer As New DialogCloser(Of DlgQuestion)()
+                Using question As New WhenShown(Of DlgQuestion)(Sub(d) d.Close())
                     Export(target, id)
-                    Assert.Equal(1, closer.Closed)
+                    Assert.True(question.Shown)
                 End Using
             End Using
             Assert.Equal(New Byte() {1, 2, 3}, File.ReadAllBytes(target))
@@ -179,13 +125,13 @@ Public Class PageViewTests
         Call New DataScanDoc(db.ConnectionString).insertScanDoc(1, "Facture", pdf)
         OpenPageView()
         ' No document, no page: no dialog opens and nothing is removed.
-        Using closer As New DialogCloser(Of Form)()
-            Click(view.btnDocRemove)
-            Click(view.btnExport)
-            Click(view.btnGroup)
-            Click(view.btnMove)
-            Click(view.btnRemove)
-            Assert.Equal(0, closer.Closed)
+        Using dialog As New WhenShown(Of Form)(Sub(d) d.Close())
+            Raise(view.btnDocRemove, "OnClick", EventArgs.Empty)
+            Raise(view.btnExport, "OnClick", EventArgs.Empty)
+            Raise(view.btnGroup, "OnClick", EventArgs.Empty)
+            Raise(view.btnMove, "OnClick", EventArgs.Empty)
+            Raise(view.btnRemove, "OnClick", EventArgs.Empty)
+            Assert.False(dialog.Shown)
         End Using
         Assert.Equal(1, Count("select count(*) from TScanDoc"))
         Assert.Equal(1, Count("select count(*) from TDocFile"))
@@ -209,7 +155,7 @@ Public Class PageViewTests
 
         ' The move reads OK and whether empty pages stay behind.
         Using dlg As New DlgMoveConfirm()
-            Using closer As New DialogCloser(Of DlgMoveConfirm)(Sub(d)
+            Using dialog As New WhenShown(Of DlgMoveConfirm)(Sub(d)
                                                                      d.chkEmpty.Checked = True
                                                                      d.btnOk.PerformClick()
                                                                  End Sub)
@@ -218,7 +164,7 @@ Public Class PageViewTests
             Assert.True(dlg.replaceEmptyPages)
         End Using
         Using dlg As New DlgMoveConfirm()
-            Using closer As New DialogCloser(Of DlgMoveConfirm)(Sub(d) d.btnCancel.PerformClick())
+            Using dialog As New WhenShown(Of DlgMoveConfirm)(Sub(d) d.btnCancel.PerformClick())
                 Assert.Equal(DialogResult.Cancel, dlg.ShowDialog())
             End Using
             Assert.False(dlg.replaceEmptyPages)
@@ -233,7 +179,7 @@ Public Class PageViewTests
         view.lvDoc.Items(0).Selected = True
         ' The name box opens on the document's name; OK keeps what the user typed.
         Dim shown As String = Nothing
-        Using closer As New DialogCloser(Of DlgNameInput)(Sub(d)
+        Using dialog As New WhenShown(Of DlgNameInput)(Sub(d)
                                                                shown = d.NameTextBox.Text
                                                                d.NameTextBox.Text = "Facture d'eau"
                                                                d.btnOk.PerformClick()
@@ -248,7 +194,7 @@ Public Class PageViewTests
 
         ' Cancel leaves the name.
         view.lvDoc.Items(0).Selected = True
-        Using closer As New DialogCloser(Of DlgNameInput)(Sub(d) d.btnCancel.PerformClick())
+        Using dialog As New WhenShown(Of DlgNameInput)(Sub(d) d.btnCancel.PerformClick())
             view.Cms4Item1.PerformClick()
         End Using
         Assert.Equal("Facture d'eau", docs.getNameFile(id))
@@ -275,17 +221,16 @@ Public Class PageViewTests
     <Fact>
     Public Sub RightButtonOpensTheMenuOfItsGroup()
         OpenPageView()
-        Dim mouseDown As MethodInfo = GetType(Control).GetMethod("OnMouseDown", BindingFlags.Instance Or BindingFlags.NonPublic)
         Dim right As New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0)
-        mouseDown.Invoke(view.btnExport, New Object() {right})
+        Raise(view.btnExport, "OnMouseDown", right)
         Assert.True(view.cms4.Visible)
         Assert.False(view.cms6.Visible)
         view.cms4.Close()
-        mouseDown.Invoke(view.btnRemove, New Object() {right})
+        Raise(view.btnRemove, "OnMouseDown", right)
         Assert.True(view.cms6.Visible)
         view.cms6.Close()
         ' The left button opens none.
-        mouseDown.Invoke(view.PictureBox1, New Object() {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+        Raise(view.PictureBox1, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
         Assert.False(view.cms6.Visible)
     End Sub
 
