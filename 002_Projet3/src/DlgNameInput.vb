@@ -24,8 +24,12 @@ Public Class DlgNameInput
     End Sub
 
 
+    ''' <summary>
+    ''' Despite its name, its one caller (CollectionHelper's constructor) subscribes its FormClosed
+    ''' handler with it, beside the other form events.
+    ''' </summary>
     Friend Shared Sub UnsubscribeFormClosed(ByVal target As Form, ByVal handler As FormClosedEventHandler, ByVal key1 As Integer, ByVal key2 As Integer)
-        RemoveHandler target.FormClosed, handler
+        AddHandler target.FormClosed, handler
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As EventArgs)

@@ -498,8 +498,18 @@ Namespace Global.App.Views
             End Using
         End Sub
 
+        ''' <summary>
+        ''' True when the file can be written: it is not there yet, or nothing holds it open.
+        ''' </summary>
         Public Function Y(ByVal fileName As String) As Boolean
-            Throw New NotImplementedException()
+            If Not File.Exists(fileName) Then Return True
+            Try
+                Using fs As New FileStream(fileName, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+                End Using
+                Return True
+            Catch ex As Exception
+                Return False
+            End Try
         End Function
 
         Friend Sub SetDialogProperty(ByVal dialog As SaveFileDialog, ByVal value As String, ByVal key1 As Integer, ByVal key2 As Integer)
