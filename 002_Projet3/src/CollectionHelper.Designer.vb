@@ -46,6 +46,7 @@ Partial Class CollectionHelper
         Me.BtnSearchPrevMc = New System.Windows.Forms.Button()
         Me.BtnSearchNextMc = New System.Windows.Forms.Button()
         Me.dgr1 = New System.Windows.Forms.DataGridView()
+        Me.colPage = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.gpPage = New System.Windows.Forms.GroupBox()
         Me.lbPdfImg = New System.Windows.Forms.Label()
         Me.BtnConv = New System.Windows.Forms.Button()
@@ -85,7 +86,7 @@ Partial Class CollectionHelper
         'ImageList1
         '
         Me.ImageList1.ColorDepth = System.Windows.Forms.ColorDepth.Depth32Bit
-        Me.ImageList1.ImageSize = New System.Drawing.Size(16, 16)
+        Me.ImageList1.ImageSize = New System.Drawing.Size(120, 120)
         Me.ImageList1.TransparentColor = System.Drawing.Color.Transparent
         '
         'BtnFirst
@@ -194,6 +195,7 @@ Partial Class CollectionHelper
         Me.lbWait.Size = New System.Drawing.Size(168, 26)
         Me.lbWait.TabIndex = 11
         Me.lbWait.Text = "Patientez"
+        Me.lbWait.Visible = False
         Me.lbWait.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         '
         'lbSearchText
@@ -276,11 +278,25 @@ Partial Class CollectionHelper
         '
         'dgr1
         '
+        Me.dgr1.AllowUserToAddRows = False
+        Me.dgr1.AllowUserToDeleteRows = False
+        Me.dgr1.AllowUserToResizeRows = False
         Me.dgr1.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.dgr1.ColumnHeadersVisible = False
+        Me.dgr1.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.colPage})
         Me.dgr1.Location = New System.Drawing.Point(12, 80)
         Me.dgr1.Name = "dgr1"
+        Me.dgr1.ReadOnly = True
+        Me.dgr1.RowHeadersVisible = False
+        Me.dgr1.RowTemplate.Height = 126
+        Me.dgr1.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
         Me.dgr1.Size = New System.Drawing.Size(180, 400)
         Me.dgr1.TabIndex = 21
+        '
+        'colPage
+        '
+        Me.colPage.Name = "colPage"
+        Me.colPage.ReadOnly = True
         '
         'gpPage
         '
@@ -461,7 +477,7 @@ Partial Class CollectionHelper
         '
         Me.cms4Item1.Name = "cms4Item1"
         Me.cms4Item1.Size = New System.Drawing.Size(210, 22)
-        Me.cms4Item1.Text = "cms4Item1"
+        Me.cms4Item1.Text = "Imprimer"
         '
         'cms4Item2
         '
@@ -564,6 +580,7 @@ Partial Class CollectionHelper
     Friend WithEvents lbSearchText As System.Windows.Forms.Label
     Friend WithEvents lbSearchMC As System.Windows.Forms.Label
     Friend WithEvents dgr1 As System.Windows.Forms.DataGridView
+    Friend WithEvents colPage As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents gpPage As System.Windows.Forms.GroupBox
     Friend WithEvents lbPdfImg As System.Windows.Forms.Label
     Friend WithEvents BtnConv As System.Windows.Forms.Button

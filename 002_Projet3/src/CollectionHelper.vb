@@ -355,171 +355,410 @@ Partial Public Class CollectionHelper
     End Sub
 
 
+    ''' <summary>
+    ''' Converts the images of the PDF the window holds, once, with ImgDoc.reducePdf at the SDK's
+    ''' own JPEG quality; the viewer then shows the converted PDF, which an export writes.
+    ''' </summary>
     Private Sub btnConv_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Throw New NotImplementedException()
+        Dim bPdf() As Byte = Nothing
+        If bBmpConverted OrElse bEncours OrElse FPickImage.IsNothingValue(pdfStream, 731, 690) Then
+            Exit Sub
+        End If
+        Dim oImgDoc As New Projet2LibScan.ImgDoc(lb1, lb2)
+        If oImgDoc.reducePdf(1, 0, 0, pdfStream, bPdf) Then
+            pdfStream = bPdf
+            bBmpConverted = True
+            visuDocument()
+        End If
+        oImgDoc.dispose()
     End Sub
 
     Private Sub btnDown_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Throw New NotImplementedException()
+        oViewDoc.getNextPage()
     End Sub
 
     Private Sub btnFirst_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Throw New NotImplementedException()
+        oViewDoc.getFirstPage()
     End Sub
 
     Private Sub btnLast_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Throw New NotImplementedException()
+        oViewDoc.getLastPAge()
     End Sub
 
+    ''' <summary>
+    ''' Turns the page on the screen only; the PDF stays as it is.
+    ''' </summary>
     Private Sub btnRotate_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Throw New NotImplementedException()
+        oViewDoc.rotate90()
     End Sub
 
+    ''' <summary>
+    ''' Offers the angles (cms2) by which the selected sheets are turned.
+    ''' </summary>
     Private Sub btnRotation_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Throw New NotImplementedException()
+        cms2.Show(BtnRotation, 0, BtnRotation.Height)
     End Sub
 
     Private Sub btnSearchNextMC_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Throw New NotImplementedException()
+        oViewDoc.nextSearchMC()
     End Sub
 
     Private Sub btnSearchNextText_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Throw New NotImplementedException()
+        RunSearch(oViewDoc, chkEntireW.Checked, tbSearchText.Text, 332, 354)
     End Sub
 
     Private Sub btnSearchPrevMC_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Throw New NotImplementedException()
+        oViewDoc.previousSearchMC()
     End Sub
 
     Private Sub btnSearchPrevText_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Throw New NotImplementedException()
+        RunSearch(oViewDoc, chkEntireW.Checked, tbSearchText.Text, 479, 496)
     End Sub
 
     Private Sub btnSetupPrint_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Throw New NotImplementedException()
+        setupPrinter()
     End Sub
 
     Private Sub btnUp_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Throw New NotImplementedException()
+        oViewDoc.getPreviousPage()
     End Sub
 
     Private Sub btnZoom100_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Throw New NotImplementedException()
+        oViewDoc.zoom100p100()
     End Sub
 
     Private Sub btnZoomBestFit_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Throw New NotImplementedException()
+        oViewDoc.zoomBestFit()
     End Sub
 
     Private Sub btnZoomMinus_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Throw New NotImplementedException()
+        oViewDoc.zoomOUT()
     End Sub
 
     Private Sub btnZoomPlus_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Throw New NotImplementedException()
+        oViewDoc.zoomIn(BtnZoomPlus)
     End Sub
 
+    ''' <summary>
+    ''' Makes the thumbnails of the first e.Argument sheets. The viewer belongs to the window's
+    ''' thread, so each one is made there, one at a time: the window answers between them, and a
+    ''' window that is closing stops the work. Once they are all there, the sheets can be edited.
+    ''' </summary>
     Private Sub bw_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
-        Throw New NotImplementedException()
+        Dim worker As BackgroundWorker = CType(sender, BackgroundWorker)
+        For indPage As Integer = 1 To CInt(e.Argument)
+            Dim page As Integer = indPage
+            If worker.CancellationPending Then
+                Exit For
+            End If
+            Me.Invoke(New MethodInvoker(Sub()
+                                            If Not worker.CancellationPending Then
+                                                oViewDoc.initOneThumbNails(ImageList1, page)
+                                                dgr1.Invalidate()
+                                            End If
+                                        End Sub))
+        Next
+        Me.Invoke(New MethodInvoker(Sub()
+                                        bEncours = False
+                                        lbWait.Visible = False
+                                    End Sub))
     End Sub
 
+    ''' <summary>
+    ''' Searches the keyword chosen among the results ViewDoc holds, and shows the first one.
+    ''' </summary>
     Private Sub cbSearchMC_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
-        Throw New NotImplementedException()
+        oViewDoc.initSearchMC(cbSearchMC.Text)
     End Sub
 
+    ''' <summary>
+    ''' Prints the document straight away; setupPrinter asks first.
+    ''' </summary>
     Private Sub cms4Item1_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Throw New NotImplementedException()
+        oViewDoc.printWithoutSetup()
     End Sub
 
+    ''' <summary>
+    ''' The search box takes the keyboard, so that a word typed is searched with Enter.
+    ''' </summary>
     Private Sub CollectionHelper_Activated(ByVal sender As Object, ByVal e As EventArgs)
-        Throw New NotImplementedException()
+        tbSearchText.Focus()
     End Sub
 
+    ''' <summary>
+    ''' Releases the viewer, the thumbnails and the temporary copies of the PDF.
+    ''' </summary>
     Private Sub CollectionHelper_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
-        Throw New NotImplementedException()
+        oViewDoc.Dispose()
+        ImageList1.Images.Clear()
+        File.Delete(newFileName)
+        If Directory.Exists(Path.ChangeExtension(newFileName, Nothing)) Then
+            Directory.Delete(Path.ChangeExtension(newFileName, Nothing), True)
+        End If
     End Sub
 
+    ''' <summary>
+    ''' The thumbnails still to come are not made.
+    ''' </summary>
     Private Sub CollectionHelper_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs)
-        Throw New NotImplementedException()
+        If bw.IsBusy Then
+            bw.CancelAsync()
+        End If
     End Sub
 
+    ''' <summary>
+    ''' The window's texts, the document's name (also the name an export proposes) and the viewer
+    ''' fitted beside the thumbnails, which it follows when the window is resized.
+    ''' </summary>
     Private Sub CollectionHelper_Load(ByVal sender As Object, ByVal e As EventArgs)
-        Throw New NotImplementedException()
+        oDataRsx = New DataRsx(GetType(CollectionHelper).Namespace, Me.Name, GetType(CollectionHelper).Assembly, Globalization.CultureInfo.CurrentUICulture)
+        sDefaultFileName = currentFileName
+        lbDoc.Text = currentFileName
+        dgr1.Columns(0).Width = thumbWidth
+        AttachResizeHandler()
+        dlgResizeEnd(Me, EventArgs.Empty)
     End Sub
 
+    ''' <summary>
+    ''' One row per sheet and the first sheet shown; the thumbnails are then made in the
+    ''' background, and lbWait shows until they are all there.
+    ''' </summary>
     Private Sub CollectionHelper_Shown(ByVal sender As Object, ByVal e As EventArgs)
-        Throw New NotImplementedException()
+        ImageList1.Images.Clear()
+        For indPage As Integer = 1 To oViewDoc.getPageCount()
+            ImageList1.Images.Add(New Bitmap(ImageList1.ImageSize.Width, ImageList1.ImageSize.Height))
+        Next
+        dgr1.RowCount = ImageList1.Images.Count
+        oViewDoc.getFirstPage()
+        bEncours = True
+        lbWait.Visible = True
+        bw.RunWorkerAsync(ImageList1.Images.Count)
     End Sub
 
+    ''' <summary>
+    ''' A click on a thumbnail shows its sheet.
+    ''' </summary>
     Private Sub dgr1_CellClick(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs)
-        Throw New NotImplementedException()
+        If e.RowIndex >= 0 Then
+            oViewDoc.getPage(e.RowIndex + 1)
+        End If
     End Sub
 
+    ''' <summary>
+    ''' Each row shows its sheet's thumbnail on the row's background (the selection colour when it
+    ''' is selected), with the sheet's number in its corner.
+    ''' </summary>
     Private Sub dgr1_CellPainting(ByVal sender As Object, ByVal e As DataGridViewCellPaintingEventArgs)
-        Throw New NotImplementedException()
+        If e.RowIndex < 0 OrElse e.RowIndex >= ImageList1.Images.Count Then
+            Exit Sub
+        End If
+        Dim bounds As Rectangle = GetCellBounds(e, 612, 640)
+        Dim style As DataGridViewCellStyle = GetCellStyle(e, 377, 319)
+        e.PaintBackground(bounds, True)
+        Using thumbnail As Image = ImageList1.Images(e.RowIndex)
+            e.Graphics.DrawImage(thumbnail, bounds.X + (bounds.Width - thumbnail.Width) \ 2, bounds.Y + (bounds.Height - thumbnail.Height) \ 2, thumbnail.Width, thumbnail.Height)
+        End Using
+        TextRenderer.DrawText(e.Graphics, CStr(e.RowIndex + 1), style.Font, bounds.Location, style.ForeColor)
+        e.Handled = True
     End Sub
 
+    ''' <summary>
+    ''' The grid takes the focus when the mouse rests on it, so that the wheel reaches it.
+    ''' </summary>
     Private Sub dgr1_MouseHover(ByVal sender As Object, ByVal e As EventArgs)
-        Throw New NotImplementedException()
+        dgr1.Focus()
     End Sub
 
+    ''' <summary>
+    ''' A right click opens the sheets' menu (cms6); the sheet under the mouse is selected first,
+    ''' unless it already is.
+    ''' </summary>
     Private Sub dgr1_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs)
-        Throw New NotImplementedException()
+        If e.Button = MouseButtons.Right Then
+            Dim location As Point = GetLocation(e, 512, 548)
+            Dim rowIdx As Integer = dgr1.HitTest(location.X, location.Y).RowIndex
+            If rowIdx >= 0 AndAlso Not dgr1.Rows(rowIdx).Selected Then
+                dgr1.CurrentCell = dgr1.Rows(rowIdx).Cells(0)
+            End If
+            cms6.Show(dgr1, location)
+        End If
     End Sub
 
+    ''' <summary>
+    ''' The wheel turns the sheets: towards the user the next one, away from the user the
+    ''' previous one.
+    ''' </summary>
     Private Sub dgr1_MouseWheel(ByVal sender As Object, ByVal e As MouseEventArgs)
-        Throw New NotImplementedException()
+        If e.Delta < 0 Then
+            oViewDoc.getNextPage()
+        ElseIf e.Delta > 0 Then
+            oViewDoc.getPreviousPage()
+        End If
     End Sub
 
+    ''' <summary>
+    ''' Keeps the selected sheets (row indexes, in order): what removeSheets and RotateSheets act
+    ''' on.
+    ''' </summary>
     Private Sub dgr1_SelectionChanged(ByVal sender As Object, ByVal e As EventArgs)
-        Throw New NotImplementedException()
+        aRowIdx = dgr1.SelectedRows.Cast(Of DataGridViewRow)().Select(Function(row) row.Index).OrderBy(Function(rowIdx) rowIdx).ToArray()
     End Sub
 
+    ''' <summary>
+    ''' The viewer fills the window right of the thumbnails, and ViewDoc fits its page to it.
+    ''' </summary>
     Private Sub dlgResizeEnd(ByVal sender As Object, ByVal e As EventArgs)
-        Throw New NotImplementedException()
+        iWidth = Me.ClientSize.Width - oViewDoc.Left - 12
+        iHeight = Me.ClientSize.Height - oViewDoc.Top - 12
+        oViewDoc.Size = New Size(iWidth, iHeight)
+        oViewDoc.setNewSize()
     End Sub
 
+    ''' <summary>
+    ''' Dragging the document's name out of the window drops the PDF the window holds, as a file
+    ''' named after the document.
+    ''' </summary>
     Private Sub lbDoc_MouseMove(ByVal sender As Object, ByVal e As MouseEventArgs)
-        Throw New NotImplementedException()
+        If e.Button = MouseButtons.Left AndAlso Not dragging AndAlso Not FPickImage.IsNothingValue(pdfStream, 266, 301) Then
+            dragging = True
+            Dim dragFile As String = Path.Combine(Path.ChangeExtension(newFileName, Nothing), currentFileName)
+            Directory.CreateDirectory(Path.GetDirectoryName(dragFile))
+            ScanHelpers.WriteBytesToFile(pdfStream, dragFile)
+            lbDoc.DoDragDrop(New DataObject(DataFormats.FileDrop, New String() {dragFile}), DragDropEffects.Copy)
+            dragging = False
+        End If
     End Sub
 
+    ''' <summary>
+    ''' A right click opens the document's menu (cms4).
+    ''' </summary>
     Private Sub lbDoc_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs)
-        Throw New NotImplementedException()
+        If e.Button = MouseButtons.Right Then
+            cms4.Show(lbDoc, GetLocation(e, 287, 331))
+        End If
     End Sub
 
+    ''' <summary>
+    ''' Escape gives the drag up.
+    ''' </summary>
     Private Sub lbDoc_QueryContinueDrag(ByVal sender As Object, ByVal e As QueryContinueDragEventArgs)
-        Throw New NotImplementedException()
+        If e.EscapePressed Then
+            e.Action = DragAction.Cancel
+        End If
     End Sub
 
+    ''' <summary>
+    ''' The page number, and the sheet shown made the current thumbnail unless it is already
+    ''' among those selected.
+    ''' </summary>
     Private Sub oViewDoc_DisplayPage(ByVal NewPage As Integer, ByVal PageCount As Integer)
-        Throw New NotImplementedException()
+        previousRowIdx = NewPage
+        lbNumPage.Text = NewPage & " / " & PageCount
+        If NewPage >= 1 AndAlso NewPage <= dgr1.RowCount AndAlso Not dgr1.Rows(NewPage - 1).Selected Then
+            dgr1.CurrentCell = dgr1.Rows(NewPage - 1).Cells(0)
+        End If
     End Sub
 
+    ''' <summary>
+    ''' Enter searches the text from the first page.
+    ''' </summary>
     Private Sub tbSearchText_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
-        Throw New NotImplementedException()
+        If e.KeyCode = Keys.Enter Then
+            RunSearch(oViewDoc, chkEntireW.Checked, tbSearchText.Text, 484, 468)
+        End If
     End Sub
 
+    ''' <summary>
+    ''' Takes the document out of the window: the viewer and the thumbnails are emptied and no PDF
+    ''' is held any more, so that an export has nothing to write. The page view removes it from
+    ''' the project's documents (frmPageView.RemoveDocument).
+    ''' </summary>
     Private Sub removeDocument()
-        Throw New NotImplementedException()
+        oViewDoc.resetShowDoc()
+        ImageList1.Images.Clear()
+        dgr1.RowCount = 0
+        pdfStream = Nothing
+        lbDoc.Text = ""
+        lbNumPage.Text = ""
     End Sub
 
+    ''' <summary>
+    ''' Removes the selected sheets from the PDF with their thumbnails; the viewer then holds the
+    ''' PDF without them, which an export writes.
+    ''' </summary>
     Private Sub removeSheets()
-        Throw New NotImplementedException()
+        Dim alPages As New ArrayList
+        If bEncours OrElse aRowIdx Is Nothing Then
+            Exit Sub
+        End If
+        For Each rowIdx As Integer In aRowIdx
+            alPages.Add(rowIdx + 1)
+        Next
+        oViewDoc.remove(ImageList1, alPages)
+        oViewDoc.getUpdatedPdf(pdfStream)
+        dgr1.RowCount = ImageList1.Images.Count
+        oViewDoc.getPage(previousRowIdx)
     End Sub
 
+    ''' <summary>
+    ''' Turns the selected sheets of the PDF by angle (90, 180 or 270), with their thumbnails; the
+    ''' viewer then holds the turned PDF, which an export writes.
+    ''' </summary>
     Private Sub RotateSheets(ByVal angle As Integer)
-        Throw New NotImplementedException()
+        Dim alPages As New ArrayList
+        If bEncours OrElse aRowIdx Is Nothing Then
+            Exit Sub
+        End If
+        For Each rowIdx As Integer In aRowIdx
+            alPages.Add(rowIdx + 1)
+        Next
+        oViewDoc.rotate(ImageList1, angle, alPages)
+        oViewDoc.getUpdatedPdf(pdfStream)
+        dgr1.Invalidate()
     End Sub
 
+    ''' <summary>
+    ''' Shows the PDF in a new viewer beside the thumbnails, with a new worker for its thumbnails.
+    ''' ViewDoc opens it from a temporary file, the one way it lets sheets be turned and removed;
+    ''' that PDF is what the window holds.
+    ''' No keyword lists are ever given to this window (aTargetValues, aSourceValues), so the
+    ''' viewer is never the highlighting one, whatever withHighlight says.
+    ''' </summary>
     Private Sub ScanViewerOpen(ByVal withHighlight As Boolean)
-        Throw New NotImplementedException()
+        If newFileName Is Nothing Then
+            newFileName = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".pdf")
+        End If
+        ScanHelpers.WriteBytesToFile(xFileBytes, newFileName)
+        oViewDoc = New Projet2LibScan.ViewDoc(lb1, lb2, iWidth, iHeight, newFileName)
+        oViewDoc.Location = New Point(dgr1.Right + 8, dgr1.Top)
+        Me.Controls.Add(oViewDoc)
+        pdfStream = xFileBytes
+        bw = New BackgroundWorker()
+        bw.WorkerSupportsCancellation = True
     End Sub
 
+    ''' <summary>
+    ''' Prints the document after the print dialog, where the printer and the pages are chosen.
+    ''' </summary>
     Private Sub setupPrinter()
-        Throw New NotImplementedException()
+        oViewDoc.printWithSetup()
     End Sub
 
+    ''' <summary>
+    ''' Shows the PDF the window holds again, in a new viewer with its thumbnails, from its first
+    ''' sheet: after a conversion, or to see the document as it now stands.
+    ''' </summary>
     Private Sub visuDocument()
-        Throw New NotImplementedException()
+        If bEncours OrElse FPickImage.IsNothingValue(pdfStream, 402, 377) Then
+            Exit Sub
+        End If
+        Me.Controls.Remove(oViewDoc)
+        oViewDoc.Dispose()
+        xFileBytes = pdfStream
+        ScanViewerOpen(False)
+        AddHandler oViewDoc.DisplayPage, AddressOf oViewDoc_DisplayPage
+        AddHandler bw.DoWork, AddressOf bw_DoWork
+        dlgResizeEnd(Me, EventArgs.Empty)
+        CollectionHelper_Shown(Me, EventArgs.Empty)
     End Sub
 End Class

@@ -394,7 +394,17 @@ Partial Public Class frmPageView
     End Sub
 
     Private Sub ViewDocument()
-        Throw New NotImplementedException()
+        ' The selected document's PDF in the document viewer, sized as the page box, with the
+        ' licence pair the scans read; the document's name is the file name an export proposes.
+        If lvDoc.SelectedIndices.Count = 0 Then Exit Sub
+        Dim row As DataRow = dataDoc.DocTable.Rows(lvDoc.SelectedIndices(0))
+        Dim pdf() As Byte = dataDoc.getPdfFile(CInt(row("id")))
+        If pdf Is Nothing Then Exit Sub
+        Dim ln1 As String = CStr(GlobalState.ReadSetting(ScanHelpers.DecryptLookupString(987059893), DlgAnnotationParam.ReadResourceString(2051597244), ScanHelpers.DecryptLookupString(987059889)))
+        Dim ln2 As String = CStr(GlobalState.ReadSetting(DlgAnnotationParam.ReadResourceString(2051597240), ScanHelpers.DecryptLookupString(987059890), DlgAnnotationParam.ReadResourceString(2051597247)))
+        Using viewer As New CollectionHelper(0, ln1, ln2, pdf, PictureBox1.Width, PictureBox1.Height, CStr(row("nameDocAnote")) & ".pdf")
+            viewer.ShowDialog(Me)
+        End Using
     End Sub
 
     ''' <summary>
