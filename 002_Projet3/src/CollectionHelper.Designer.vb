@@ -195,8 +195,8 @@ Partial Class CollectionHelper
         Me.lbWait.Size = New System.Drawing.Size(168, 26)
         Me.lbWait.TabIndex = 11
         Me.lbWait.Text = "Patientez"
-        Me.lbWait.Visible = False
         Me.lbWait.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        Me.lbWait.Visible = False
         '
         'lbSearchText
         '

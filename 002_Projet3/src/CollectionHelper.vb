@@ -554,11 +554,14 @@ Partial Public Class CollectionHelper
         End If
         Dim bounds As Rectangle = GetCellBounds(e, 612, 640)
         Dim style As DataGridViewCellStyle = GetCellStyle(e, 377, 319)
-        e.PaintBackground(bounds, True)
+        Dim selected As Boolean = dgr1.Rows(e.RowIndex).Selected
+        Using back As New SolidBrush(If(selected, style.SelectionBackColor, style.BackColor))
+            e.Graphics.FillRectangle(back, bounds)
+        End Using
         Using thumbnail As Image = ImageList1.Images(e.RowIndex)
             e.Graphics.DrawImage(thumbnail, bounds.X + (bounds.Width - thumbnail.Width) \ 2, bounds.Y + (bounds.Height - thumbnail.Height) \ 2, thumbnail.Width, thumbnail.Height)
         End Using
-        TextRenderer.DrawText(e.Graphics, CStr(e.RowIndex + 1), style.Font, bounds.Location, style.ForeColor)
+        TextRenderer.DrawText(e.Graphics, CStr(e.RowIndex + 1), style.Font, bounds.Location, If(selected, style.SelectionForeColor, style.ForeColor))
         e.Handled = True
     End Sub
 
