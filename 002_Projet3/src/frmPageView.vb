@@ -800,7 +800,15 @@ Partial Public Class frmPageView
     End Sub
 
     Private Sub ViewDocument()
-        Throw New NotImplementedException()
+        ' The selected document's PDF in the document viewer, sized as the page box, with the
+        ' licence pair the scans read; the document's name is the file name an export proposes.
+        If lvDoc.SelectedItems.Count = 0 Then Exit Sub
+        Dim item As ListViewItem = lvDoc.SelectedItems(0)
+        Dim pdf() As Byte = dataDoc.getPdfFile(CInt(item.Tag))
+        If pdf Is Nothing Then Exit Sub
+        Using viewer As New CollectionHelper(0, zoneFct(), zoneFinDemo(), pdf, PictureBox1.Width, PictureBox1.Height, item.Text & ".pdf")
+            viewer.ShowDialog(Me)
+        End Using
     End Sub
 
     ''' <summary>

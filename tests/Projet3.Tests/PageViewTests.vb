@@ -65,6 +65,24 @@ Public Class PageViewTests
     End Sub
 
     <Fact>
+    Public Sub VisualiserShowsTheSelectedDocument()
+        Call New DataScanDoc(db.ConnectionString).insertScanDoc(1, "Facture", pdf)
+        OpenPageView()
+        view.lvDoc.Items(0).Selected = True
+        ' The viewer opens on the stored PDF, named after the document.
+        Dim shown As String = Nothing
+        Using viewer As New WhenShown(Of CollectionHelper)(Sub(v)
+                                                               ViewerTests.WaitFor(Function() v.lbNumPage.Text <> "Page")
+                                                               shown = v.lbDoc.Text & " " & v.lbNumPage.Text
+                                                               v.BtnClose.PerformClick()
+                                                           End Sub)
+            Raise(view.btnVisu, "OnClick", EventArgs.Empty)
+            viewer.Check()
+        End Using
+        Assert.Equal("Facture.pdf 1 / 1", shown)
+    End Sub
+
+    <Fact>
     Public Sub ExportWritesTheStoredPdf()
         Dim id As Integer = New DataScanDoc(db.ConnectionString).insertScanDoc(1, "Facture", pdf)
         OpenPageView()
