@@ -690,13 +690,10 @@ Partial Public Class CollectionHelper
     ''' PDF without them, which an export writes.
     ''' </summary>
     Private Sub removeSheets()
-        Dim alPages As New ArrayList
-        If bEncours OrElse aRowIdx Is Nothing Then
+        Dim alPages As ArrayList = selectedSheets()
+        If alPages Is Nothing Then
             Exit Sub
         End If
-        For Each rowIdx As Integer In aRowIdx
-            alPages.Add(rowIdx + 1)
-        Next
         oViewDoc.remove(ImageList1, alPages)
         oViewDoc.getUpdatedPdf(pdfStream)
         dgr1.RowCount = ImageList1.Images.Count
@@ -708,17 +705,29 @@ Partial Public Class CollectionHelper
     ''' viewer then holds the turned PDF, which an export writes.
     ''' </summary>
     Private Sub RotateSheets(ByVal angle As Integer)
-        Dim alPages As New ArrayList
-        If bEncours OrElse aRowIdx Is Nothing Then
+        Dim alPages As ArrayList = selectedSheets()
+        If alPages Is Nothing Then
             Exit Sub
         End If
-        For Each rowIdx As Integer In aRowIdx
-            alPages.Add(rowIdx + 1)
-        Next
         oViewDoc.rotate(ImageList1, angle, alPages)
         oViewDoc.getUpdatedPdf(pdfStream)
         dgr1.Invalidate()
     End Sub
+
+    ''' <summary>
+    ''' The numbers (from 1) of the selected sheets; Nothing while the thumbnails are being made or
+    ''' when no sheet is selected.
+    ''' </summary>
+    Private Function selectedSheets() As ArrayList
+        If bEncours OrElse aRowIdx Is Nothing Then
+            Return Nothing
+        End If
+        Dim alPages As New ArrayList
+        For Each rowIdx As Integer In aRowIdx
+            alPages.Add(rowIdx + 1)
+        Next
+        Return alPages
+    End Function
 
     ''' <summary>
     ''' Shows the PDF in a new viewer beside the thumbnails, with a new worker for its thumbnails.
