@@ -30,8 +30,7 @@ Partial Public Class DlgWaitPdfOcr
     ''' pages and btnStopOcr stops. The dialog closes when the document is done.
     ''' </summary>
     Private Sub DlgWaitPdfOcr_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
-        m_imgDoc_Cur = New Projet2LibScan.ImgDoc(CStr(App.Views.GlobalState.ReadSetting(App.Views.ScanHelpers.DecryptLookupString(987059893), DlgAnnotationParam.ReadResourceString(2051597244), App.Views.ScanHelpers.DecryptLookupString(987059889))), _
-                                                 CStr(App.Views.GlobalState.ReadSetting(DlgAnnotationParam.ReadResourceString(2051597240), App.Views.ScanHelpers.DecryptLookupString(987059890), DlgAnnotationParam.ReadResourceString(2051597247))))
+        m_imgDoc_Cur = New Projet2LibScan.ImgDoc(frmPageView.zoneFct(), frmPageView.zoneFinDemo())
         m_imgDoc_Cur.getPdfaFromPdf(zz_Buf, _
             Global.My.MyApplication.ConvertToString(App.Views.GlobalState.ReadSetting(DlgAnnotationParam.ReadResourceString(2051597240), App.Views.ScanHelpers.DecryptLookupString(987060089), DlgAnnotationParam.ReadResourceString(2051596875)), 55, 99), _
             Global.My.MyApplication.ConvertToString(App.Views.GlobalState.ReadSetting(App.Views.ScanHelpers.DecryptLookupString(987059893), DlgAnnotationParam.ReadResourceString(2051597244), App.Views.ScanHelpers.DecryptLookupString(987060023)), 451, 407), _

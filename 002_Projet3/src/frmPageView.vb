@@ -887,11 +887,11 @@ Partial Public Class frmPageView
     ''' <summary>
     ''' The two licence strings the library is made with, read as the scan helpers read them.
     ''' </summary>
-    Private Function zoneFct() As String
+    Friend Shared Function zoneFct() As String
         Return CStr(GlobalState.ReadSetting(ScanHelpers.DecryptLookupString(987059893), DlgAnnotationParam.ReadResourceString(2051597244), ScanHelpers.DecryptLookupString(987059889)))
     End Function
 
-    Private Function zoneFinDemo() As String
+    Friend Shared Function zoneFinDemo() As String
         Return CStr(GlobalState.ReadSetting(DlgAnnotationParam.ReadResourceString(2051597240), ScanHelpers.DecryptLookupString(987059890), DlgAnnotationParam.ReadResourceString(2051597247)))
     End Function
 
