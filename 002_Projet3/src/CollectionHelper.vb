@@ -37,6 +37,10 @@ Partial Public Class CollectionHelper
     Dim thumbWidth As Integer
     Dim newFileName As String
     Dim pdfStream() As Byte = Nothing
+    ''' <summary>
+    ''' Set once the user removed the document here; the page view then removes it.
+    ''' </summary>
+    Friend docRemoved As Boolean
     Dim sDefaultFileName As String = Nothing
     Private WithEvents bw As BackgroundWorker
 
@@ -673,10 +677,11 @@ Partial Public Class CollectionHelper
 
     ''' <summary>
     ''' Takes the document out of the window: the viewer and the thumbnails are emptied and no PDF
-    ''' is held any more, so that an export has nothing to write. The page view removes it from
-    ''' the project's documents (frmPageView.RemoveDocument).
+    ''' is held any more, so that an export has nothing to write. Once the window is closed, the
+    ''' page view removes it from the project's documents (frmPageView.ViewDocument).
     ''' </summary>
     Private Sub removeDocument()
+        docRemoved = True
         oViewDoc.resetShowDoc()
         ImageList1.Images.Clear()
         dgr1.RowCount = 0

@@ -154,14 +154,10 @@ Partial Public Class DlgImage
     End Sub
 
     ''' <summary>
-    ''' Black and white (1 bpp) in the selection, or the whole page; with Shift, gray levels.
+    ''' Black and white (1 bpp) in the selection, or the whole page.
     ''' </summary>
     Private Sub BlackWhiteButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles BlackWhiteButton.Click
-        If Control.ModifierKeys = Keys.Shift Then
-            oViewImage.setBlackWhite2()
-        Else
-            oViewImage.setBlackWhite1()
-        End If
+        oViewImage.setBlackWhite1()
         showEdit()
     End Sub
 
@@ -246,8 +242,7 @@ Partial Public Class DlgImage
     ''' </summary>
     Private Sub AnnotButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles AnnotButton.Click
         If oViewImage.newAnnotation(AnnotButton.Text, Me.Font, Color.Black, Color.White, 255, Color.Black, 1) Then
-            oDlgAnnotationParam = New DlgAnnotationParam(oViewImage)
-            oDlgAnnotationParam.Show(Me)
+            oViewImage_AnnotClick()
         End If
     End Sub
 
@@ -256,9 +251,24 @@ Partial Public Class DlgImage
     ''' </summary>
     Private Sub HighlightButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles HighlightButton.Click
         If oViewImage.newHighlightAnnot(Color.Yellow) Then
-            oDlgHighLight = New DlgHighlightParam(oViewImage)
-            oDlgHighLight.Show(Me)
+            oViewImage_HighLightClick()
         End If
+    End Sub
+
+    ''' <summary>
+    ''' The selected annotation opens the window of its text and style, the selected highlight
+    ''' that of its colour; the parameter window open before is closed first.
+    ''' </summary>
+    Private Sub oViewImage_AnnotClick() Handles oViewImage.AnnotClick
+        oViewImage_AnnotLeave()
+        oDlgAnnotationParam = New DlgAnnotationParam(oViewImage)
+        oDlgAnnotationParam.Show(Me)
+    End Sub
+
+    Private Sub oViewImage_HighLightClick() Handles oViewImage.HighLightClick
+        oViewImage_AnnotLeave()
+        oDlgHighLight = New DlgHighlightParam(oViewImage)
+        oDlgHighLight.Show(Me)
     End Sub
 
     ''' <summary>

@@ -131,8 +131,8 @@ Partial Public Class frmPageView
 #Region "table view"
     Private WithEvents dgr1 As DragDataGridView
     Private viewReady As Boolean
-    'pages taken for a move
-    Private movedPages As ArrayList
+    'pages taken for a move, recto then verso
+    Private movedPages As ArrayList()
 #End Region
 
 #Region "Events"
@@ -230,11 +230,11 @@ Partial Public Class frmPageView
     End Sub
 
     Private Sub btnDocRemove_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnDocRemove.Click
-        RemoveDocument()
+        RemoveDocument(lvDoc.SelectedItems)
     End Sub
 
     Private Sub cms4Item2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cms4Item2.Click
-        RemoveDocument()
+        RemoveDocument(lvDoc.SelectedItems)
     End Sub
 
     Private Sub btnExport_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnExport.Click
@@ -593,7 +593,7 @@ Partial Public Class frmPageView
             If dlg.ShowDialog(Me) = DialogResult.OK Then
                 For side = 1 To 2
                     If (dgr1.SelectedRectoVerso And side) = side Then
-                        GlobalState.ScanDocument.MovePages(dlg.replaceEmptyPages, movedPages.Count, side, dgr1.CursorUpDown, GlobalState.DocumentIndex, dgr1.RowOver + 1, movedPages)
+                        GlobalState.ScanDocument.MovePages(dlg.replaceEmptyPages, movedPages(side - 1).Count, side, dgr1.CursorUpDown, GlobalState.DocumentIndex, dgr1.RowOver + 1, movedPages(side - 1))
                     End If
                 Next
             End If
@@ -601,6 +601,7 @@ Partial Public Class frmPageView
         End If
         selectProgresse = False
         movedPages = Nothing
+        dgr1.SelectedRectoVerso = 0
         dgr1.CursorInsertbyDef = False
         dgr1.endCursorInsert()
         updateData()
@@ -630,7 +631,7 @@ Partial Public Class frmPageView
     ''' </summary>
     Private Sub lvDoc_ItemDrag(ByVal sender As Object, ByVal e As ItemDragEventArgs)
         Dim item As ListViewItem = CType(e.Item, ListViewItem)
-        Dim fileName As String = IO.Path.Combine(IO.Path.GetTempPath(), item.Text & ".pdf")
+        Dim fileName As String = IO.Path.Combine(IO.Path.GetTempPath(), item.Text & DlgAnnotationParam.ReadResourceString(2051597242))
         Dim bPdf As Byte() = dataDoc.getPdfFile(CInt(item.Tag))
         If IsNothing(bPdf) Then
             Exit Sub
@@ -737,11 +738,12 @@ Partial Public Class frmPageView
     End Sub
 
     ''' <summary>
-    ''' Removes the selected documents: their files, then their pages.
+    ''' Removes the documents of the list's items (the selected ones, or the one the viewer
+    ''' removed): their files, then their pages.
     ''' </summary>
-    Private Sub RemoveDocument()
+    Private Sub RemoveDocument(ByVal items As IEnumerable)
         Dim ids As New ArrayList
-        For Each item As ListViewItem In lvDoc.SelectedItems
+        For Each item As ListViewItem In items
             ids.Add(item.Tag)
         Next
         If ids.Count = 0 Then
@@ -801,13 +803,18 @@ Partial Public Class frmPageView
 
     Private Sub ViewDocument()
         ' The selected document's PDF in the document viewer, sized as the page box, with the
-        ' licence pair the scans read; the document's name is the file name an export proposes.
+        ' licence pair the scans read; the document's name with the PDF extension is the file
+        ' name an export proposes.
         If lvDoc.SelectedItems.Count = 0 Then Exit Sub
         Dim item As ListViewItem = lvDoc.SelectedItems(0)
         Dim pdf() As Byte = dataDoc.getPdfFile(CInt(item.Tag))
         If pdf Is Nothing Then Exit Sub
-        Using viewer As New CollectionHelper(0, zoneFct(), zoneFinDemo(), pdf, PictureBox1.Width, PictureBox1.Height, item.Text & ".pdf")
+        Using viewer As New CollectionHelper(0, zoneFct(), zoneFinDemo(), pdf, PictureBox1.Width, PictureBox1.Height, item.Text & DlgAnnotationParam.ReadResourceString(2051597242))
             viewer.ShowDialog(Me)
+            ' Removed in the viewer: removed from the project as its own Supprimer does.
+            If viewer.docRemoved Then
+                RemoveDocument(New ListViewItem() {item})
+            End If
         End Using
     End Sub
 
@@ -850,13 +857,14 @@ Partial Public Class frmPageView
 
     ''' <summary>
     ''' Ids of the selected pages in page order (row, then recto before verso); a cell without a
-    ''' page gives none. sides tells the columns they are in: 1 recto, 2 verso, 3 both.
+    ''' page gives none. sides tells the columns they are in: 1 recto, 2 verso, 3 both. columns
+    ''' keeps those of the side it names (1 or 2).
     ''' </summary>
-    Private Function getSelectedPages(Optional ByRef sides As Integer = 0) As ArrayList
+    Private Function getSelectedPages(Optional ByRef sides As Integer = 0, Optional ByVal columns As Integer = 3) As ArrayList
         Dim cells As New SortedList
         sides = 0
         For Each cell As DataGridViewCell In dgr1.SelectedCells
-            If Not IsDBNull(cell.Value) AndAlso CInt(cell.Value) > 0 Then
+            If (columns And (cell.ColumnIndex + 1)) <> 0 AndAlso Not IsDBNull(cell.Value) AndAlso CInt(cell.Value) > 0 Then
                 cells.Add(cell.RowIndex * dgr1.ColumnCount + cell.ColumnIndex, cell.Value)
                 sides = sides Or (cell.ColumnIndex + 1)
             End If
@@ -865,12 +873,12 @@ Partial Public Class frmPageView
     End Function
 
     ''' <summary>
-    ''' Takes the selected pages for a move; the marker then follows their side.
+    ''' Takes the selected pages for a move, each side's apart; the marker then follows their side.
     ''' </summary>
     Private Sub startMove()
         Dim sides As Integer
-        movedPages = getSelectedPages(sides)
-        selectProgresse = movedPages.Count > 0
+        selectProgresse = getSelectedPages(sides).Count > 0
+        movedPages = New ArrayList() {getSelectedPages(, 1), getSelectedPages(, 2)}
         dgr1.SelectedRectoVerso = sides
     End Sub
 

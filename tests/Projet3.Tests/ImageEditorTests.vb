@@ -403,6 +403,31 @@ Public Class ImageEditorTests
     End Sub
 
     <Fact>
+    Public Sub PlacedAnnotationChosenAgainOpensItsWindowOneAtATime()
+        Dim dlg As DlgImage = OpenEditor(MakePage())
+        Dim area As GdPicture.GdViewer = Viewer(dlg)
+        Dim middle As New Point(area.Width \ 2, area.Height \ 2)
+        Dim annotationWindows As Func(Of List(Of DlgAnnotationParam)) = Function() Application.OpenForms.OfType(Of DlgAnnotationParam)().ToList()
+        dlg.AnnotButton.PerformClick()
+        annotationWindows().Single().tbAnnot.Text = "PAID"
+
+        ' Left, then chosen again: its window opens on it.
+        MouseAt(area, "OnMouseDown", New Point(2, 2))
+        MouseAt(area, "OnMouseUp", New Point(2, 2))
+        Assert.Empty(annotationWindows())
+        MouseAt(area, "OnMouseDown", middle)
+        MouseAt(area, "OnMouseUp", middle)
+        Assert.Equal("PAID", annotationWindows().Single().tbAnnot.Text)
+
+        ' A second annotation, then a highlight: each closes the window open before.
+        dlg.AnnotButton.PerformClick()
+        Assert.Equal(dlg.AnnotButton.Text, annotationWindows().Single().tbAnnot.Text)
+        dlg.HighlightButton.PerformClick()
+        Assert.Empty(annotationWindows())
+        Assert.Single(Application.OpenForms.OfType(Of DlgHighlightParam)())
+    End Sub
+
+    <Fact>
     Public Sub HighlightWithItsColourIsInTheImage()
         Dim dlg As DlgImage = OpenEditor(MakePage())
         dlg.HighlightButton.PerformClick()

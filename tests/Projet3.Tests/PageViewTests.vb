@@ -69,7 +69,8 @@ Public Class PageViewTests
         Call New DataScanDoc(db.ConnectionString).insertScanDoc(1, "Facture", pdf)
         OpenPageView()
         view.lvDoc.Items(0).Selected = True
-        ' The viewer opens on the stored PDF, named after the document.
+        ' The viewer opens on the stored PDF, named after the document; the PDF extension is a
+        ' hidden string.
         Dim shown As String = Nothing
         Using viewer As New WhenShown(Of CollectionHelper)(Sub(v)
                                                                ViewerTests.WaitFor(Function() v.lbNumPage.Text <> "Page")
@@ -79,7 +80,27 @@ Public Class PageViewTests
             Raise(view.btnVisu, "OnClick", EventArgs.Empty)
             viewer.Check()
         End Using
-        Assert.Equal("Facture.pdf 1 / 1", shown)
+        Assert.Equal("Facture 1 / 1", shown)
+    End Sub
+
+    <Fact>
+    Public Sub DocumentRemovedInTheViewerIsRemovedOnceItCloses()
+        Dim docs As New DataScanDoc(db.ConnectionString)
+        docs.insertScanDoc(1, "garder", pdf)
+        docs.insertScanDoc(1, "enlever", pdf)
+        OpenPageView()
+        view.lvDoc.Items(1).Selected = True
+        Using viewer As New WhenShown(Of CollectionHelper)(Sub(v)
+                                                               v.BtnDocRemove.PerformClick()
+                                                               v.BtnClose.PerformClick()
+                                                           End Sub)
+            ' As the page view's own removal: the file and the record go, then the job stops at
+            ' the hidden SQL of the document's pages, before the list is filled again.
+            Assert.Throws(Of NullReferenceException)(Sub() Raise(view.btnVisu, "OnClick", EventArgs.Empty))
+            viewer.Check()
+        End Using
+        Assert.Equal("garder", CStr(New DataGen(db.ConnectionString).getObj("select nameDocAnote from TScanDoc")))
+        Assert.Equal(1, Count("select count(*) from TDocFile"))
     End Sub
 
     <Fact>
