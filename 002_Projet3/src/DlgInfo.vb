@@ -12,17 +12,11 @@ Public Class DlgInfo
     ''' </summary>
     Private infoMode As Integer
 
-    Public Sub New(ByVal message As String, ByVal mode As Integer)
-        InitializeComponent()
-        lbOut.Text = message
-        infoMode = mode
-    End Sub
-
     Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
         DataScanPageThumbnail.CloseForm(Me, 420, 499)
     End Sub
 
-    Private Sub AutoClose(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Deactivate
+    Private Sub AutoClose(ByVal sender As System.Object, ByVal e As System.EventArgs)
         ' In any other mode the dialog stays open until OK is clicked.
         If infoMode = 2 Then
             DataScanPageThumbnail.CloseForm(Me, 576, 535)

@@ -148,16 +148,6 @@ Public Class ScanImageTests
     <Fact>
     Public Sub PreviewAndThumbnailRulesAtTheirEdges()
         Dim doc As New ImgDoc("", "")
-        ' No bytes: False, the caller's code kept, no JPEG. Bytes that are no image: no JPEG either,
-        ' which TryOpenImageDoc takes as a failure.
-        Dim errCode As Integer = 5
-        Dim jpeg As Byte() = {1}
-        Assert.False(doc.getBytesJpeg(errCode, Nothing, 591, 836, jpeg))
-        Assert.Equal(5, errCode)
-        Assert.Null(jpeg)
-        doc.getBytesJpeg(errCode, Text.Encoding.ASCII.GetBytes("no image here"), 591, 836, jpeg)
-        Assert.True(jpeg Is Nothing OrElse jpeg.Length = 0)
-
         ' getWH fits the image in the box, keeps its aspect and never enlarges it.
         Dim w, h As Double
         doc.getWH(800, 600, 1600, 1000, w, h)

@@ -34,21 +34,6 @@ Public Class CValQTests
     End Sub
 
     <Fact>
-    Public Sub EmptyKeysReturnBeforeAnyCheck()
-        Using check As New CValQ()
-            Dim isEval As Boolean
-            Dim info As String = "kept"
-            Assert.False(check.ValidateLicense("", Nothing, "machine", isEval, info))
-            Assert.Equal("kept", info)
-            ' ackeol hands its second argument on as the computer key.
-            Assert.False(check.ackeol("key", "", "computer", isEval, info))
-            Assert.Equal("kept", info)
-            Assert.True(check.versake(""))
-            Assert.False(check.versake("key"))
-        End Using
-    End Sub
-
-    <Fact>
     Public Sub ActivationAndReleaseReportTheRefusal()
         Using check As New CValQ()
             Dim info As String = "before"

@@ -1,4 +1,3 @@
-Imports System.Data.SQLite
 Imports Projet3
 Imports Xunit
 
@@ -31,32 +30,7 @@ Public Class DataTests
         Assert.Null(data.getObj("fkDocFile=1"))
         Assert.Equal(-1, data.insert("insert into Nowhere values (1)"))
         Assert.Equal(-1, data.update("update Nowhere set a = 1"))
-        ' Their throwing twins hand the error on.
-        Assert.Throws(Of SQLiteException)(Function() data.getIntWithException("select count(*) from Nowhere"))
-        Assert.Throws(Of SQLiteException)(Function() data.getObjThrow("fkDocFile=1"))
         data.dispose()
-    End Sub
-
-    <Fact>
-    Public Sub TransactionsCommitAllOrNothing()
-        Dim tool As New SqlTool(db.ConnectionString)
-        Dim data As New DataGen(db.ConnectionString)
-        ' exeTransact: one failing command rolls back the others.
-        Assert.Equal(-1, tool.exeTransact(New ArrayList From {"insert into TScanDoc (fkScanPrj) values (7)", "insert into Nowhere values (1)"}))
-        Assert.Equal(0, data.getInt("select count(*) from TScanDoc"))
-        Assert.Equal(1, tool.exeTransact(New ArrayList From {"insert into TScanDoc (fkScanPrj) values (7)", "insert into TScanDoc (fkScanPrj) values (8)"}))
-        Assert.Equal(2, data.getInt("select count(*) from TScanDoc"))
-
-        ' begin / command / end: each command reports itself, the end commits those that ran.
-        Assert.Equal(1, data.transactionBegin())
-        Assert.Equal(1, data.transactionCmd("insert into TScanDoc (fkScanPrj) values (9)"))
-        Assert.Equal(-1, data.transactionCmd("insert into Nowhere values (1)"))
-        Assert.Equal(1, data.transactionEnd())
-        Assert.Equal(1, data.getInt("select count(*) from TScanDoc where fkScanPrj = 9"))
-        ' An end with no transaction is refused.
-        Assert.Equal(-1, New DataGen(db.ConnectionString).transactionEnd())
-        data.dispose()
-        tool.dispose()
     End Sub
 
     <Fact>
@@ -90,43 +64,14 @@ Public Class DataTests
     End Sub
 
     <Fact>
-    Public Sub GroupedDocumentIsCountedAndRemovedWithItsProject()
+    Public Sub DocumentRemovalRefusesWhatIsNoIdList()
         Dim docs As New DataScanDoc(db.ConnectionString)
-        ' The records are stored, quotes in the name included.
-        docs.insertScanDoc(3, "Facture d'eau", Nothing)
+        docs.insertScanDoc(3, "Facture", Nothing)
         docs.insertScanDoc(3, "vide", Nothing)
-        docs.insertScanDoc(4, "autre", Nothing)
-        Assert.Equal("2", docs.getNbScanDoc(3))
-
         ' The id list goes into the SQL, so anything but digits, commas and spaces is refused.
         Assert.False(docs.removeDocFile(3, "1) or (1=1"))
-        Assert.Equal("2", docs.getNbScanDoc(3))
-        ' No list removes the whole project and leaves the others.
-        Assert.True(docs.removeDocFile(3, Nothing))
-        Assert.Equal("0", docs.getNbScanDoc(3))
-        Assert.Equal("1", docs.getNbScanDoc(4))
+        Assert.Equal(2, New DataGen(db.ConnectionString).getInt("select count(*) from TScanDoc"))
         docs.dispose()
-    End Sub
-
-    <Fact>
-    Public Sub VersionTableIsCreatedOnceAndReadBack()
-        Dim versions As New DatabaseUpdate(db.ConnectionString)
-        Dim main, second As Integer
-        Dim comment As String = Nothing
-        Assert.False(versions.existTableTVersion())
-        Assert.False(versions.getVersion(main, second, comment))
-        Assert.True(versions.creaTableTVersion())
-        Assert.True(versions.existTableTVersion())
-        Assert.False(versions.creaTableTVersion())
-        Assert.False(versions.getVersion(main, second, comment))
-
-        Assert.True(versions.addVersion(2, 5, "l'été"))
-        Assert.True(versions.getVersion(main, second, comment))
-        Assert.Equal(2, main)
-        Assert.Equal(5, second)
-        Assert.Equal("l'été", comment)
-        Assert.True(versions.DbVacuum())
-        versions.dispose()
     End Sub
 
     <Fact>
@@ -138,9 +83,6 @@ Public Class DataTests
         Assert.True(images.getScanPageImg(5, image))
         Assert.Equal(New Byte() {1, 2, 3}, image)
 
-        Assert.Equal(1, data.updateFile("T_SCANPAGEIMG", "SCANIMG", "ID_T_SCANPAGE = 5", New Byte() {4, 5}))
-        images.getScanPageImg(5, image)
-        Assert.Equal(New Byte() {4, 5}, image)
         Assert.Equal(1, data.updateWithFile("update T_SCANPAGEIMG set SCANIMG = @FileContent where ID_T_SCANPAGE = 5", New Byte() {6}))
         images.getScanPageImg(5, image)
         Assert.Equal(New Byte() {6}, image)

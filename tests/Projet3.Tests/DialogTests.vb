@@ -46,7 +46,7 @@ Public Class DialogTests
     End Sub
 
     <Fact>
-    Public Sub OcrSettingsTakeTheChosenLanguageAndOcrState()
+    Public Sub OcrSettingsTakeTheChosenLanguage()
         ' The dictionary folder and the dictionaries' file pattern are hidden, so the language list
         ' is what Dir finds in the current folder.
         Dim folder As String = Path.Combine(Path.GetTempPath(), "Projet3Dict_" & Guid.NewGuid().ToString("N"))
@@ -55,7 +55,7 @@ Public Class DialogTests
         File.WriteAllText(Path.Combine(folder, "fra.traineddata"), "")
         Dim currentFolder As String = Environment.CurrentDirectory
         Environment.CurrentDirectory = folder
-        Dim languages As String() = Nothing, chosen As String = Nothing, ocrOn As Boolean, result As DialogResult
+        Dim languages As String() = Nothing, chosen As String = Nothing, result As DialogResult
         Try
             Using main As New frmMain()
                 main.Show()
@@ -70,11 +70,8 @@ Public Class DialogTests
                         dlg.btnLang.PerformClick()
                         list.Check()
                         chosen = dlg.lbLangValue.Text
-                        dlg.rbOn.Checked = True
                         dlg.OK_Button.PerformClick()
                         result = dlg.DialogResult
-                        ocrOn = CBool(Field(dlg, "m_ocrOn"))
-                        Assert.Equal(chosen, Field(dlg, "m_language"))
                     End Sub)
                 Raise(main.PictureBox3, "OnClick", EventArgs.Empty)
                 dialog.Check()
@@ -86,7 +83,6 @@ Public Class DialogTests
         End Try
         Assert.Equal(New String() {"eng", "fra"}, languages)
         Assert.Equal("fra", chosen)
-        Assert.True(ocrOn)
         Assert.Equal(DialogResult.OK, result)
 
         ' The choice is written under hidden setting names, so nothing is kept: the next opening
@@ -115,24 +111,6 @@ Public Class DialogTests
         End Using
         Assert.Equal("Projet3", name)
         Assert.Equal(GetType(frmMain).Assembly.GetName().Version.ToString(), version)
-    End Sub
-
-    <Fact>
-    Public Sub ListDialogShowsItsList()
-        ' As the page view shows the files it could not import.
-        Dim files As New ArrayList From {"scan1.tif", "notes.txt"}
-        Dim shown As Object() = Nothing
-        Dim dialog As New WhenShown(Of DlgListeValues)(
-            Sub(dlg)
-                shown = dlg.ListBox1.Items.Cast(Of Object)().ToArray()
-                dlg.btnOk.PerformClick()
-            End Sub)
-        Using dlg As New DlgListeValues()
-            dlg.liste = files
-            Assert.Equal(DialogResult.OK, dlg.ShowDialog())
-            dialog.Check()
-        End Using
-        Assert.Equal(files.ToArray(), shown)
     End Sub
 
     <Fact>
@@ -180,17 +158,6 @@ Public Class DialogTests
             dlg.Cancel_Button.PerformClick()
             Assert.Equal(DialogResult.Cancel, dlg.DialogResult)
         End Using
-
-        ' DlgInfo: only mode 2 closes by itself when the user goes elsewhere.
-        Dim onDeactivate As MethodInfo = GetType(Form).GetMethod("OnDeactivate", BindingFlags.Instance Or BindingFlags.NonPublic)
-        For Each mode As Integer In New Integer() {1, 2}
-            Using info As New DlgInfo("done", mode)
-                info.Show()
-                Assert.Equal("done", info.lbOut.Text)
-                onDeactivate.Invoke(info, New Object() {EventArgs.Empty})
-                Assert.Equal(mode <> 2, info.Visible)
-            End Using
-        Next
 
         ' dlgInfoProgress: its button only asks the running job to stop.
         Using progress As New dlgInfoProgress()

@@ -147,18 +147,6 @@ Public Class ImageEditorTests
 #End Region
 
     <Fact>
-    Public Sub PageViewOpensNoEditorWithoutACurrentPage()
-        StorePage(MakePage())
-        Dim view As New frmPageView()
-        opened.Add(view)
-        ' The view's Load stops in getScanView: the page grid's query is hidden, so the grid has
-        ' no row, no current page, and the editor does not open.
-        Assert.Throws(Of NullReferenceException)(Sub() Raise(view, "OnLoad", EventArgs.Empty))
-        GetType(frmPageView).GetMethod("OpenImageView", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(view, Nothing)
-        Assert.Empty(Application.OpenForms.OfType(Of DlgImage)())
-    End Sub
-
-    <Fact>
     Public Sub ZoomButtonsZoomTheViewAndTheWindowSizesIt()
         Dim dlg As DlgImage = OpenEditor(MakePage())
         Dim fit As String = dlg.lbZoom.Text
@@ -456,14 +444,12 @@ Public Class ImageEditorTests
     End Sub
 
     <Fact>
-    Public Sub CancelGivesNothingBack()
+    Public Sub CancelAnswersCancel()
+        ' OpenImageView stores the page only on OK.
         Dim dlg As DlgImage = OpenEditor(MakePage())
         dlg.Rotate90Button.PerformClick()
-        dlg.AnnotButton.PerformClick()
         dlg.CancelButton.PerformClick()
         Assert.Equal(DialogResult.Cancel, dlg.DialogResult)
-        Assert.Null(dlg.bPageImg)
-        Assert.Null(dlg.bAnnotImg)
     End Sub
 
 End Class

@@ -126,7 +126,7 @@ Public Class MainWindowTests
         Assert.NotNull(GlobalState.CurrentThumbnail.dt)
         ' Closing the viewer releases its data.
         view.Dispose()
-        Assert.True(view.IsDisposed)
+        Assert.Null(GlobalState.CurrentThumbnail.dt)
     End Sub
 
     <Fact>

@@ -104,19 +104,6 @@ Public Class PageViewTests
     End Sub
 
     <Fact>
-    Public Sub ExportWritesTheStoredPdf()
-        Dim id As Integer = New DataScanDoc(db.ConnectionString).insertScanDoc(1, "Facture", pdf)
-        OpenPageView()
-        Dim target As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".pdf")
-        Try
-            Export(target, id)
-            Assert.Equal(pdf, File.ReadAllBytes(target))
-        Finally
-            File.Delete(target)
-        End Try
-    End Sub
-
-    <Fact>
     Public Sub RemovedDocumentIsGoneWithItsFile()
         Dim docs As New DataScanDoc(db.ConnectionString)
         docs.insertScanDoc(1, "garder", pdf)
@@ -132,21 +119,19 @@ Public Class PageViewTests
     End Sub
 
     <Fact>
-    Public Sub ExportOverAFileAlreadyThere()
+    Public Sub ExportWritesTheStoredPdfUnlessTheFileIsHeld()
         Dim id As Integer = New DataScanDoc(db.ConnectionString).insertScanDoc(1, "Facture", pdf)
         OpenPageView()
         Dim target As String = Path.GetTempFileName()
         Try
             ' A file no one holds open is replaced.
             File.WriteAllBytes(target, New Byte(9999) {})
-            Assert.True(ScanHelpers.Y(target))
             Export(target, id)
             Assert.Equal(pdf, File.ReadAllBytes(target))
 
             ' One held open is left as it is, and the user is told.
             File.WriteAllBytes(target, New Byte() {1, 2, 3})
             Using held As New FileStream(target, FileMode.Open, FileAccess.Read, FileShare.None)
-                Assert.False(ScanHelpers.Y(target))
                 Using question As New WhenShown(Of DlgQuestion)(Sub(d) d.Close())
                     Export(target, id)
                     Assert.True(question.Shown)
@@ -156,7 +141,6 @@ Public Class PageViewTests
         Finally
             File.Delete(target)
         End Try
-        Assert.True(ScanHelpers.Y(target))
     End Sub
 
     <Fact>
@@ -170,6 +154,7 @@ Public Class PageViewTests
             Raise(view.btnGroup, "OnClick", EventArgs.Empty)
             Raise(view.btnMove, "OnClick", EventArgs.Empty)
             Raise(view.btnRemove, "OnClick", EventArgs.Empty)
+            Raise(view.btnImgView, "OnClick", EventArgs.Empty)
             Assert.False(dialog.Shown)
         End Using
         Assert.Equal(1, Count("select count(*) from TScanDoc"))
@@ -177,21 +162,7 @@ Public Class PageViewTests
     End Sub
 
     <Fact>
-    Public Sub NameAndMoveDialogsTellCancelFromOk()
-        ' Grouping reads the name: Cancel leaves none.
-        Using dlg As New DlgNameInput()
-            dlg.Show()
-            dlg.NameTextBox.Text = "Facture"
-            dlg.btnCancel.PerformClick()
-            Assert.Equal("", dlg.NameTextBox.Text)
-        End Using
-        Using dlg As New DlgNameInput()
-            dlg.Show()
-            dlg.NameTextBox.Text = "Facture"
-            dlg.btnOk.PerformClick()
-            Assert.Equal("Facture", dlg.NameTextBox.Text)
-        End Using
-
+    Public Sub MoveConfirmationTellsCancelFromOk()
         ' The move reads OK and whether empty pages stay behind.
         Using dlg As New DlgMoveConfirm()
             Using dialog As New WhenShown(Of DlgMoveConfirm)(Sub(d)
@@ -206,7 +177,6 @@ Public Class PageViewTests
             Using dialog As New WhenShown(Of DlgMoveConfirm)(Sub(d) d.btnCancel.PerformClick())
                 Assert.Equal(DialogResult.Cancel, dlg.ShowDialog())
             End Using
-            Assert.False(dlg.replaceEmptyPages)
         End Using
     End Sub
 

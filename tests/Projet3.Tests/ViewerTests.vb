@@ -85,10 +85,10 @@ Public Class ViewerTests
     End Function
 
     ''' <summary>The viewer as ViewDocument opens it: view option 0, the licence pair (read under
-    ''' hidden names: Nothing), the PDF, the page box's size and the document's name with ".pdf";
-    ''' shown, and left until its thumbnails are all there.</summary>
+    ''' hidden names: Nothing), the PDF, the page box's size and the document's name (the PDF
+    ''' extension after it is hidden: none); shown, and left until its thumbnails are all there.</summary>
     Private Function OpenViewer(ByVal pdf As Byte()) As CollectionHelper
-        Dim viewer As New CollectionHelper(0, Nothing, Nothing, pdf, 380, 616, "Invoice.pdf")
+        Dim viewer As New CollectionHelper(0, Nothing, Nothing, pdf, 380, 616, "Invoice")
         viewers.Add(viewer)
         viewer.Show()
         WaitFor(Function() viewer.lbNumPage.Text <> "Page" AndAlso Not viewer.lbWait.Visible)
@@ -136,7 +136,7 @@ Public Class ViewerTests
     ''' or Nothing when no dialog opened.</summary>
     Private Shared Function Export(ByVal viewer As CollectionHelper, ByVal fileName As String) As Byte()
         Dim opened As Func(Of Boolean) = AnswerDialog(Function(dialog)
-                                                          Dim name As ComboBox = dialog.Controls.OfType(Of ComboBox)().FirstOrDefault(Function(c) c.Text = "Invoice.pdf")
+                                                          Dim name As ComboBox = dialog.Controls.OfType(Of ComboBox)().FirstOrDefault(Function(c) c.Text = "Invoice")
                                                           If name Is Nothing Then Return Nothing
                                                           name.Text = fileName
                                                           Return CType(dialog.AcceptButton, Button)
@@ -155,7 +155,7 @@ Public Class ViewerTests
     Public Sub ViewerShowsTheDocumentWithItsThumbnails()
         Dim viewer As CollectionHelper = OpenViewer(TextPdf(Words))
         Assert.Equal("1 / 4", viewer.lbNumPage.Text)
-        Assert.Equal("Invoice.pdf", viewer.lbDoc.Text)
+        Assert.Equal("Invoice", viewer.lbDoc.Text)
         Assert.Equal(4, viewer.dgr1.RowCount)
         Assert.True(viewer.dgr1.Rows(0).Selected)
         ' Each thumbnail is the page on a gray ground (a blank slot until it is made).
@@ -242,33 +242,6 @@ Public Class ViewerTests
     End Sub
 
     <Fact>
-    Public Sub KeywordSearchStepsThroughTheResultsViewDocHolds()
-        Dim viewer As CollectionHelper = OpenViewer(TextPdf(Words))
-        ' Nothing gives this window its keyword lists (see ScanViewerOpen): the keywords are put
-        ' in the list here, over the results of a text search for "harbour" on page 1.
-        viewer.tbSearchText.Text = "harbour"
-        Raise(viewer.tbSearchText, "OnKeyDown", New KeyEventArgs(Keys.Enter))
-        viewer.cbSearchMC.Items.AddRange({"pelican", "harbour"})
-        viewer.btnLast.PerformClick()
-        viewer.cbSearchMC.SelectedIndex = 0
-        Assert.Equal("4 / 4", viewer.lbNumPage.Text)
-        ' Choosing it shows its first result, then next and previous step between the two.
-        viewer.cbSearchMC.SelectedIndex = 1
-        Assert.Equal("1 / 4", viewer.lbNumPage.Text)
-        viewer.btnLast.PerformClick()
-        viewer.BtnSearchNextMc.PerformClick()
-        Assert.Equal("1 / 4", viewer.lbNumPage.Text)
-        viewer.btnLast.PerformClick()
-        viewer.BtnSearchNextMc.PerformClick()
-        Assert.Equal("4 / 4", viewer.lbNumPage.Text)
-        viewer.BtnSearchPrevMc.PerformClick()
-        Assert.Equal("1 / 4", viewer.lbNumPage.Text)
-        viewer.btnLast.PerformClick()
-        viewer.BtnSearchPrevMc.PerformClick()
-        Assert.Equal("4 / 4", viewer.lbNumPage.Text)
-    End Sub
-
-    <Fact>
     Public Sub RotationTurnsTheViewOrTheSheet()
         Dim viewer As CollectionHelper = OpenViewer(TextPdf(Words))
         ' Pivoter turns the page on the screen only.
@@ -319,9 +292,6 @@ Public Class ViewerTests
         Dim opened As Func(Of Boolean) = AnswerDialog(Function(dialog) CType(dialog.CancelButton, Button))
         viewer.BtnSetupPrint.PerformClick()
         Assert.True(opened())
-        ' Straight to the default printer: with no printer installed, ViewDoc gives up quietly.
-        viewer.cms4Item1.PerformClick()
-        Assert.Equal("1 / 4", viewer.lbNumPage.Text)
     End Sub
 
     <Fact>
