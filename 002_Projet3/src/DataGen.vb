@@ -31,7 +31,7 @@ Public Class DataGen
 
     ''' <summary>
     ''' The tool is built once, from the connection string current at first use. A later
-    ''' setConnection changes only Dc, not a tool that already exists.
+    ''' setConnection also points a tool that already exists at the new connection.
     ''' </summary>
     Private ReadOnly Property mySqlTool() As SqlTool
         Get
@@ -44,6 +44,7 @@ Public Class DataGen
 
     Public Sub setConnection(ByVal ConnectionString As String)
         Dc = ConnectionString
+        If Not IsNothing(sqlTool) Then sqlTool.ConnectionString = ConnectionString
     End Sub
 
     Public Function getTable(ByVal dtName As String, ByVal sqlCommand As String) As DataTable
@@ -150,10 +151,10 @@ Public Class DataGen
 
         Try
 
-            insertAddedRows = CInt(mySqlTool.exeInsert(dtName, dbTableName, dt, withId))
-            ' AcceptChanges runs on the cached table named dtName, not on dt. If dtName isn't
-            ' cached, this returns -1 even though the insert has already run.
-            myDs.Tables(dtName).AcceptChanges()
+            ' The rows of dt are accepted once they are written, so they are not inserted again.
+            If Not mySqlTool.exeInsert(dtName, dbTableName, dt, withId) Then Return -1
+            dt.AcceptChanges()
+            Return 1
 
         Catch ex As Exception
             Return -1
@@ -166,7 +167,7 @@ Public Class DataGen
         Try
 
             exeInTransaction = mySqlTool.exeTransact(TCommand)
-            myDs.Tables(dtName).AcceptChanges()
+            If exeInTransaction <> -1 Then myDs.Tables(dtName)?.AcceptChanges()
 
         Catch ex As Exception
             Return -1
@@ -262,11 +263,10 @@ Public Class DataGen
 
         Try
 
-            ' AcceptChanges runs on both branches. After a failed save the pending changes are no
-            ' longer tracked, so they can't be retried or rejected.
+            ' After a failed save the pending changes stay tracked, so they can be retried or
+            ' rejected.
             If mySqlTool.vdbUpdateDatasetSpeed(myDs, dtName) = -1 Then
 
-                myDs.Tables(dtName).AcceptChanges()
                 Return -1
             Else
                 myDs.Tables(dtName).AcceptChanges()
@@ -281,20 +281,19 @@ Public Class DataGen
     End Function
 
     ''' <summary>
-    ''' Both branches make the same call and ignore its result. A return of 1 means only that
-    ''' nothing threw.
+    ''' Both branches make the same call. A failed save returns -1 and leaves the changes pending.
     ''' </summary>
     Public Function UpdateChange(ByVal dtName As String, ByVal withSetDtId As Boolean) As Integer
 
         Try
             If withSetDtId Then
 
-                mySqlTool.vdbUpdateDatasetSpeed(myDs, dtName)
+                If mySqlTool.vdbUpdateDatasetSpeed(myDs, dtName) = -1 Then Return -1
 
             Else
 
 
-                mySqlTool.vdbUpdateDatasetSpeed(myDs, dtName)
+                If mySqlTool.vdbUpdateDatasetSpeed(myDs, dtName) = -1 Then Return -1
             End If
 
             myDs.Tables(dtName).AcceptChanges()
@@ -311,7 +310,7 @@ Public Class DataGen
 
         Try
 
-            mySqlTool.vdbUpdateDataset(myDs, dtName)
+            If mySqlTool.vdbUpdateDataset(myDs, dtName) = -1 Then Return -1
 
             myDs.Tables(dtName).AcceptChanges()
             Return 1

@@ -20,6 +20,7 @@ Public Class DataRsx
 
    Public Sub setFormName(ByVal formName As String)
       Me.myResourceMngr = New ResourceManager(Me.baseName & "." & formName, Me.resourceAssembly)
+      Me.myResourceMngr.IgnoreCase = True
    End Sub
 
 #End Region

@@ -99,8 +99,13 @@ Public Class DataScanDoc
         sql.Append(" (fkDocFile, objtypeDB, objFile)")
         sql.Append(" values (" & indexInsertedRow)
         sql.Append(", 1, @FileContent)")
-        ' The bytes go through the @FileContent parameter, not into the SQL text.
+        ' The bytes go through the @FileContent parameter, not into the SQL text. A record whose
+        ' file could not be stored is removed again and -1 returned.
         Dim nrow As Integer = av.insertWithFile(sql.ToString(), ScanFile)
+        If nrow = -1 Then
+            removeDocFile(-1, CStr(indexInsertedRow))
+            Return -1
+        End If
 
         Return indexInsertedRow ' return id
 
@@ -109,8 +114,10 @@ Public Class DataScanDoc
 #Region "Remove Doc"
     Public Function removeDocFile(ByVal idTScanProjet As Integer, ByVal sListIdTScanDoc As String) As Boolean
         ' The id list is pasted into the IN clause, so it must hold only digits, commas and
-        ' spaces; Nothing passes and selects the whole project.
+        ' spaces; Nothing passes and selects the whole project, and with no project either
+        ' nothing is removed.
         If IsIdList(sListIdTScanDoc) = False Then Return False
+        If IsNothing(sListIdTScanDoc) And idTScanProjet = -1 Then Return False
 
         Dim sql As New StringBuilder
         sql.Append("delete from TDocFile")

@@ -961,7 +961,7 @@ Public Class DataScanPage
                         dt.Rows(i)(ScanHelpers.DecryptLookupString(987059807)) = indViewInsert + cpt
                         cpt = cpt + 1
                     ElseIf i + 1 >= indViewInsert Then
-                        If i + 1 > alIndView(nbSelected - 1) Then
+                        If i + 1 > alIndView(alIndView.Count - 1) Then
                             dt.Rows(i)(ScanHelpers.DecryptLookupString(987059807)) = dt.Rows(i)(ScanHelpers.DecryptLookupString(987059807)) + nbMove
                         End If
                     End If

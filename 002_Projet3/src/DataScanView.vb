@@ -154,12 +154,13 @@ Public Class DataScanView
 
             While idxPage < alIdTScanPage.Count
 
-                tmp = Table.Rows.IndexOf(Table.Select(ScanHelpers.DecryptLookupString(987059720) & alIdTScanPage(idxPage))(0))
+                tmp = Table.Rows.IndexOf(Table.Select(ScanHelpers.DecryptLookupString(987059720) & alIdTScanPage(idxPage)).FirstOrDefault())
 
                 ' -1 means no row found yet, so the first match is always taken and later
                 ' matches replace it only when smaller. For identifiers at rows 5, 2 and 7 the
-                ' result is 2. An empty list returns -1.
-                If tmp < retval Or retval = -1 Then
+                ' result is 2. An identifier that matches no row is passed over, and an empty
+                ' list returns -1.
+                If tmp <> -1 And (tmp < retval Or retval = -1) Then
 
                     retval = tmp
 
@@ -170,8 +171,7 @@ Public Class DataScanView
             End While
 
         Catch ex As Exception
-            ' Any exception returns -1 and discards a minimum found so far. This includes an
-            ' identifier that matches no row, where indexing the empty Select result throws.
+            ' Any exception returns -1 and discards a minimum found so far.
             retval = -1
 
         End Try

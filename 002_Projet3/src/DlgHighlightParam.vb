@@ -81,6 +81,7 @@ Partial Public Class DlgHighlightParam
             ' The fore colour is picked against the new back colour so the caption stays readable.
             Me.btnAnnotBackColor.ForeColor = GlobalState.GetContrastingColor(last_BackColor)
         End If
+        oColorDialog.Dispose()
 
     End Sub
     '--------------------------------------------------------------------------------------

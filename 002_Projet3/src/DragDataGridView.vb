@@ -83,8 +83,9 @@ Public Class DragDataGridView : Inherits System.Windows.Forms.DataGridView
 
         If e.KeyCode = Keys.Right Then
 
-            ' Excludes the last row so that RowIndex + 1 is always a valid row.
-            If Me.CurrentCell.RowIndex >= 0 And Me.CurrentCell.RowIndex < Me.Rows.Count - 1 Then
+            ' Excludes the last row so that RowIndex + 1 is always a valid row, and a grid with no
+            ' current cell.
+            If Not IsNothing(Me.CurrentCell) AndAlso (Me.CurrentCell.RowIndex >= 0 And Me.CurrentCell.RowIndex < Me.Rows.Count - 1) Then
 
                 'method : move the current cell to the next row
                 colName = Me.Columns(Me.CurrentCell.ColumnIndex).Name
@@ -115,8 +116,9 @@ Public Class DragDataGridView : Inherits System.Windows.Forms.DataGridView
 
         ElseIf e.KeyCode = Keys.Left Then
 
-            ' Excludes row 0 so that RowIndex - 1 is always a valid row.
-            If Me.CurrentCell.RowIndex > 0 Then
+            ' Excludes row 0 so that RowIndex - 1 is always a valid row, and a grid with no
+            ' current cell.
+            If Not IsNothing(Me.CurrentCell) AndAlso Me.CurrentCell.RowIndex > 0 Then
 
                 'method : move the current cell to the previous row
                 colName = Me.Columns(Me.CurrentCell.ColumnIndex).Name
@@ -141,10 +143,10 @@ Public Class DragDataGridView : Inherits System.Windows.Forms.DataGridView
 
             End If
 
-        ElseIf e.KeyCode = Keys.ShiftKey And Not SelectProperty Then
+        ElseIf e.KeyCode = Keys.ShiftKey And Not SelectProperty And Not IsNothing(Me.CurrentCell) Then
 
-            ' The anchor is taken on the first Shift KeyDown only. SelectProperty stops key
-            ' auto-repeat from moving the anchor.
+            ' The anchor is taken on the first Shift KeyDown only, on a grid with a current cell.
+            ' SelectProperty stops key auto-repeat from moving the anchor.
             iCurOVer = Me.CurrentCell.RowIndex
             iCurOVer_Column = Me.CurrentCell.ColumnIndex
             iLastCurOver = iCurOVer
@@ -323,12 +325,12 @@ Public Class DragDataGridView : Inherits System.Windows.Forms.DataGridView
         If e.Button = MouseButtons.Left And Me.SelectedToDrag Or Me.CursorInsertbyDef Then
 
 
-            ' Half a row height is subtracted from e.Y, and the result is compared with the
-            ' control's Location. With a 40-pixel row template and Location.Y of 0, scrolling
-            ' up starts when e.Y is 10 or less. It never starts while row 0 is the first one
-            ' displayed.
+            ' Half a row height is subtracted from e.Y, and the result is compared with the top
+            ' of the client area, where e.Y is measured from. With a 40-pixel row template,
+            ' scrolling up starts when e.Y is 10 or less. It never starts while row 0 is the
+            ' first one displayed.
             Dim Cursor_LocationY As Double = e.Y - Me.RowTemplate.Height / 2
-            Dim topPoint As Point = New Point(Me.Location.X, Me.Location.Y)
+            Dim topPoint As Point = Me.ClientRectangle.Location
 
 
             'RowUpScroll
@@ -342,10 +344,10 @@ Public Class DragDataGridView : Inherits System.Windows.Forms.DataGridView
                 'RowDownScroll
 
                 Dim Cursor_Location_Y As Double = e.Y + Me.RowTemplate.Height / 2
-                Dim bottomPoint As Point = New Point(Me.Location.X + Me.Width, Me.Location.Y + Me.Height)
+                Dim bottomPoint As Point = New Point(Me.ClientRectangle.Right, Me.ClientRectangle.Bottom)
 
-                ' Scrolling down stops once the last row is fully visible. With Location.Y 0
-                ' and Height 300, it starts when e.Y is 270 or more.
+                ' Scrolling down stops once the last row is fully visible. With a client area
+                ' 300 high, it starts when e.Y is 270 or more.
                 If Cursor_Location_Y >= bottomPoint.Y - 10 And Not Me.IsLastRowFullyDisplayed() Then
 
                     'ScrollingDown
@@ -638,6 +640,9 @@ Public Class DragDataGridView : Inherits System.Windows.Forms.DataGridView
             ' because the grid must not be changed from the worker thread.
             Threading.Thread.Sleep(600)
 
+            ' A worker cancelled while it slept ends here, so that a new one scrolls alone.
+            If CType(sender, System.ComponentModel.BackgroundWorker).CancellationPending Then Exit Do
+
             Me.Invoke(scroll_Dgv, New Object() {Me.ScrollUpDown})
 
         Loop
@@ -662,7 +667,7 @@ Public Class DragDataGridView : Inherits System.Windows.Forms.DataGridView
         ElseIf moveUpDown = 2 Then
 
             'dgv scroll Down
-            If Me.FirstDisplayedScrollingRowIndex < Me.RowCount Then
+            If Me.FirstDisplayedScrollingRowIndex < Me.RowCount - 1 Then
 
                 Me.FirstDisplayedScrollingRowIndex += 1
 
@@ -850,9 +855,13 @@ Public Class DragDataGridView : Inherits System.Windows.Forms.DataGridView
 
                             'Background of the cell
                             If CBool(Me.Rows(e.RowIndex).Cells(e.ColumnIndex).Selected And Not GlobalState.ProcessingFlag) Then
-                                e.Graphics.FillRectangle(New SolidBrush(Color.FromArgb(220, 220, 100)), e.CellBounds)
+                                Using brush As New SolidBrush(Color.FromArgb(220, 220, 100))
+                                    e.Graphics.FillRectangle(brush, e.CellBounds)
+                                End Using
                             Else
-                                e.Graphics.FillRectangle(New SolidBrush(e.CellStyle.BackColor), e.CellBounds)
+                                Using brush As New SolidBrush(e.CellStyle.BackColor)
+                                    e.Graphics.FillRectangle(brush, e.CellBounds)
+                                End Using
                             End If
 
                             'Grid lines
@@ -883,7 +892,8 @@ Public Class DragDataGridView : Inherits System.Windows.Forms.DataGridView
 
                                         ms = New MemoryStream(GlobalState.PageBuffer)
 
-                                        GlobalState.CurrentImage = Nothing
+                                        ' The thumbnail of the last cell painted is released first.
+                                        If Not IsNothing(GlobalState.CurrentImage) Then GlobalState.CurrentImage.Dispose()
                                         GlobalState.CurrentImage = Image.FromStream(ms)
 
                                         ' The image area is inset 10 pixels at the top and 10
@@ -956,7 +966,10 @@ Public Class DragDataGridView : Inherits System.Windows.Forms.DataGridView
         ' the cell painting event.
         g = Me.CreateGraphics()
 
-        g.FillRectangle(New SolidBrush(CType(GlobalState.ReadSetting(ScanHelpers.DecryptLookupString(987059827), DlgAnnotationParam.ReadResourceString(2051597064), ScanHelpers.DecryptLookupString(987059836)), Color)), rectn)
+        Using brush As New SolidBrush(CType(GlobalState.ReadSetting(ScanHelpers.DecryptLookupString(987059827), DlgAnnotationParam.ReadResourceString(2051597064), ScanHelpers.DecryptLookupString(987059836)), Color))
+            g.FillRectangle(brush, rectn)
+        End Using
+        g.Dispose()
 
     End Sub
 

@@ -73,7 +73,7 @@ Public Class FPickImage
                 ' This draws the frame again to erase it before the copy, so the dashed outline
                 ' does not end up in the bitmap.
                 ControlPaint.DrawReversibleFrame(rectangle, Me.BackColor, FrameStyle.Dashed)
-                Dim g As Graphics = Me.CreateGraphics()
+                Dim g As Graphics
                 vBitmap = New Bitmap(rectangle.Width, rectangle.Height)
                 g = Graphics.FromImage(vBitmap)
                 g.CopyFromScreen(rectangle.X, rectangle.Y, 0, 0, New Size(rectangle.Width, rectangle.Height))

@@ -12,9 +12,9 @@ Public Class SpinUpDownTextBox
 
     Public ReadOnly Property Displayed() As Double
         Get
-            ' Dots become the current UI culture's currency decimal separator before CDbl, so
-            ' "1.5" parses where the comma is the separator. Empty text makes CDbl throw.
-            Return CDbl(Text.Replace(".", System.Globalization.CultureInfo.CurrentUICulture.NumberFormat.CurrencyDecimalSeparator))
+            ' Dots become the decimal separator of the culture CDbl parses with, so "1.5" parses
+            ' where the comma is the separator. Empty text makes CDbl throw.
+            Return CDbl(Text.Replace(".", System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator))
         End Get
     End Property
 

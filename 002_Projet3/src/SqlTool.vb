@@ -719,7 +719,9 @@ Public Class SqlTool
     Public Function beginTransact() As Integer
 
         ' oBeginConnection is held across calls. exeInTransact runs on it and endTransact
-        ' commits. After a commit it stays open until dispose.
+        ' commits. After a commit it stays open until dispose or the next beginTransact, which
+        ' closes it first.
+        CloseConnection(oBeginConnection)
         oBeginConnection = OpenConnection()
 
         Try
@@ -786,8 +788,10 @@ Public Class SqlTool
     Public Function exeOpenConnection() As Boolean
 
         Try
-            ' This replaces the same oConnection the adapter and the RowUpdated handler use.
-            ' After this call, last_insert_rowid is read on the new connection.
+            ' This replaces the same oConnection the adapter and the RowUpdated handler use, after
+            ' closing the one before. After this call, last_insert_rowid is read on the new
+            ' connection.
+            If Not oConnection Is Nothing Then oConnection.Close()
             oConnection = New System.Data.SQLite.SQLiteConnection(ConnectionString)
             oConnection.Open()
             Return True
@@ -828,6 +832,7 @@ Public Class SqlTool
             CmaC = New System.Data.SQLite.SQLiteCommand(commandLine, oConnection)
 
             exeQuery = CmaC.ExecuteNonQuery()
+            CmaC.Dispose()
         Catch emyExc As Exception
             exeQuery = -1
         End Try
@@ -836,7 +841,7 @@ Public Class SqlTool
 
     Public Function setPwd(ByVal pwd As String) As Boolean
 
-        Dim oConnection2 As System.Data.SQLite.SQLiteConnection
+        Dim oConnection2 As System.Data.SQLite.SQLiteConnection = Nothing
 
         Try
             'commande de validation de la confidentialite
@@ -857,6 +862,7 @@ Public Class SqlTool
             Return True
 
         Catch emyExc As Exception
+            CloseConnection(oConnection2)
             Return False
         End Try
 

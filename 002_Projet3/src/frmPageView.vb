@@ -35,8 +35,6 @@ Partial Public Class frmPageView
         AddHandler btnScan.MouseDown, AddressOf ctrl_MouseDown
         AddHandler btnScan.Click, AddressOf btnScan_Click
         AddHandler btnExport.MouseDown, AddressOf ctrl_MouseDown
-        AddHandler btnExport.MouseDown, AddressOf ctrl_MouseDown
-        AddHandler btnDocRemove.MouseDown, AddressOf ctrl_MouseDown
         AddHandler btnDocRemove.MouseDown, AddressOf ctrl_MouseDown
         AddHandler btnVisu.MouseDown, AddressOf ctrl_MouseDown
         AddHandler lvDoc.QueryContinueDrag, AddressOf lvDoc_QueryContinueDrag

@@ -64,14 +64,40 @@ Public Class DataTests
     End Sub
 
     <Fact>
-    Public Sub DocumentRemovalRefusesWhatIsNoIdList()
+    Public Sub DocumentRecordsAreRemovedOnlyAsAskedAndNotKeptWithoutTheirFile()
         Dim docs As New DataScanDoc(db.ConnectionString)
+        Dim data As New DataGen(db.ConnectionString)
         docs.insertScanDoc(3, "Facture", Nothing)
         docs.insertScanDoc(3, "vide", Nothing)
-        ' The id list goes into the SQL, so anything but digits, commas and spaces is refused.
+        ' The id list goes into the SQL, so anything but digits, commas and spaces is refused;
+        ' with neither ids nor a project nothing is removed.
         Assert.False(docs.removeDocFile(3, "1) or (1=1"))
-        Assert.Equal(2, New DataGen(db.ConnectionString).getInt("select count(*) from TScanDoc"))
+        Assert.False(docs.removeDocFile(-1, Nothing))
+        Assert.Equal(2, data.getInt("select count(*) from TScanDoc"))
+
+        ' A record whose file cannot be stored is not kept.
+        data.update("drop table TDocFile")
+        Assert.Equal(-1, docs.insertScanDoc(3, "Facture", New Byte() {1}))
+        Assert.Equal(2, data.getInt("select count(*) from TScanDoc"))
         docs.dispose()
+        data.dispose()
+    End Sub
+
+    <Fact>
+    Public Sub TransactionCommandsTellTheirResultAndANewConnectionIsFollowed()
+        Dim data As New DataGen(db.ConnectionString)
+        Assert.Equal(1, data.transactionBegin())
+        Assert.Equal(1, data.transactionCmd("insert into TScanDoc (fkScanPrj) values (1)"))
+        Assert.Equal(-1, data.transactionCmd("insert into Nowhere values (1)"))
+        Assert.Equal(1, data.transactionEnd())
+        Assert.Equal(1, data.getInt("select count(*) from TScanDoc"))
+
+        ' Pointed at another database, the same instance reads that one.
+        Dim other As New ProgramDatabase()
+        data.setConnection(other.ConnectionString)
+        Assert.Equal(0, data.getInt("select count(*) from TScanDoc"))
+        data.dispose()
+        other.Dispose()
     End Sub
 
     <Fact>

@@ -159,6 +159,21 @@ Public Class DialogTests
             Assert.Equal(DialogResult.Cancel, dlg.DialogResult)
         End Using
 
+        ' SpinUpDownTextBox: a dot reads as the decimal separator of the culture numbers are read
+        ' with, whatever the language of the interface.
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Dim uiCulture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentUICulture
+        Try
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("fr-FR")
+            Threading.Thread.CurrentThread.CurrentUICulture = New Globalization.CultureInfo("en-US")
+            Using box As New SpinUpDownTextBox() With {.Text = "1.5"}
+                Assert.Equal(1.5, box.Displayed)
+            End Using
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+            Threading.Thread.CurrentThread.CurrentUICulture = uiCulture
+        End Try
+
         ' dlgInfoProgress: its button only asks the running job to stop.
         Using progress As New dlgInfoProgress()
             progress.Show()

@@ -228,6 +228,30 @@ Public Class PageViewTests
     End Sub
 
     <Fact>
+    Public Sub PageGridScrollsAtItsOwnBottomEdgeAndTakesKeysWithoutRows()
+        Using form As New Form() With {.ClientSize = New Size(400, 500)}
+            Dim grid As New DragDataGridView() With {.Location = New Point(0, 100), .Size = New Size(300, 300)}
+            form.Controls.Add(grid)
+            form.Show()
+            ' With no row there is no current cell: the arrows and Shift do nothing.
+            For Each key As Keys In {Keys.Right, Keys.Left, Keys.ShiftKey}
+                Raise(grid, "OnKeyDown", New KeyEventArgs(key))
+            Next
+
+            ' Dragging scrolls at the grid's own bottom edge, wherever the grid stands in its
+            ' window, and not above it. (Mono's grid has no FirstDisplayedCell, so it never
+            ' scrolls up.)
+            grid.Columns.Add("c", "c")
+            grid.Rows.Add(30)
+            grid.SelectedToDrag = True
+            Raise(grid, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, 50, 285, 0))
+            Assert.Equal(2, grid.ScrollUpDown)
+            Raise(grid, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, 50, 150, 0))
+            Assert.Equal(0, grid.ScrollUpDown)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub RightButtonOpensTheMenuOfItsGroup()
         OpenPageView()
         Dim right As New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0)

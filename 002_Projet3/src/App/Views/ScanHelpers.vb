@@ -87,43 +87,46 @@ Namespace Global.App.Views
                     GlobalState._isPdfDone = False
                     pageIndex = 0
 
-                    Do While isScanning
-                        Application.DoEvents()
-                        isScanning = scanDoc.ScanMultiPagesDoc_ScanPage(pageIndex, threshold, isBlankPage, img)
-                        pageIndex += 1
+                    ' The source is closed and the flag cleared also when a page fails.
+                    Try
+                        Do While isScanning
+                            Application.DoEvents()
+                            isScanning = scanDoc.ScanMultiPagesDoc_ScanPage(pageIndex, threshold, isBlankPage, img)
+                            pageIndex += 1
 
-                        If img IsNot Nothing Then
-                            If img.Length > 0 Then
-                                If isBlankPage Then
-                                    GlobalState.ScanDocument.insertScanPage(GlobalState.DocumentIndex, -1, 0, pageNumber, 0, docId, Nothing, Nothing, Nothing)
-                                Else
-                                    totalPages += 1
-                                    If totalDoc IsNot Nothing Then
-                                        GlobalState.SetPageCountLabel(totalDoc, lbText, totalPages)
-                                        Application.DoEvents()
-                                    End If
-                                    If TryOpenImageDoc(zoneFct, zoneFinDemo, imgDocId, img, 591, 836, cryptImg) Then
-                                        thumbnailDoc = New ThundernailDoc(zoneFct, zoneFinDemo, img)
-                                        thumbnailDoc.getFirstThumbnail(thumbnail)
-                                        GlobalState.ScanDocument.insertScanPage(GlobalState.DocumentIndex, -1, 0, pageNumber, 1, docId, img, cryptImg, thumbnail)
-                                        thumbnailDoc.dispose()
-                                        thumbnailDoc = Nothing
-                                        GlobalState.StartWorker()
+                            If img IsNot Nothing Then
+                                If img.Length > 0 Then
+                                    If isBlankPage Then
+                                        GlobalState.ScanDocument.insertScanPage(GlobalState.DocumentIndex, -1, 0, pageNumber, 0, docId, Nothing, Nothing, Nothing)
+                                    Else
+                                        totalPages += 1
+                                        If totalDoc IsNot Nothing Then
+                                            GlobalState.SetPageCountLabel(totalDoc, lbText, totalPages)
+                                            Application.DoEvents()
+                                        End If
+                                        If TryOpenImageDoc(zoneFct, zoneFinDemo, imgDocId, img, 591, 836, cryptImg) Then
+                                            thumbnailDoc = New ThundernailDoc(zoneFct, zoneFinDemo, img)
+                                            thumbnailDoc.getFirstThumbnail(thumbnail)
+                                            GlobalState.ScanDocument.insertScanPage(GlobalState.DocumentIndex, -1, 0, pageNumber, 1, docId, img, cryptImg, thumbnail)
+                                            thumbnailDoc.dispose()
+                                            thumbnailDoc = Nothing
+                                            GlobalState.StartWorker()
+                                        End If
                                     End If
                                 End If
                             End If
-                        End If
 
-                        pageNumber += 1
-                        img = Nothing
-                        cryptImg = Nothing
-                        thumbnail = Nothing
-                        GC.Collect()
-                    Loop
-
-                    GlobalState.ProcessingFlag = False
-                    scanDoc.ScanMultiPagesDoc_End()
-                    scanDoc.closeDefaultSourceName()
+                            pageNumber += 1
+                            img = Nothing
+                            cryptImg = Nothing
+                            thumbnail = Nothing
+                            GC.Collect()
+                        Loop
+                    Finally
+                        GlobalState.ProcessingFlag = False
+                        scanDoc.ScanMultiPagesDoc_End()
+                        scanDoc.closeDefaultSourceName()
+                    End Try
                 End If
 
                 CType(scanDoc, System.ComponentModel.Component).Dispose()
@@ -262,6 +265,7 @@ Namespace Global.App.Views
                 thumbnailDoc.getFirstThumbnail(thumbnail)
                 GlobalState.ScanDocument.updateScanPage(pageId, 0, img, fileImgBuff, cryptImg, thumbnail)
                 GlobalState.ScanDocument.setOcr(pageId, 0)
+                thumbnailDoc.dispose()
             End If
 
             GlobalState.ProcessingFlag = False
