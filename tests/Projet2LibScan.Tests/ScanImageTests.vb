@@ -209,8 +209,24 @@ Public Class ScanImageTests
         Assert.True(New PdfDoc("", "").ImgToPdf(tiff, plain))
         Assert.DoesNotContain("PELICAN", PdfText(plain))
         Dim doc As New ImgDoc("", "")
-        Dim pdfa As Byte() = Nothing
-        Assert.True(doc.getPdfaFromPdf(plain, "eng", "", Nothing, Nothing, Nothing, "", 30, pdfa))
+        Dim pdfa As Byte() = {}
+        Assert.False(doc.getPdfaFromPdf(tiff, "eng", "", Nothing, Nothing, Nothing, "", 30, pdfa))
+        Assert.Null(pdfa)
+        ' Stopped as its first page shows, a conversion ends after that page and gives nothing;
+        ' the next one runs alone.
+        Using form As New Form(), bar As New ProgressBar(), label As New Label(), stopButton As New Button()
+            form.Controls.AddRange({bar, label, stopButton})
+            form.Show()
+            Dim shown As New List(Of String)
+            AddHandler label.TextChanged, Sub()
+                                              shown.Add(label.Text)
+                                              If shown.Count = 1 Then stopButton.PerformClick()
+                                          End Sub
+            Assert.False(doc.getPdfaFromPdf(TextPdf("ONE", "TWO", "THREE"), "eng", "", label, bar, stopButton, "", 30, pdfa))
+            Assert.Null(pdfa)
+            Assert.True(doc.getPdfaFromPdf(plain, "eng", "", label, bar, stopButton, "", 30, pdfa))
+            Assert.Equal({ChrW(1) & "1 sur 3 en cours..", ChrW(1) & "1 sur 1 en cours.."}, shown)
+        End Using
         Dim text As String = PdfText(pdfa)
         Assert.Contains("PELICAN", text)
         Assert.Contains("HARBOUR", text)

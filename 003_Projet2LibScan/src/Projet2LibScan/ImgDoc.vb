@@ -471,6 +471,9 @@ Partial Public Class ImgDoc
     MsgOcr1 = Msg1
     Me.tempoOcr = tempoOcr
     Dim opt As Object
+    ' A stop of an earlier call must not end this one: the flag is cleared before the worker
+    ' starts and before the waiting loop reads it.
+    stopProcess = False
     If Not IsNothing(pg) Then
       pg.Minimum = 0
       ' Maximum stays 0 until the worker calls initBgwProgress with the page count.
@@ -490,18 +493,18 @@ Partial Public Class ImgDoc
     If Not bgwPDFa.IsBusy Then
       bgwPDFa.RunWorkerAsync()
     End If
-    ' Blocks the caller until the worker ends or stop is pressed. DoEvents lets the stop button's
-    ' Click run, and it also lets the worker's synchronous Invoke calls complete. Return can lag
-    ' up to one second after the worker finishes.
-    While Not stopProcess And Not fin_bgwPDFa
+    ' Blocks the caller until the worker ends; after a stop the worker ends once its current page
+    ' is done. DoEvents lets the stop button's Click run, and it also lets the worker's synchronous
+    ' Invoke calls complete. Return can lag up to one second after the worker finishes.
+    While Not fin_bgwPDFa
       If stopProcess Then
         opt = 1
       End If
       Application.DoEvents()
       Threading.Thread.Sleep(1000)
     End While
-    ' After a stop, docBytesOut is normally Nothing. The worker clears it at start and fills it
-    ' only if stopProcess is still False after PdfOCRStop.
+    ' After a stop or a failure, docBytesOut is Nothing. The worker clears it at start and fills it
+    ' only if stopProcess is still False and the OCR document was written.
     bImg = docBytesOut
     RemoveHandler bgwPDFa.DoWork, AddressOf conv2STpdfA
     If Not fin_bgwPDFa Then
@@ -519,7 +522,7 @@ Partial Public Class ImgDoc
       btnStopProcess.Visible = False
     End If
 
-    Return True
+    Return Not IsNothing(bImg)
   End Function
 
 
@@ -530,8 +533,6 @@ Partial Public Class ImgDoc
     Dim vDPI As Integer = 200
     Dim GdPicturePDF As GdPicture.GdPicturePDF = New GdPicturePDF
     imagingTool = New GdPictureImaging
-    ' The stop flag is reset on the worker thread when the work starts.
-    stopProcess = False
     docBytesOut = Nothing
     Dim nbPages As Integer
     Dim pdfStreamOut As MemoryStream
@@ -547,6 +548,7 @@ Partial Public Class ImgDoc
         End If
         nbPages = GdPicturePDF.GetPageCount()
         For indPage = 1 To nbPages
+          If stopProcess Then Exit For
           If Not IsNothing(progress_bgwPDFa) Then
             progress_bgwPDFa.Invoke(set_bgwProgress, indPage, GdPicturePDF.GetPageCount(), MsgOcr1, info2_bgwPDFa, progress_bgwPDFa)
           End If
@@ -561,10 +563,11 @@ Partial Public Class ImgDoc
           End If
         Next
       End If
-      imagingTool.PdfOCRStop(OcrTmp)
+      Dim ocrStatus As GdPictureStatus = imagingTool.PdfOCRStop(OcrTmp)
 
-      ' A stop discards the whole OCR result, even if some pages were already added.
-      If Not stopProcess Then
+      ' A stop discards the whole OCR result, even if some pages were already added. A document
+      ' that could not be loaded, or an OCR document that could not be written, gives none.
+      If Not stopProcess And nbPages > 0 And ocrStatus = GdPictureStatus.OK Then
         ReDim docBytesOut(CInt(pdfStreamOut.Length - 1))
         Dim br As BinaryReader = New System.IO.BinaryReader(pdfStreamOut)
         ' SaveToStream and the OCR writes leave the position at the end. It must go back to 0, or
@@ -586,6 +589,9 @@ Partial Public Class ImgDoc
       pdfStreamOut = Nothing
       OcrTmp = Nothing
     Catch
+      ' The OCR session and the loaded document are closed here too.
+      imagingTool.PdfOCRStop(OcrTmp)
+      GdPicturePDF.CloseDocument()
     End Try
 
     imagingTool.Dispose()
