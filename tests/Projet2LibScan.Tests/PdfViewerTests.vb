@@ -112,11 +112,14 @@ Public Class PdfViewerTests
         End Using
         Using view As New ViewImage("", "", 800, 600, 96, "", tiff)
             Assert.True(view.setBlackWhite1())
+            ' A paper that matches none keeps the page's resolution.
+            Assert.True(view.setSize("A4"))
             view.showImage()
             Dim bytes As Byte() = Nothing
             Assert.True(view.getImage(bytes))
             Using shown As Bitmap = Decode(bytes)
                 Assert.Equal(New Size(1400, 600), shown.Size)
+                Assert.Equal(Dpi, shown.HorizontalResolution)
                 Assert.Equal(1, Depth(shown))
                 Assert.InRange(Ink(shown), 0.001, 0.1)
             End Using

@@ -172,9 +172,15 @@ Public Class ScanImageTests
 
     <Fact>
     Public Sub ResolutionAndScaleFollowThePageWidth()
-        ' The empty paper name is the one the hidden names match (a named paper such as "A4"
-        ' matches none and stops the computation): 11.7 x 16.5 inches.
+        ' The empty paper name is the one the hidden names match: 11.7 x 16.5 inches. A named
+        ' paper such as "A4" matches none and leaves the resolution as it is.
         Using imaging As New GdPictureImaging()
+            Using page As New Bitmap(2000, 1000)
+                page.SetResolution(100, 100)
+                Dim id As Integer = imaging.CreateGdPictureImageFromBitmap(page)
+                Assert.Equal(100, ScanHelpers.ComputeResolution("A4", imaging, id))
+                imaging.ReleaseGdPictureImage(id)
+            End Using
             For Each c In {New With {.W = 1400, .H = 2000, .Dpi = 100, .Result = 120},
                            New With {.W = 2340, .H = 1000, .Dpi = 100, .Result = 142},
                            New With {.W = 1654, .H = 2339, .Dpi = 200, .Result = 200}}

@@ -278,10 +278,9 @@ Public Class ViewImage
 
 
         Dim Dpi As Integer = oGdPictureImaging.GetHorizontalResolution(Me.originalImgID)
-        ' GetPaperDimensions fills widthMM and heightMM by reference, and only the width is used.
-        ' If widthMM comes back 0, the division gives Infinity and the Integer assignment throws
-        ' OverflowException.
-        Dpi = widthPx / widthMM
+        ' GetPaperDimensions fills widthMM and heightMM by reference, in inches, and only the width
+        ' is used. A paper name that matches none leaves widthMM at 0, and the resolution stays.
+        If widthMM > 0 Then Dpi = widthPx / widthMM
 
         oGdPictureImaging.SetHorizontalResolution(Me.originalImgID, Dpi)
         oGdPictureImaging.SetVerticalResolution(Me.originalImgID, Dpi)

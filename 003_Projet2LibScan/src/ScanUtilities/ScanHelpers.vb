@@ -282,8 +282,9 @@ Module ScanHelpers
         num = CInt(Projet2LibScan.ThundernailDoc.RoundOrTruncate(Projet2LibScan.PdfDoc.GetResolution(imaging, imageId, 694, 705), 286, 316))
         ' If pixels divided by dpi exceed the limit, the dpi is raised to pixels divided by the
         ' limit. For example, 3400 / 8.5 gives 400. That value is then written as both the
-        ' horizontal and the vertical resolution.
-        If ((k1 / num) > limit) Then
+        ' horizontal and the vertical resolution. A paper name that matches none gives no limit
+        ' (0), and the resolution stays as it is.
+        If limit > 0 AndAlso ((k1 / num) > limit) Then
             num = CInt((k1 / limit))
             imaging.SetHorizontalResolution(imageId, num)
             imaging.SetVerticalResolution(imageId, num)
