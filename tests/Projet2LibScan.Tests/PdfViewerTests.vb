@@ -75,6 +75,13 @@ Public Class PdfViewerTests
         Dim same As Byte() = Nothing
         Assert.True(doc.rotatePdf(pdf, 0, same))
         Assert.Same(pdf, same)
+        ' A document that cannot be loaded comes back as it was, with False.
+        Assert.False(doc.rotatePdf(notPdf, 90, same))
+        Assert.Same(notPdf, same)
+        Using stopButton As New Button()
+            Assert.False(doc.rotatePdf(notPdf, 90, New Label(), New ProgressBar(), stopButton, same))
+        End Using
+        Assert.Same(notPdf, same)
         Assert.Equal({"ONE", "THREE", ""}, doc.getPdfText(pdf).Split(ChrW(1)).Select(Function(t) t.Trim()))
         Assert.Equal("", doc.getPdfText(Nothing))
         doc.dispose()

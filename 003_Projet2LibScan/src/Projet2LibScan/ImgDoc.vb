@@ -359,8 +359,8 @@ Partial Public Class ImgDoc
     btnLocal.Enabled = False
   End Sub
   ''' <summary>
-  ''' Always returns True. Without rotation, with empty input or after a stop, bImg is the input
-  ''' array itself.
+  ''' False when the document cannot be loaded or saved. Without rotation, with empty input, after
+  ''' a stop or on such a failure, bImg is the input array itself.
   ''' </summary>
   Public Function rotatePdf(ByVal pdfBytes As Byte(), angle As Integer, vLabel As Object, pg As Object, btnStopProcess As System.Windows.Forms.Button, ByRef bImg As Byte()) As Boolean
     Dim nomDoc As String = ""
@@ -378,12 +378,12 @@ Partial Public Class ImgDoc
         pdfGex = New MemoryStream(pdfBytes)
         Dim pdfGexRet As MemoryStream = New MemoryStream
 
-        GdPicturePDF.LoadFromStream(pdfGex)
+        If GdPicturePDF.LoadFromStream(pdfGex) <> GdPictureStatus.OK Then opt = 1
         For indexPage = 1 To GdPicturePDF.GetPageCount()
           GdPicturePDF.SelectPage(indexPage)
           GdPicturePDF.RotatePage(angle)
         Next
-        GdPicturePDF.SaveToStream(pdfGexRet)
+        If GdPicturePDF.SaveToStream(pdfGexRet) <> GdPictureStatus.OK Then opt = 1
 
         ReDim bImg(CInt(pdfGexRet.Length - 1))
         Dim br As BinaryReader = New System.IO.BinaryReader(pdfGexRet)
@@ -405,15 +405,15 @@ Partial Public Class ImgDoc
       vLabel.Visible = False
       btnStopProcess.Visible = False
       GdPicturePDF = Nothing
-      ' If stop was pressed while this ran, the original bytes are returned instead of the rotated
-      ' ones.
-      If stopProcess Then
+      ' If stop was pressed while this ran, or the document could not be loaded or saved, the
+      ' original bytes are returned instead of the rotated ones.
+      If stopProcess Or Not IsNothing(opt) Then
         bImg = pdfBytes
       End If
     Else
       bImg = pdfBytes
     End If
-    Return True
+    Return IsNothing(opt)
   End Function
   ''' <summary>
   ''' Same as the overload above, without the progress controls or the stop check.
@@ -430,12 +430,12 @@ Partial Public Class ImgDoc
         pdfGex = New MemoryStream(pdfBytes)
         Dim pdfGexRet As MemoryStream = New MemoryStream
 
-        GdPicturePDF.LoadFromStream(pdfGex)
+        If GdPicturePDF.LoadFromStream(pdfGex) <> GdPictureStatus.OK Then opt = 1
         For indexPage = 1 To GdPicturePDF.GetPageCount()
           GdPicturePDF.SelectPage(indexPage)
           GdPicturePDF.RotatePage(angle)
         Next
-        GdPicturePDF.SaveToStream(pdfGexRet)
+        If GdPicturePDF.SaveToStream(pdfGexRet) <> GdPictureStatus.OK Then opt = 1
 
         ReDim bImg(CInt(pdfGexRet.Length - 1))
         Dim br As BinaryReader = New System.IO.BinaryReader(pdfGexRet)
@@ -453,10 +453,13 @@ Partial Public Class ImgDoc
         opt = 1
       End Try
       GdPicturePDF = Nothing
+      If Not IsNothing(opt) Then
+        bImg = pdfBytes
+      End If
     Else
       bImg = pdfBytes
     End If
-    Return True
+    Return IsNothing(opt)
   End Function
 
   Public Function getPdfaFromPdf(ByVal pdfBytes As Byte(), ByVal dictShortName As String, ByVal DictionaryPath As String, ByVal vLabel As Object, ByVal pg As Object, btnStopProcess As System.Windows.Forms.Button, ByVal Msg1 As String, ByVal tempoOcr As Integer, ByRef bImg() As Byte) As Boolean
