@@ -63,6 +63,8 @@ Public Class ScanImageTests
                 ' A name that is stored but names no source: the session cannot open.
                 Assert.True(scan.StartScan(1, "No such scanner", "", False, 200, 3, "", 0))
                 Assert.Equal(0, scan.ScanMultiPagesDoc_Init(True))
+                Assert.True(scan.StartScan(2, "", "No such id", False, 200, 3, "", 0))
+                Assert.Equal(0, scan.ScanMultiPagesDoc_Init(True))
             End Using
             Using scan As New ScanViewDoc("", "", IntPtr.Zero, 200, 400, "")
                 scan.m_ScanProtocol = 1
@@ -84,11 +86,16 @@ Public Class ScanImageTests
                 Assert.True(blank)
                 scan.ScanMultiPagesDoc_End()
             End Using
-            ' The same batch through WIA, its source picked from the scanner list.
+            ' The same batch through WIA, its source picked from the scanner list, which names it
+            ' as getScanNames does; a Legal layout set on it reads back as Legal.
             Directory.Delete(feeder, True)
             feeder = LoadFeeder(WordsPage("ONE"), WordsPage("TWO"))
             Using scan As New ScanViewDoc("", "", IntPtr.Zero, 200, 400, "")
-                Assert.True(scan.selectListScanners(scan.getListScanners("", "", ""), 1))
+                Dim scanners As ListView = scan.getListScanners("", "", "")
+                Assert.True(scan.selectListScanners(scanners, 1))
+                Assert.Equal({scanners.Items(1).Text}, scan.getScanNames())
+                Assert.True(scan.setScanPaperFormat("Legal"))
+                Assert.Equal("Legal", scan.GetScanPaperFormat())
                 Assert.True(scan.StartScan(2, "", scan.getScanWiaSourceId(), False, 200, 3, "", 0))
                 Assert.Equal(1, scan.ScanMultiPagesDoc_Init(True))
                 Assert.True(scan.ScanMultiPagesDoc_ScanPage(0, 99.9F, blank, tiff))

@@ -243,7 +243,7 @@ Namespace Projet2LibScan
                         Return "A4landscape"
 
 
-                    ElseIf nWidth = 8.5 And nHeight = 14 Then
+                    ElseIf nWidth = 8 And nHeight = 14 Then
                         Return "Legal"
 
                     ElseIf nWidth = 17 And nHeight = 11 Then
@@ -269,7 +269,7 @@ Namespace Projet2LibScan
                     Return "A4landscape"
 
 
-                ElseIf nWidth = 8.5 And nHeight = 14 Then
+                ElseIf nWidth = 8 And nHeight = 14 Then
                     Return "Legal"
 
                 ElseIf nWidth = 17 And nHeight = 11 Then
@@ -1160,8 +1160,10 @@ Namespace Projet2LibScan
                                 Application.DoEvents()
 
                                 ' Each page is released as soon as it is in the PDF, so only one
-                                ' page image is held at a time.
+                                ' page image is held at a time; its id is cleared so that the next
+                                ' pass does not release it again.
                                 gdImaging.ReleaseGdPictureImage(m_imageId)
+                                m_imageId = 0
 
                             Else
 
@@ -1207,8 +1209,8 @@ Namespace Projet2LibScan
         End Function
         ''' <summary>
         ''' Prepares a caller-driven multi-page scan, to be followed by ScanMultiPagesDoc_ScanPage
-        ''' and ScanMultiPagesDoc_End. Returns 1 on success, and 0 when the TWAIN source cannot be
-        ''' opened or any exception occurs.
+        ''' and ScanMultiPagesDoc_End. Returns 1 on success, and 0 when the TWAIN or WIA source
+        ''' cannot be opened or any exception occurs.
         ''' </summary>
         Public Function ScanMultiPagesDoc_Init(ByVal withADF As Boolean) As Integer
             Dim opst As Integer = 1 'reussite
@@ -1263,6 +1265,8 @@ Namespace Projet2LibScan
                             gdImaging.ReleaseGdPictureImage(m_imageId)
                         End If
 
+                    Else
+                        opst = 0
                     End If
 
                 Catch ex As Exception
@@ -1516,7 +1520,8 @@ Namespace Projet2LibScan
                 If m_count > 0 Then
                     ReDim names(m_count - 1)
                     For m_pos As Integer = 0 To m_count - 1
-                        names(m_pos) = DlgWait.GetSourceName(gdImaging, m_pos, 247, 228) & " > " & gdImaging.WiaGetSourceType(m_pos).ToString
+                        ' WIA source calls are 1-based, as in getListScanners.
+                        names(m_pos) = DlgWait.GetSourceName(gdImaging, m_pos + 1, 247, 228) & " > " & gdImaging.WiaGetSourceType(m_pos + 1).ToString
                     Next
                     Return names
 
