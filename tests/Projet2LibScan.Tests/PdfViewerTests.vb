@@ -94,7 +94,7 @@ Public Class PdfViewerTests
         Dim folder As String = NewFolder()
         Try
             Dim file As String = Path.Combine(folder, "doc.pdf")
-            System.IO.File.WriteAllBytes(file, TextPdf("harbour one", "nothing here", "harbour"))
+            System.IO.File.WriteAllBytes(file, TextPdf("harbour one", "nothing here 2024.", "harbour 1999"))
             Using view As New ViewDoc("", "", 600, 800, file)
                 Dim page As Integer = 0
                 AddHandler view.DisplayPage, Sub(shown As Integer, count As Integer) page = shown
@@ -103,6 +103,20 @@ Public Class PdfViewerTests
                 Assert.Equal(3, page)
                 Assert.True(view.reStartSearchText(False, "harbour"))
                 Assert.Equal(1, page)
+                ' Whole words that are numbers: alone, and followed by a full stop.
+                Assert.True(view.reStartSearchText(True, "1999"))
+                Assert.Equal(3, page)
+                Assert.True(view.reStartSearchText(True, "2024"))
+                Assert.Equal(2, page)
+
+                ' Only moves in the viewer's bottom strip are reported as such.
+                Dim area As Control = view.Controls(0)
+                Dim bottomAt As New List(Of Integer)
+                AddHandler view.MouseBottom, Sub(x As Integer, y As Integer) bottomAt.Add(y)
+                For Each y As Integer In {100, area.Height - 5}
+                    GetType(Control).GetMethod("OnMouseMove", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(area, New Object() {New MouseEventArgs(MouseButtons.None, 0, 10, y, 0)})
+                Next
+                Assert.Equal({area.Height - 5}, bottomAt)
             End Using
         Finally
             Directory.Delete(folder, True)

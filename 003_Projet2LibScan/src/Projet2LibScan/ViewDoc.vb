@@ -163,6 +163,7 @@ Public Class ViewDoc
         End If
 
         If Not IsNothing(Me.updatedPDF) Then
+            Me.updatedPDF.CloseDocument()
             Me.updatedPDF = Nothing
         End If
     End Sub
@@ -175,9 +176,9 @@ Public Class ViewDoc
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     Private Sub Me_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles oGdViewer.MouseMove
-        ' Raised for moves above the bottom 20 pixels of the viewer; moves inside that strip raise
+        ' Raised for moves inside the bottom 20 pixels of the viewer; moves above that strip raise
         ' nothing.
-        If e.Y < Me.oGdViewer.Height - 20 Then
+        If e.Y > Me.oGdViewer.Height - 20 Then
             RaiseEvent MouseBottom(e.X, e.Y)
         End If
     End Sub
@@ -223,7 +224,7 @@ Public Class ViewDoc
 
         Dim status As GdPictureStatus = ScanHelpers.DisplayFromBytes(Me.oGdViewer, fileBytes, 492, 454)
 
-        Return True
+        Return status = GdPictureStatus.OK
     End Function
     ''' <summary>
     ''' Rehausse les textes recherche s'il y en a
@@ -235,10 +236,10 @@ Public Class ViewDoc
     ''' <remarks></remarks>
     Public Function setHihLightMc(ByRef stopHighLight As Boolean, ByVal pBarImport As ProgressBar, ByVal nbMc As Integer) As Boolean
 
-        ' The result of setHighLight is discarded; this always returns True, even when the scan
-        ' was cancelled.
+        ' With highlighting on, the result is that of setHighLight: False when the scan was
+        ' cancelled.
         If Me.bHighLight Then
-            setHighLight(stopHighLight, pBarImport, nbMc)
+            Return setHighLight(stopHighLight, pBarImport, nbMc)
         End If
 
         Return True
@@ -1363,9 +1364,8 @@ Public Class ViewDoc
             tabText = Split(sText, "%")
             Dim i As Integer
             For i = 0 To tabText.Length - 1 Step 1
-                ' Only pieces that sort after "_" are compared; an empty piece, left by two marks
-                ' in a row, never matches.
-                If tabText(i) > "_" Then
+                ' An empty piece, left by two marks in a row, or a lone "_" is not compared.
+                If tabText(i) <> "" And tabText(i) <> "_" Then
                     If compareStringSimple(sPattern, tabText(i)) = 1 Then
                         resultHighLigth = 1
                         Exit For
@@ -1389,8 +1389,8 @@ Public Class ViewDoc
     ''' <returns>-1 si elle sont differentes, 1 sinon</returns>
     ''' <remarks></remarks>
     Private Function compareStringSimple(ByVal sMC As String, ByVal sPattern As String) As Integer
-        ' A value that does not sort after "_", such as an empty string, never matches.
-        If sPattern > "_" Then
+        ' An empty value, or a lone "_", never matches.
+        If sPattern <> "" And sPattern <> "_" Then
 
             If sMC = sPattern Then
                 Return 1
