@@ -123,8 +123,8 @@ Public Class PdfViewerTests
         End Try
     End Sub
 
-    ''' <summary>The page image opened as the image editor opens it; its tools are tested through
-    ''' DlgImage.</summary>
+    ''' <summary>The page image opened as the image editor opens it; most of its tools are tested
+    ''' through DlgImage.</summary>
     <Fact>
     Public Sub ViewImageGivesThePageBackInBlackAndWhite()
         Dim tiff As Byte()
@@ -144,6 +144,14 @@ Public Class PdfViewerTests
                 Assert.Equal(1, Depth(shown))
                 Assert.InRange(Ink(shown), 0.001, 0.1)
             End Using
+            ' An annotation half off the left edge: the page grows to the left and the annotation
+            ' moves with the old pixels, so it lies on the page.
+            Assert.True(view.newAnnotation("NOTE", New Font("DejaVu Sans", 20), Color.Black, Color.Yellow, 255, Color.Black, 1))
+            CType(view.Controls(0), GdPicture.GdViewer).GetAnnotationFromIdx(0).Left = 0
+            Assert.True(view.setImageWithAnnotations())
+            Dim xMin, yMin, xMax, yMax As Integer
+            Assert.True(view.getAnnotationsBounds(xMin, yMin, xMax, yMax))
+            Assert.InRange(xMin, -1, 1)
         End Using
     End Sub
 

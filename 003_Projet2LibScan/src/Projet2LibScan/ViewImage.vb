@@ -255,13 +255,16 @@ Public Class ViewImage
     End Function
 
     ''' <summary>
-    ''' The new image is not displayed until showImage is called.
+    ''' The image it replaces is released. The new image is not displayed until showImage is
+    ''' called.
     ''' </summary>
     Public Function loadBitmap(ByVal bmImage As Bitmap) As Boolean
+        oGdPictureImaging.ReleaseGdPictureImage(Me.originalImgID)
         Me.originalImgID = oGdPictureImaging.CreateGdPictureImageFromBitmap(bmImage)
         Return True
     End Function
     Public Function loadClipBoard() As Boolean
+        oGdPictureImaging.ReleaseGdPictureImage(Me.originalImgID)
         Me.originalImgID = oGdPictureImaging.CreateGdPictureImageFromClipboard()
         Return True
     End Function
@@ -573,8 +576,13 @@ Public Class ViewImage
                     g.FillRectangle(Brushes.White, 0, 0, w - xdst, h - ydst)
 
                     g.DrawImage(xBitmap, yrectdst, xrectsrc, GraphicsUnit.Pixel)
+                    g.Dispose()
+                    xBitmap.Dispose()
 
+                    ' The former image is released once the new one is displayed.
+                    Dim formerImgID As Integer = Me.originalImgID
                     Me.originalImgID = .CreateGdPictureImageFromBitmap(yBitmap)
+                    yBitmap.Dispose()
 
                     ' A bitmap made from a Bitmap does not carry the old DPI, so both resolutions
                     ' are copied across explicitly.
@@ -587,11 +595,17 @@ Public Class ViewImage
                     Me.oGdViewer.SaveAnnotationsToXMP(oMemoryStream)
 
                     Me.oGdViewer.DisplayFromGdPictureImage(Me.originalImgID)
+                    .ReleaseGdPictureImage(formerImgID)
 
                     ' Saving leaves the stream at its end, so it is rewound before loading.
                     oMemoryStream.Position = 0
 
                     Me.oGdViewer.LoadAnnotationsFromXMP(oMemoryStream)
+                    ' The old pixels moved by xsrc, ysrc; the annotations, in inches, move with them.
+                    For i As Integer = 0 To Me.oGdViewer.GetAnnotationCount() - 1
+                        Me.oGdViewer.GetAnnotationFromIdx(i).Left += xsrc / xresol
+                        Me.oGdViewer.GetAnnotationFromIdx(i).Top += ysrc / yresol
+                    Next
 
                     oMemoryStream.Close()
                     oMemoryStream = Nothing
@@ -603,6 +617,7 @@ Public Class ViewImage
 
         End If
 
+        Return True
     End Function
 
     ''' <summary>
