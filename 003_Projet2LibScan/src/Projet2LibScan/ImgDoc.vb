@@ -71,7 +71,10 @@ Partial Public Class ImgDoc
     Dim tifOutMemoryStream As New MemoryStream
     imagingTool.SaveToStream(idImg, tifOutMemoryStream, GdPicture.DocumentFormat.DocumentFormatJPEG, 0)
     tifOutMemoryStream.Position = 0
-    img = CType(Bitmap.FromStream(tifOutMemoryStream), Bitmap)
+    ' A copy, as a bitmap read from a stream needs that stream open for its whole life.
+    Using jpegImg As Image = Bitmap.FromStream(tifOutMemoryStream)
+      img = New Bitmap(jpegImg)
+    End Using
     gdv.ReleaseGdPictureImage(idImg)
     gdv.CloseDocument()
     imagingTool.Dispose()
