@@ -658,6 +658,9 @@ Partial Public Class ImgDoc
   Public Sub getImgFile(ind As Integer, imgBytes As Byte())
     imagingTool = New GdPictureImaging
     Dim idImgOrigin As Integer = imagingTool.CreateGdPictureImageFromByteArray(imgBytes)
+    imagingTool.ReleaseGdPictureImage(idImgOrigin)
+    imagingTool.Dispose()
+    imagingTool = Nothing
   End Sub
 End Class
 End Namespace

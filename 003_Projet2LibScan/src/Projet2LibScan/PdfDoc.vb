@@ -30,14 +30,17 @@ Namespace Projet2LibScan
         End Sub
 
         ''' <summary>
-        ''' Only ms is closed here. The GdPicturePDF references are just set to Nothing, without
-        ''' CloseDocument.
+        ''' Closes the extraction document, the documents added for merging and ms.
         ''' </summary>
         Public Sub dispose()
             If Not ScanViewDoc.IsNullObject(document, 564, 539) Then
+                document.CloseDocument()
                 document = Nothing
             End If
             If Not ScanViewDoc.IsNullObject(Docs, 34, 13) Then
+                For Each mergeDoc As GdPicturePDF In Docs
+                    If Not IsNothing(mergeDoc) Then mergeDoc.CloseDocument()
+                Next
                 Docs = Nothing
             End If
             If Not ScanViewDoc.IsNullObject(ms, 315, 276) Then
@@ -254,8 +257,8 @@ Namespace Projet2LibScan
         End Function
 
         ''' <summary>
-        ''' pass only says the page was selected without an exception. If cloning returns a non-OK
-        ''' status, bPageImg is left as it was passed in and True is still returned.
+        ''' True only when the page was selected and cloned without an exception. If cloning returns
+        ''' a non-OK status, bPageImg is left as it was passed in and False is returned.
         ''' </summary>
         Function getPdfImgText_Page(ByVal numPage As Integer, ByRef hasText As Boolean, ByRef bPageImg() As Byte) As Boolean
             ' extract page
@@ -291,15 +294,16 @@ Namespace Projet2LibScan
                         src1.Dispose()
                         src1 = Nothing
 
+                        pass = True
                     End If
 
-                    pass = True
                 End If
 
             Catch ex As Exception
 
             End Try
 
+            tmpDoc.CloseDocument()
             tmpDoc = Nothing
 
             Return pass

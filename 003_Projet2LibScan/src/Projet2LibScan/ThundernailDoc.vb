@@ -50,6 +50,7 @@ Public Class ThundernailDoc
                     ImageList1.Images(indPage - 1) = New Bitmap(ResourceAccessor.GetBitmap(oImg2, imgThumbnail2, 418, 446))
                     viewer.ReleaseGdPictureImage(imgThumbnail2)
                 Else
+                    viewer.ReleaseGdPictureImage(imgThumbnail2)
                     getThundernail = False
                 End If
             End If

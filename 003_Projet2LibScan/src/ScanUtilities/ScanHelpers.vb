@@ -217,8 +217,10 @@ Module ScanHelpers
             End If
             pdf.CloseDocument()
         Else
+            pdf.CloseDocument()
             flag2 = False
         End If
+        imaging.Dispose()
         If Not IsNothing(pdf) Then
             pdf = Nothing
         End If
