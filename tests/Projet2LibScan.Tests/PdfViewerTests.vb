@@ -75,6 +75,13 @@ Public Class PdfViewerTests
         Dim same As Byte() = Nothing
         Assert.True(doc.rotatePdf(pdf, 0, same))
         Assert.Same(pdf, same)
+        ' A document that cannot be loaded comes back as it was, with False.
+        Assert.False(doc.rotatePdf(notPdf, 90, same))
+        Assert.Same(notPdf, same)
+        Using stopButton As New Button()
+            Assert.False(doc.rotatePdf(notPdf, 90, New Label(), New ProgressBar(), stopButton, same))
+        End Using
+        Assert.Same(notPdf, same)
         Assert.Equal({"ONE", "THREE", ""}, doc.getPdfText(pdf).Split(ChrW(1)).Select(Function(t) t.Trim()))
         Assert.Equal("", doc.getPdfText(Nothing))
         doc.dispose()
@@ -87,7 +94,7 @@ Public Class PdfViewerTests
         Dim folder As String = NewFolder()
         Try
             Dim file As String = Path.Combine(folder, "doc.pdf")
-            System.IO.File.WriteAllBytes(file, TextPdf("harbour one", "nothing here", "harbour"))
+            System.IO.File.WriteAllBytes(file, TextPdf("harbour one", "nothing here 2024.", "harbour 1999"))
             Using view As New ViewDoc("", "", 600, 800, file)
                 Dim page As Integer = 0
                 AddHandler view.DisplayPage, Sub(shown As Integer, count As Integer) page = shown
@@ -96,14 +103,28 @@ Public Class PdfViewerTests
                 Assert.Equal(3, page)
                 Assert.True(view.reStartSearchText(False, "harbour"))
                 Assert.Equal(1, page)
+                ' Whole words that are numbers: alone, and followed by a full stop.
+                Assert.True(view.reStartSearchText(True, "1999"))
+                Assert.Equal(3, page)
+                Assert.True(view.reStartSearchText(True, "2024"))
+                Assert.Equal(2, page)
+
+                ' Only moves in the viewer's bottom strip are reported as such.
+                Dim area As Control = view.Controls(0)
+                Dim bottomAt As New List(Of Integer)
+                AddHandler view.MouseBottom, Sub(x As Integer, y As Integer) bottomAt.Add(y)
+                For Each y As Integer In {100, area.Height - 5}
+                    GetType(Control).GetMethod("OnMouseMove", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(area, New Object() {New MouseEventArgs(MouseButtons.None, 0, 10, y, 0)})
+                Next
+                Assert.Equal({area.Height - 5}, bottomAt)
             End Using
         Finally
             Directory.Delete(folder, True)
         End Try
     End Sub
 
-    ''' <summary>The page image opened as the image editor opens it; its tools are tested through
-    ''' DlgImage.</summary>
+    ''' <summary>The page image opened as the image editor opens it; most of its tools are tested
+    ''' through DlgImage.</summary>
     <Fact>
     Public Sub ViewImageGivesThePageBackInBlackAndWhite()
         Dim tiff As Byte()
@@ -112,14 +133,25 @@ Public Class PdfViewerTests
         End Using
         Using view As New ViewImage("", "", 800, 600, 96, "", tiff)
             Assert.True(view.setBlackWhite1())
+            ' A paper that matches none keeps the page's resolution.
+            Assert.True(view.setSize("A4"))
             view.showImage()
             Dim bytes As Byte() = Nothing
             Assert.True(view.getImage(bytes))
             Using shown As Bitmap = Decode(bytes)
                 Assert.Equal(New Size(1400, 600), shown.Size)
+                Assert.Equal(Dpi, shown.HorizontalResolution)
                 Assert.Equal(1, Depth(shown))
                 Assert.InRange(Ink(shown), 0.001, 0.1)
             End Using
+            ' An annotation half off the left edge: the page grows to the left and the annotation
+            ' moves with the old pixels, so it lies on the page.
+            Assert.True(view.newAnnotation("NOTE", New Font("DejaVu Sans", 20), Color.Black, Color.Yellow, 255, Color.Black, 1))
+            CType(view.Controls(0), GdPicture.GdViewer).GetAnnotationFromIdx(0).Left = 0
+            Assert.True(view.setImageWithAnnotations())
+            Dim xMin, yMin, xMax, yMax As Integer
+            Assert.True(view.getAnnotationsBounds(xMin, yMin, xMax, yMax))
+            Assert.InRange(xMin, -1, 1)
         End Using
     End Sub
 

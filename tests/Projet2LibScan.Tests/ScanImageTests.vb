@@ -63,6 +63,8 @@ Public Class ScanImageTests
                 ' A name that is stored but names no source: the session cannot open.
                 Assert.True(scan.StartScan(1, "No such scanner", "", False, 200, 3, "", 0))
                 Assert.Equal(0, scan.ScanMultiPagesDoc_Init(True))
+                Assert.True(scan.StartScan(2, "", "No such id", False, 200, 3, "", 0))
+                Assert.Equal(0, scan.ScanMultiPagesDoc_Init(True))
             End Using
             Using scan As New ScanViewDoc("", "", IntPtr.Zero, 200, 400, "")
                 scan.m_ScanProtocol = 1
@@ -84,11 +86,16 @@ Public Class ScanImageTests
                 Assert.True(blank)
                 scan.ScanMultiPagesDoc_End()
             End Using
-            ' The same batch through WIA, its source picked from the scanner list.
+            ' The same batch through WIA, its source picked from the scanner list, which names it
+            ' as getScanNames does; a Legal layout set on it reads back as Legal.
             Directory.Delete(feeder, True)
             feeder = LoadFeeder(WordsPage("ONE"), WordsPage("TWO"))
             Using scan As New ScanViewDoc("", "", IntPtr.Zero, 200, 400, "")
-                Assert.True(scan.selectListScanners(scan.getListScanners("", "", ""), 1))
+                Dim scanners As ListView = scan.getListScanners("", "", "")
+                Assert.True(scan.selectListScanners(scanners, 1))
+                Assert.Equal({scanners.Items(1).Text}, scan.getScanNames())
+                Assert.True(scan.setScanPaperFormat("Legal"))
+                Assert.Equal("Legal", scan.GetScanPaperFormat())
                 Assert.True(scan.StartScan(2, "", scan.getScanWiaSourceId(), False, 200, 3, "", 0))
                 Assert.Equal(1, scan.ScanMultiPagesDoc_Init(True))
                 Assert.True(scan.ScanMultiPagesDoc_ScanPage(0, 99.9F, blank, tiff))
@@ -172,9 +179,15 @@ Public Class ScanImageTests
 
     <Fact>
     Public Sub ResolutionAndScaleFollowThePageWidth()
-        ' The empty paper name is the one the hidden names match (a named paper such as "A4"
-        ' matches none and stops the computation): 11.7 x 16.5 inches.
+        ' The empty paper name is the one the hidden names match: 11.7 x 16.5 inches. A named
+        ' paper such as "A4" matches none and leaves the resolution as it is.
         Using imaging As New GdPictureImaging()
+            Using page As New Bitmap(2000, 1000)
+                page.SetResolution(100, 100)
+                Dim id As Integer = imaging.CreateGdPictureImageFromBitmap(page)
+                Assert.Equal(100, ScanHelpers.ComputeResolution("A4", imaging, id))
+                imaging.ReleaseGdPictureImage(id)
+            End Using
             For Each c In {New With {.W = 1400, .H = 2000, .Dpi = 100, .Result = 120},
                            New With {.W = 2340, .H = 1000, .Dpi = 100, .Result = 142},
                            New With {.W = 1654, .H = 2339, .Dpi = 200, .Result = 200}}
@@ -209,8 +222,24 @@ Public Class ScanImageTests
         Assert.True(New PdfDoc("", "").ImgToPdf(tiff, plain))
         Assert.DoesNotContain("PELICAN", PdfText(plain))
         Dim doc As New ImgDoc("", "")
-        Dim pdfa As Byte() = Nothing
-        Assert.True(doc.getPdfaFromPdf(plain, "eng", "", Nothing, Nothing, Nothing, "", 30, pdfa))
+        Dim pdfa As Byte() = {}
+        Assert.False(doc.getPdfaFromPdf(tiff, "eng", "", Nothing, Nothing, Nothing, "", 30, pdfa))
+        Assert.Null(pdfa)
+        ' Stopped as its first page shows, a conversion ends after that page and gives nothing;
+        ' the next one runs alone.
+        Using form As New Form(), bar As New ProgressBar(), label As New Label(), stopButton As New Button()
+            form.Controls.AddRange({bar, label, stopButton})
+            form.Show()
+            Dim shown As New List(Of String)
+            AddHandler label.TextChanged, Sub()
+                                              shown.Add(label.Text)
+                                              If shown.Count = 1 Then stopButton.PerformClick()
+                                          End Sub
+            Assert.False(doc.getPdfaFromPdf(TextPdf("ONE", "TWO", "THREE"), "eng", "", label, bar, stopButton, "", 30, pdfa))
+            Assert.Null(pdfa)
+            Assert.True(doc.getPdfaFromPdf(plain, "eng", "", label, bar, stopButton, "", 30, pdfa))
+            Assert.Equal({ChrW(1) & "1 sur 3 en cours..", ChrW(1) & "1 sur 1 en cours.."}, shown)
+        End Using
         Dim text As String = PdfText(pdfa)
         Assert.Contains("PELICAN", text)
         Assert.Contains("HARBOUR", text)

@@ -71,7 +71,10 @@ Partial Public Class ImgDoc
     Dim tifOutMemoryStream As New MemoryStream
     imagingTool.SaveToStream(idImg, tifOutMemoryStream, GdPicture.DocumentFormat.DocumentFormatJPEG, 0)
     tifOutMemoryStream.Position = 0
-    img = CType(Bitmap.FromStream(tifOutMemoryStream), Bitmap)
+    ' A copy, as a bitmap read from a stream needs that stream open for its whole life.
+    Using jpegImg As Image = Bitmap.FromStream(tifOutMemoryStream)
+      img = New Bitmap(jpegImg)
+    End Using
     gdv.ReleaseGdPictureImage(idImg)
     gdv.CloseDocument()
     imagingTool.Dispose()
@@ -359,8 +362,8 @@ Partial Public Class ImgDoc
     btnLocal.Enabled = False
   End Sub
   ''' <summary>
-  ''' Always returns True. Without rotation, with empty input or after a stop, bImg is the input
-  ''' array itself.
+  ''' False when the document cannot be loaded or saved. Without rotation, with empty input, after
+  ''' a stop or on such a failure, bImg is the input array itself.
   ''' </summary>
   Public Function rotatePdf(ByVal pdfBytes As Byte(), angle As Integer, vLabel As Object, pg As Object, btnStopProcess As System.Windows.Forms.Button, ByRef bImg As Byte()) As Boolean
     Dim nomDoc As String = ""
@@ -378,12 +381,12 @@ Partial Public Class ImgDoc
         pdfGex = New MemoryStream(pdfBytes)
         Dim pdfGexRet As MemoryStream = New MemoryStream
 
-        GdPicturePDF.LoadFromStream(pdfGex)
+        If GdPicturePDF.LoadFromStream(pdfGex) <> GdPictureStatus.OK Then opt = 1
         For indexPage = 1 To GdPicturePDF.GetPageCount()
           GdPicturePDF.SelectPage(indexPage)
           GdPicturePDF.RotatePage(angle)
         Next
-        GdPicturePDF.SaveToStream(pdfGexRet)
+        If GdPicturePDF.SaveToStream(pdfGexRet) <> GdPictureStatus.OK Then opt = 1
 
         ReDim bImg(CInt(pdfGexRet.Length - 1))
         Dim br As BinaryReader = New System.IO.BinaryReader(pdfGexRet)
@@ -405,15 +408,15 @@ Partial Public Class ImgDoc
       vLabel.Visible = False
       btnStopProcess.Visible = False
       GdPicturePDF = Nothing
-      ' If stop was pressed while this ran, the original bytes are returned instead of the rotated
-      ' ones.
-      If stopProcess Then
+      ' If stop was pressed while this ran, or the document could not be loaded or saved, the
+      ' original bytes are returned instead of the rotated ones.
+      If stopProcess Or Not IsNothing(opt) Then
         bImg = pdfBytes
       End If
     Else
       bImg = pdfBytes
     End If
-    Return True
+    Return IsNothing(opt)
   End Function
   ''' <summary>
   ''' Same as the overload above, without the progress controls or the stop check.
@@ -430,12 +433,12 @@ Partial Public Class ImgDoc
         pdfGex = New MemoryStream(pdfBytes)
         Dim pdfGexRet As MemoryStream = New MemoryStream
 
-        GdPicturePDF.LoadFromStream(pdfGex)
+        If GdPicturePDF.LoadFromStream(pdfGex) <> GdPictureStatus.OK Then opt = 1
         For indexPage = 1 To GdPicturePDF.GetPageCount()
           GdPicturePDF.SelectPage(indexPage)
           GdPicturePDF.RotatePage(angle)
         Next
-        GdPicturePDF.SaveToStream(pdfGexRet)
+        If GdPicturePDF.SaveToStream(pdfGexRet) <> GdPictureStatus.OK Then opt = 1
 
         ReDim bImg(CInt(pdfGexRet.Length - 1))
         Dim br As BinaryReader = New System.IO.BinaryReader(pdfGexRet)
@@ -453,10 +456,13 @@ Partial Public Class ImgDoc
         opt = 1
       End Try
       GdPicturePDF = Nothing
+      If Not IsNothing(opt) Then
+        bImg = pdfBytes
+      End If
     Else
       bImg = pdfBytes
     End If
-    Return True
+    Return IsNothing(opt)
   End Function
 
   Public Function getPdfaFromPdf(ByVal pdfBytes As Byte(), ByVal dictShortName As String, ByVal DictionaryPath As String, ByVal vLabel As Object, ByVal pg As Object, btnStopProcess As System.Windows.Forms.Button, ByVal Msg1 As String, ByVal tempoOcr As Integer, ByRef bImg() As Byte) As Boolean
@@ -471,6 +477,9 @@ Partial Public Class ImgDoc
     MsgOcr1 = Msg1
     Me.tempoOcr = tempoOcr
     Dim opt As Object
+    ' A stop of an earlier call must not end this one: the flag is cleared before the worker
+    ' starts and before the waiting loop reads it.
+    stopProcess = False
     If Not IsNothing(pg) Then
       pg.Minimum = 0
       ' Maximum stays 0 until the worker calls initBgwProgress with the page count.
@@ -490,18 +499,18 @@ Partial Public Class ImgDoc
     If Not bgwPDFa.IsBusy Then
       bgwPDFa.RunWorkerAsync()
     End If
-    ' Blocks the caller until the worker ends or stop is pressed. DoEvents lets the stop button's
-    ' Click run, and it also lets the worker's synchronous Invoke calls complete. Return can lag
-    ' up to one second after the worker finishes.
-    While Not stopProcess And Not fin_bgwPDFa
+    ' Blocks the caller until the worker ends; after a stop the worker ends once its current page
+    ' is done. DoEvents lets the stop button's Click run, and it also lets the worker's synchronous
+    ' Invoke calls complete. Return can lag up to one second after the worker finishes.
+    While Not fin_bgwPDFa
       If stopProcess Then
         opt = 1
       End If
       Application.DoEvents()
       Threading.Thread.Sleep(1000)
     End While
-    ' After a stop, docBytesOut is normally Nothing. The worker clears it at start and fills it
-    ' only if stopProcess is still False after PdfOCRStop.
+    ' After a stop or a failure, docBytesOut is Nothing. The worker clears it at start and fills it
+    ' only if stopProcess is still False and the OCR document was written.
     bImg = docBytesOut
     RemoveHandler bgwPDFa.DoWork, AddressOf conv2STpdfA
     If Not fin_bgwPDFa Then
@@ -519,7 +528,7 @@ Partial Public Class ImgDoc
       btnStopProcess.Visible = False
     End If
 
-    Return True
+    Return Not IsNothing(bImg)
   End Function
 
 
@@ -530,8 +539,6 @@ Partial Public Class ImgDoc
     Dim vDPI As Integer = 200
     Dim GdPicturePDF As GdPicture.GdPicturePDF = New GdPicturePDF
     imagingTool = New GdPictureImaging
-    ' The stop flag is reset on the worker thread when the work starts.
-    stopProcess = False
     docBytesOut = Nothing
     Dim nbPages As Integer
     Dim pdfStreamOut As MemoryStream
@@ -547,6 +554,7 @@ Partial Public Class ImgDoc
         End If
         nbPages = GdPicturePDF.GetPageCount()
         For indPage = 1 To nbPages
+          If stopProcess Then Exit For
           If Not IsNothing(progress_bgwPDFa) Then
             progress_bgwPDFa.Invoke(set_bgwProgress, indPage, GdPicturePDF.GetPageCount(), MsgOcr1, info2_bgwPDFa, progress_bgwPDFa)
           End If
@@ -561,10 +569,11 @@ Partial Public Class ImgDoc
           End If
         Next
       End If
-      imagingTool.PdfOCRStop(OcrTmp)
+      Dim ocrStatus As GdPictureStatus = imagingTool.PdfOCRStop(OcrTmp)
 
-      ' A stop discards the whole OCR result, even if some pages were already added.
-      If Not stopProcess Then
+      ' A stop discards the whole OCR result, even if some pages were already added. A document
+      ' that could not be loaded, or an OCR document that could not be written, gives none.
+      If Not stopProcess And nbPages > 0 And ocrStatus = GdPictureStatus.OK Then
         ReDim docBytesOut(CInt(pdfStreamOut.Length - 1))
         Dim br As BinaryReader = New System.IO.BinaryReader(pdfStreamOut)
         ' SaveToStream and the OCR writes leave the position at the end. It must go back to 0, or
@@ -586,6 +595,9 @@ Partial Public Class ImgDoc
       pdfStreamOut = Nothing
       OcrTmp = Nothing
     Catch
+      ' The OCR session and the loaded document are closed here too.
+      imagingTool.PdfOCRStop(OcrTmp)
+      GdPicturePDF.CloseDocument()
     End Try
 
     imagingTool.Dispose()
@@ -646,6 +658,9 @@ Partial Public Class ImgDoc
   Public Sub getImgFile(ind As Integer, imgBytes As Byte())
     imagingTool = New GdPictureImaging
     Dim idImgOrigin As Integer = imagingTool.CreateGdPictureImageFromByteArray(imgBytes)
+    imagingTool.ReleaseGdPictureImage(idImgOrigin)
+    imagingTool.Dispose()
+    imagingTool = Nothing
   End Sub
 End Class
 End Namespace
