@@ -5,7 +5,7 @@ Imports Projet3
 Imports Xunit
 
 ''' <summary>
-''' The dialogs of issue 10, opened from the controls and events that open them in the program, on
+''' The dialogs, opened from the controls and events that open them in the program, on
 ''' a database created by the program's own code.
 ''' </summary>
 Public Class DialogTests

@@ -7,7 +7,7 @@ Imports Projet3
 Imports Xunit
 
 ''' <summary>
-''' The page image editor (issue 9): DlgImage opened on a page image as frmPageView.OpenImageView
+''' The page image editor: DlgImage opened on a page image as frmPageView.OpenImageView
 ''' opens it, its tools, and its annotation and highlight windows.
 ''' </summary>
 Public Class ImageEditorTests

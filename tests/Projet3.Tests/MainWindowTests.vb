@@ -8,7 +8,7 @@ Imports Projet3
 Imports Xunit
 
 ''' <summary>
-''' The main window's jobs (issue 4), started on a database as My.MyApplication's Startup leaves it
+''' The main window's jobs, started on a database as My.MyApplication's Startup leaves it
 ''' once the database is chosen: the project's pages on it, project 1.
 ''' </summary>
 Public Class MainWindowTests

@@ -5,7 +5,7 @@ Imports Projet3
 Imports Xunit
 
 ''' <summary>
-''' The page view's document jobs (issue 7), on a database the program's own code creates, with
+''' The page view's document jobs, on a database the program's own code creates, with
 ''' frmPageView opened as frmMain.goViewPdf opens it.
 ''' </summary>
 Public Class PageViewTests

@@ -10,7 +10,7 @@ Imports Projet3
 Imports Xunit
 
 ''' <summary>
-''' The document viewer's jobs (issue 8): CollectionHelper opened as frmPageView.ViewDocument opens
+''' The document viewer's jobs: CollectionHelper opened as frmPageView.ViewDocument opens
 ''' it, on a PDF made here with known words on each page.
 ''' </summary>
 Public Class ViewerTests
