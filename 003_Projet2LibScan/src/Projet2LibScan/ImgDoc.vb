@@ -191,7 +191,7 @@ Partial Public Class ImgDoc
       If iRetImg > 0 Then
         Dim iRetSetImgFromDpm As Integer = ScanHelpers.ComputeResolution(paperSize, imagingTool, iRetImg)
         Dim intOffset As Integer
-        imagingTool.SaveAsByteArray(iRetImg, bImgTiff, intOffset, GdPicture.DocumentFormat.DocumentFormatTIFF, 65536)
+        imagingTool.SaveAsByteArray(iRetImg, bImgTiff, intOffset, GdPicture.DocumentFormat.DocumentFormatTIFF, TiffCompression.TiffCompressionAUTO)
         getImgTiff = True
       Else
         getImgTiff = False

@@ -239,7 +239,7 @@ Namespace Projet2LibScan
 
                     ' The image is serialised before the operation on the same id runs, so
                     ' bPageImg holds the image as it was before that call.
-                    SaveImageAsBytes(img, Resolution, bPageImg, bytesLength, CType(7, DocumentFormat), 4, 820, 790)
+                    SaveImageAsBytes(img, Resolution, bPageImg, bytesLength, DocumentFormat.DocumentFormatTIFF, 4, 820, 790)
                     ResourceAccessor.ApplyImageOperation(img, Resolution, 767, 639)
 
                     pass = True

@@ -1294,7 +1294,7 @@ Namespace Projet2LibScan
                     m_imageId = My.MyApplication.QueryTwainSource(gdImaging, m_ownerHandle, 331, 334)
                     If m_imageId <> 0 Then
 
-                        PdfDoc.SaveImageAsBytes(gdImaging, m_imageId, bGdImage, newResolution, DocumentFormat.DocumentFormatTIFF, 65536, 792, 826)
+                        PdfDoc.SaveImageAsBytes(gdImaging, m_imageId, bGdImage, newResolution, DocumentFormat.DocumentFormatTIFF, TiffCompression.TiffCompressionAUTO, 792, 826)
                         If blankCoef > 0 AndAlso PdfDoc.IsPageBlank(gdImaging, m_imageId, blankCoef, 756, 764) Then
                             blankPage = True
                         Else
@@ -1328,7 +1328,7 @@ Namespace Projet2LibScan
 
                     If m_imageId <> 0 Then
 
-                        PdfDoc.SaveImageAsBytes(gdImaging, m_imageId, bGdImage, newResolution, DocumentFormat.DocumentFormatTIFF, 65536, 202, 232)
+                        PdfDoc.SaveImageAsBytes(gdImaging, m_imageId, bGdImage, newResolution, DocumentFormat.DocumentFormatTIFF, TiffCompression.TiffCompressionAUTO, 202, 232)
                         If blankCoef > 0 AndAlso PdfDoc.IsPageBlank(gdImaging, m_imageId, blankCoef, 743, 751) Then
                             blankPage = True
                         Else

@@ -104,10 +104,10 @@ Public Class ViewImage
             .BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
             .ContinuousViewMode = False
             .Cursor = System.Windows.Forms.Cursors.Default
-            .DisplayQuality = CType(4, GdPicture.DisplayQuality)
+            .DisplayQuality = GdPicture.DisplayQuality.DisplayQualityBicubicHQ
             .DisplayQualityAuto = True
-            .DocumentAlignment = CType(4, GdPicture.ViewerDocumentAlignment)
-            .DocumentPosition = CType(0, GdPicture.ViewerDocumentPosition)
+            .DocumentAlignment = GdPicture.ViewerDocumentAlignment.DocumentAlignmentMiddleCenter
+            .DocumentPosition = GdPicture.ViewerDocumentPosition.DocumentPositionMiddleCenter
             .EnabledProgressBar = True
             .EnableMenu = True
             .EnableTextSelection = False
@@ -119,9 +119,9 @@ Public Class ViewImage
             .KeepDocumentPosition = False
             .Location = New System.Drawing.Point(0, 0)
             .LockViewer = False
-            .MouseButtonForMouseMode = CType(1, GdPicture.MouseButton)
+            .MouseButtonForMouseMode = GdPicture.MouseButton.MouseButtonLeft
             .MouseMode = GdPicture.ViewerMouseMode.MouseModePan
-            .MouseWheelMode = CType(1, GdPicture.ViewerMouseWheelMode)
+            .MouseWheelMode = GdPicture.ViewerMouseWheelMode.MouseWheelModeZoom
             .Name = "oGdViewer"
             .RectBorderColor = System.Drawing.Color.Black
             .RectBorderSize = 1
@@ -135,7 +135,7 @@ Public Class ViewImage
             .TabIndex = 6
             .ZoomCenterAtMousePosition = False
             .ZoomStep = 20
-            .ZoomMode = CType(2, GdPicture.ViewerZoomMode)
+            .ZoomMode = GdPicture.ViewerZoomMode.ZoomModeBestFit
             ' This later assignment is the one that takes effect.
             .ForceTemporaryModeForPDF = True
             .LockViewer = False
@@ -213,7 +213,7 @@ Public Class ViewImage
 
     Public Sub zoomBestFit()
         ' The current page is shown again so that the mode takes effect.
-        oGdViewer.ZoomMode = CType(2, GdPicture.ViewerZoomMode)
+        oGdViewer.ZoomMode = GdPicture.ViewerZoomMode.ZoomModeBestFit
         oGdViewer.DisplayPage(oGdViewer.CurrentPage)
     End Sub
 
@@ -302,7 +302,7 @@ Public Class ViewImage
         currentZoom = Me.oGdViewer.Zoom
         Me.oGdViewer.Size = New System.Drawing.Size(Me.Width, Me.Height)
         Me.oGdViewer.ZoomMode = currentZoomMode
-        If currentZoomMode = CType(4, GdPicture.ViewerZoomMode) Then
+        If currentZoomMode = GdPicture.ViewerZoomMode.ZoomModeCustom Then
             Me.oGdViewer.Zoom = currentZoom
         End If
     End Sub
@@ -481,7 +481,7 @@ Public Class ViewImage
         End If
 
         If imageID <> 0 Then
-            Me.oGdPictureImaging.SaveAsByteArray(imageID, bThumbnail, nbBytes, CType(6, GdPicture.DocumentFormat), 0)
+            Me.oGdPictureImaging.SaveAsByteArray(imageID, bThumbnail, nbBytes, GdPicture.DocumentFormat.DocumentFormatPNG, 0)
             ' The thumbnail image is released once it has been encoded. A zero ID means no
             ' thumbnail was made, and the function returns False.
             Me.oGdViewer.ReleaseGdPictureImage(imageID)
@@ -664,7 +664,7 @@ Public Class ViewImage
             ' A negative index means no annotation is selected.
             If (selIdx >= 0) Then
                 'une annotation est survolée
-                If .GetAnnotationFromIdx(selIdx).GetAnnotationType = CType(2, GdPicture.Annotation.GdPictureAnnotationType) Then
+                If .GetAnnotationFromIdx(selIdx).GetAnnotationType = GdPicture.Annotation.GdPictureAnnotationType.AnnotationTypeRectangleHighlighter Then
                     RaiseEvent HighLightClick() ' propagation de l'évènement vers le parent
                 Else
                     RaiseEvent AnnotClick() ' propagation de l'évènement vers le parent
@@ -735,7 +735,7 @@ Public Class ViewImage
         ' were. getImage runs this before saving.
         For i = 0 To Me.oGdViewer.GetAnnotationCount - 1
             annot = oGdViewer.GetAnnotationFromIdx(i)
-            If annot.GetAnnotationType = CType(2, GdPicture.Annotation.GdPictureAnnotationType) Then
+            If annot.GetAnnotationType = GdPicture.Annotation.GdPictureAnnotationType.AnnotationTypeRectangleHighlighter Then
                 oHight = oGdViewer.GetAnnotationFromIdx(i)
                 oColor = oHight.FillColor
                 If (oColor.Equals(System.Drawing.Color.Yellow)) Then

@@ -71,10 +71,10 @@ Module ScanHelpers
         SetBackgroundLayout(viewer, System.Windows.Forms.ImageLayout.None, 963, 922)
         Projet2LibScan.ScanViewDoc.SetViewerOption(viewer, True, 345, 262)
         Projet2LibScan.ScanViewDoc.SetViewerCursor(viewer, ImagingHelper.GetDefaultCursor(100, 99), 355, 330)
-        Projet2LibScan.ViewDoc.SetDisplayQuality(viewer, CType(4, DisplayQuality), 713, 687)
+        Projet2LibScan.ViewDoc.SetDisplayQuality(viewer, DisplayQuality.DisplayQualityBicubicHQ, 713, 687)
         Projet2LibScan.ScanViewDoc.SetViewerOption(viewer, True, 720, 653)
-        ResourceAccessor.SetDocumentAlignment(viewer, CType(4, ViewerDocumentAlignment), 9, 105)
-        Projet2LibScan.ThundernailDoc.SetDocumentPosition(viewer, CType(2, ViewerDocumentPosition), 320, 268)
+        ResourceAccessor.SetDocumentAlignment(viewer, ViewerDocumentAlignment.DocumentAlignmentMiddleCenter, 9, 105)
+        Projet2LibScan.ThundernailDoc.SetDocumentPosition(viewer, ViewerDocumentPosition.DocumentPositionTopRight, 320, 268)
         Projet2LibScan.ScanViewDoc.SetViewerOption(viewer, True, 787, 883)
         Projet2LibScan.ScanViewDoc.SetViewerOption(viewer, True, 865, 768)
         Projet2LibScan.ScanViewDoc.SetViewerOption(viewer, False, 957, 991)
@@ -87,9 +87,9 @@ Module ScanHelpers
         Dim gdToolbarControl5 As GdViewer = viewer
         gdToolbarControl5.Location = New Point(15, 16)
         viewer.LockViewer = False
-        viewer.MouseButtonForMouseMode = CType(1, GdPicture.MouseButton)
-        viewer.MouseMode = CType(2, ViewerMouseMode)
-        viewer.MouseWheelMode = CType(1, ViewerMouseWheelMode)
+        viewer.MouseButtonForMouseMode = GdPicture.MouseButton.MouseButtonLeft
+        viewer.MouseMode = ViewerMouseMode.MouseModePan
+        viewer.MouseWheelMode = ViewerMouseWheelMode.MouseWheelModeZoom
         gdToolbarControl5.Name = Projet2LibScan.ThundernailDoc.DecodeString(1786119585)
         viewer.OptimizeDrawingSpeed = True
         viewer.PdfDisplayFormField = True
@@ -125,8 +125,8 @@ Module ScanHelpers
 
         End If
         If flag2 Then
-            My.MyComputer.SetPdfCompression(pdf, CType(4, PdfCompression), 314, 279)
-            My.MyComputer.SetPdfCompression(pdf, CType(3, PdfCompression), 784, 830)
+            My.MyComputer.SetPdfCompression(pdf, PdfCompression.PdfCompressionJBIG2, 314, 279)
+            My.MyComputer.SetPdfCompression(pdf, PdfCompression.PdfCompressionJPEG, 784, 830)
             Dim i As Integer
             For i = 1 To Projet2LibScan.ScanViewDoc.GetPdfPageNumber(pdf, 50, 105)
 
