@@ -98,7 +98,7 @@ Partial Public Class ImgDoc
       gdv.DocumentPosition = GdPicture.ViewerDocumentPosition.DocumentPositionTopRight
       gdv.ZoomMode = GdPicture.ViewerZoomMode.ZoomModeWidthViewer
       Try
-        Dim retOpenDoc1 As GdPicture.GdPictureStatus = gdv.DisplayFromByteArray(pdfBytes)
+        gdv.DisplayFromByteArray(pdfBytes)
         idImg = gdv.GetPageThumbnailAsGdPictureImage(ww, hh, 1, Color.White)
 
         bImg = New Byte() {}
@@ -142,11 +142,11 @@ Partial Public Class ImgDoc
       gdv.DocumentPosition = GdPicture.ViewerDocumentPosition.DocumentPositionTopRight
       gdv.ZoomMode = GdPicture.ViewerZoomMode.ZoomModeWidthViewer
       Try
-        Dim retOpenDoc1 As GdPicture.GdPictureStatus = gdv.DisplayFromByteArray(pdfBytes)
+        gdv.DisplayFromByteArray(pdfBytes)
 
         ' Larger pages are scaled to ww x hh. Pages that already fit are rendered at their own
         ' size, so they are never enlarged.
-        If gdv.PageWidth > CInt(ww) Or gdv.PageHeight > CInt(hh) Then
+        If gdv.PageWidth > ww Or gdv.PageHeight > hh Then
           idImg = gdv.GetPageThumbnailAsGdPictureImage(ww, hh, 1, Color.White)
         Else
 
@@ -189,7 +189,7 @@ Partial Public Class ImgDoc
     Try
       iRetImg = imagingTool.CreateGdPictureImageFromFile(filePath)
       If iRetImg > 0 Then
-        Dim iRetSetImgFromDpm As Integer = ScanHelpers.ComputeResolution(paperSize, imagingTool, iRetImg)
+        ScanHelpers.ComputeResolution(paperSize, imagingTool, iRetImg)
         Dim intOffset As Integer
         imagingTool.SaveAsByteArray(iRetImg, bImgTiff, intOffset, GdPicture.DocumentFormat.DocumentFormatTIFF, TiffCompression.TiffCompressionAUTO)
         getImgTiff = True
@@ -310,9 +310,9 @@ Partial Public Class ImgDoc
       dH = HH / iH
       ' The smaller ratio is the limiting side. The other side is derived from it.
       If dW < dH Then
-        HH = CDbl(WW) * (CDbl(iH) / CDbl(iW))
+        HH = WW * (CDbl(iH) / CDbl(iW))
       Else
-        WW = CDbl(HH) * (CDbl(iW) / CDbl(iH))
+        WW = HH * (CDbl(iW) / CDbl(iH))
       End If
 
     End If

@@ -219,7 +219,6 @@ Namespace Projet2LibScan
             Dim bytesLength As Integer
             Dim Resolution As Integer
             Dim img As GdPictureImaging
-            Dim height As Integer
             ' The zoom of 200 is passed to the page render call.
             Dim zoom As Integer = 200
 
@@ -235,7 +234,7 @@ Namespace Projet2LibScan
                     ' for the final image operation.
                     Resolution = ScanHelpers.RenderPageToImage(document, zoom, True, 700, 691)
 
-                    height = ScanHelpers.ComputeResolution(paperSize, img, Resolution)
+                    ScanHelpers.ComputeResolution(paperSize, img, Resolution)
 
                     ' The image is serialised before the operation on the same id runs, so
                     ' bPageImg holds the image as it was before that call.

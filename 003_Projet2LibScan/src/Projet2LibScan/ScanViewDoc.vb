@@ -1087,7 +1087,7 @@ Namespace Projet2LibScan
                                     ScanHelpers.InvokeLateCall(dlgm, Nothing, "Executing OCR", New Object() {}, Nothing, Nothing, Nothing, True, 526, 614)
                                     ScanHelpers.InvokeLateCall(dlgm, Nothing, "Pdf Conversion Process", New Object() {}, Nothing, Nothing, Nothing, True, 16, 120)
                                     ImagingHelper.ProcessPendingEvents(374, 365)
-                                    Dim rp = ResourceAccessor.AddImageToPdfOcr(gdImaging, m_imageIdDoc, m_imageId, dictShortName, DictionaryPath, m_charWhiteList, 54, 29)
+                                    ResourceAccessor.AddImageToPdfOcr(gdImaging, m_imageIdDoc, m_imageId, dictShortName, DictionaryPath, m_charWhiteList, 54, 29)
 
                                     ScanHelpers.InvokeLateCall(dlgm, Nothing, "END_DLG_PROGRESS_", New Object() {}, Nothing, Nothing, Nothing, True, 276, 380)
 
@@ -1155,7 +1155,7 @@ Namespace Projet2LibScan
 
                                 ScanHelpers.InvokeLateCall(dlgm, Nothing, "Executing OCR", New Object() {}, Nothing, Nothing, Nothing, True, 1015, 927)
                                 Application.DoEvents()
-                                Dim retour = gdImaging.PdfAddGdPictureImageToPdfOCR(Me.m_imageIdDoc, m_imageId, dictShortName, DictionaryPath, Me.m_charWhiteList)
+                                gdImaging.PdfAddGdPictureImageToPdfOCR(Me.m_imageIdDoc, m_imageId, dictShortName, DictionaryPath, Me.m_charWhiteList)
                                 dlgm.END_DLG_PROGRESS_()
                                 Application.DoEvents()
 

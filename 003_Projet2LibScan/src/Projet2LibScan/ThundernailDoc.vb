@@ -43,8 +43,7 @@ Public Class ThundernailDoc
 
         If indPage <= ImgDoc.GetViewerValue(viewer, 350, 286) Then
             getThundernail = True
-            Dim firstPage As Integer = indPage
-            Dim imgThumbnail2 = My.MyApplication.GetThumbnail(viewer, 120, 120, firstPage, My.MyComputer.GetNamedColor(463, 503), 470, 430)
+            Dim imgThumbnail2 = My.MyApplication.GetThumbnail(viewer, 120, 120, indPage, My.MyComputer.GetNamedColor(463, 503), 470, 430)
             If imgThumbnail2 Then
                 If ImageList1.Images.Count > indPage - 1 Then
                     ImageList1.Images(indPage - 1) = New Bitmap(ResourceAccessor.GetBitmap(oImg2, imgThumbnail2, 418, 446))

@@ -731,7 +731,7 @@ Public Class ViewDoc
                     ' Region names combine the noRectangle prefix, the search text and the
                     ' occurrence, so they never equal the current-result name that navigation
                     ' removes.
-                    Me.oGdViewer.AddRegion(CType(Me.noRectangle & drows(i).Item("search") & "_" & drows(i).Item("occurence"), String), CType(x, Integer), CType(y, Integer), CType(w, Integer), CType(h, Integer), GdPicture.ForegroundMixMode.ForegroundMixModeMASKPEN, Me.oGdViewer.ARGB(255, 255, 255, 0))
+                    Me.oGdViewer.AddRegion(Me.noRectangle & drows(i).Item("search") & "_" & drows(i).Item("occurence"), CType(x, Integer), CType(y, Integer), CType(w, Integer), CType(h, Integer), GdPicture.ForegroundMixMode.ForegroundMixModeMASKPEN, Me.oGdViewer.ARGB(255, 255, 255, 0))
                 End If
             Next
             Me.oGdViewer.ClearRect()
@@ -781,8 +781,7 @@ Public Class ViewDoc
         Dim imaging As New GdPictureImaging
         Dim bResult As Boolean
         If indPage <= Me.oGdViewer.PageCount Then
-            Dim ipage As Integer = indPage
-            Dim imageId As Integer = My.MyApplication.GetThumbnail(Me.oGdViewer, 120, 120, ipage, Color.Gray, 468, 428)
+            Dim imageId As Integer = My.MyApplication.GetThumbnail(Me.oGdViewer, 120, 120, indPage, Color.Gray, 468, 428)
             If imageId <> 0 Then
                 ' The bitmap is copied before the GdPicture image is released, so the ImageList
                 ' keeps its own copy.
@@ -1459,8 +1458,7 @@ Public Class ViewDoc
             End Select
             c2 = c1
         Next
-        Dim endText As String = oSB.ToString
-        Return Trim(endText)
+        Return Trim(oSB.ToString)
     End Function
 
 #End Region

@@ -1048,9 +1048,7 @@ Public Class ViewImage
     End Sub
     Public Function getAnnotationSelId() As Integer
 
-        Dim i As Integer
-        i = Me.oGdViewer.GetSelectedAnnotation
-        Return i
+        Return Me.oGdViewer.GetSelectedAnnotation
 
     End Function
     ''' <summary>

@@ -84,13 +84,12 @@ Module ScanHelpers
         My.MyApplication.SetGamma(viewer, 1, 225, 159)
         Projet2LibScan.ScanViewDoc.SetViewerOption(viewer, False, 680, 717)
         Projet2LibScan.ScanViewDoc.SetViewerOption(viewer, False, 504, 414)
-        Dim gdToolbarControl5 As GdViewer = viewer
-        gdToolbarControl5.Location = New Point(15, 16)
+        viewer.Location = New Point(15, 16)
         viewer.LockViewer = False
         viewer.MouseButtonForMouseMode = GdPicture.MouseButton.MouseButtonLeft
         viewer.MouseMode = ViewerMouseMode.MouseModePan
         viewer.MouseWheelMode = ViewerMouseWheelMode.MouseWheelModeZoom
-        gdToolbarControl5.Name = Projet2LibScan.ThundernailDoc.DecodeString(1786119585)
+        viewer.Name = Projet2LibScan.ThundernailDoc.DecodeString(1786119585)
         viewer.OptimizeDrawingSpeed = True
         viewer.PdfDisplayFormField = True
         viewer.RectBorderColor = Color.Black
@@ -100,10 +99,9 @@ Module ScanHelpers
         viewer.ScrollLargeChange = 50
         viewer.ScrollSmallChange = 1
         viewer.SilentMode = False
-        Dim gdToolbarControl6 As GdViewer = viewer
         ' The size is 30 pixels smaller in each direction, which matches the 15,16 offset and
         ' leaves a margin on every side.
-        gdToolbarControl6.Size = New Size(width - 30, height - 30)
+        viewer.Size = New Size(width - 30, height - 30)
         viewer.TabIndex = 6
         viewer.Zoom = 0.001
         viewer.ZoomCenterAtMousePosition = False
@@ -314,9 +312,7 @@ Module ScanHelpers
         Else
             limit = width
         End If
-        Dim pixelWidth As Integer
-        pixelWidth = imageWidth
-        If CBool(Projet2LibScan.DlgWait.IsGreater((pixelWidth / targetResolution), limit, False, 41, 39)) Then
+        If CBool(Projet2LibScan.DlgWait.IsGreater((imageWidth / targetResolution), limit, False, 41, 39)) Then
             ' When the check passes, factor = targetResolution / resolution. For example, 200 /
             ' 300 gives about 0.667. Otherwise the factor stays 1.
             factor = targetResolution / resolution
