@@ -217,10 +217,10 @@ Namespace Projet2LibScan
             ' get image of the doc page
 
             Dim bytesLength As Integer
-            Dim Resolution As Integer
+            Dim pageImageId As Integer
             Dim img As GdPictureImaging
-            ' The zoom of 200 is passed to the page render call.
-            Dim zoom As Integer = 200
+            ' The page is rendered at 200 dpi.
+            Dim dpi As Integer = 200
 
             Dim pass As Boolean = False
             img = New GdPictureImaging()
@@ -232,14 +232,14 @@ Namespace Projet2LibScan
                     hasText = My.MyApplication.CheckPdfFlag(document, 672, 718)
                     ' The value returned here is the one used below as the image id for saving and
                     ' for the final image operation.
-                    Resolution = ScanHelpers.RenderPageToImage(document, zoom, True, 700, 691)
+                    pageImageId = ScanHelpers.RenderPageToImage(document, dpi, True, 700, 691)
 
-                    ScanHelpers.ComputeResolution(paperSize, img, Resolution)
+                    ScanHelpers.ComputeResolution(paperSize, img, pageImageId)
 
                     ' The image is serialised before the operation on the same id runs, so
                     ' bPageImg holds the image as it was before that call.
-                    SaveImageAsBytes(img, Resolution, bPageImg, bytesLength, DocumentFormat.DocumentFormatTIFF, 4, 820, 790)
-                    ResourceAccessor.ApplyImageOperation(img, Resolution, 767, 639)
+                    SaveImageAsBytes(img, pageImageId, bPageImg, bytesLength, DocumentFormat.DocumentFormatTIFF, 4, 820, 790)
+                    ResourceAccessor.ApplyImageOperation(img, pageImageId, 767, 639)
 
                     pass = True
                 End If

@@ -204,7 +204,7 @@ Namespace Projet2LibScan
         ''' an empty string when no size matches.
         ''' </summary>
         Public Function GetScanPaperFormat() As String
-            Dim fbottom, fheight, fwidth, faspectration As Double
+            Dim fbottom, ftop, fleft, fright As Double
             Dim nHeight, nWidth As Integer
 
             If m_ScanProtocol = 1 Then
@@ -223,9 +223,9 @@ Namespace Projet2LibScan
                 ElseIf ScanHelpers.GetPaperSize(gdImaging, 228, 193) = TwainPaperSize.USLedger Then
                     Return "Auto"
                 Else
-                    ThundernailDoc.GetImageLayout(gdImaging, fwidth, fheight, faspectration, fbottom, 441, 421)
+                    ThundernailDoc.GetImageLayout(gdImaging, fleft, ftop, fright, fbottom, 441, 421)
 
-                    nWidth = CInt(Fix(ThundernailDoc.RoundOrTruncate(ThundernailDoc.RoundOrTruncate(faspectration, 749, 718), 778, 808)))
+                    nWidth = CInt(Fix(ThundernailDoc.RoundOrTruncate(ThundernailDoc.RoundOrTruncate(fright, 749, 718), 778, 808)))
                     nHeight = CInt(Fix(ThundernailDoc.RoundOrTruncate(ThundernailDoc.RoundOrTruncate(fbottom, 312, 283), 793, 827)))
 
                     ' A4 and A4landscape both need nWidth 8 and nHeight 11 and differ only in
@@ -254,8 +254,8 @@ Namespace Projet2LibScan
                     End If
                 End If
             Else
-                ThundernailDoc.GetImageLayout(gdImaging, fwidth, fheight, faspectration, fbottom, 1021, 992)
-                nWidth = CInt(Fix(ThundernailDoc.RoundOrTruncate(ThundernailDoc.RoundOrTruncate(faspectration, 479, 508), 3, 33)))
+                ThundernailDoc.GetImageLayout(gdImaging, fleft, ftop, fright, fbottom, 1021, 992)
+                nWidth = CInt(Fix(ThundernailDoc.RoundOrTruncate(ThundernailDoc.RoundOrTruncate(fright, 479, 508), 3, 33)))
                 nHeight = CInt(Fix(ThundernailDoc.RoundOrTruncate(ThundernailDoc.RoundOrTruncate(fbottom, 16, 51), 23, 53)))
                 If nWidth = 8 And nHeight = 11 And nHeight < fbottom Then
                     Return "A4"
@@ -385,22 +385,22 @@ Namespace Projet2LibScan
         End Function
         ''' <summary>
         ''' Left offset for a WIA layout, non-zero only when InvokeScannerCommand(7, 61) is True. In
-        ''' auto mode the page is centred within e: with d = 8.3 and e = 8.5 the offset is (8.5 -
-        ''' 8.3) / 2 = 0.1, and a d equal to or wider than e gives 0. In manual mode
-        ''' m_wiaFeederOffsetValue is used only when it lies strictly between 0 and e; otherwise the
-        ''' offset is 0.
+        ''' auto mode the page is centred within feedWidth: with pageWidth = 8.3 and feedWidth = 8.5
+        ''' the offset is (8.5 - 8.3) / 2 = 0.1, and a pageWidth equal to or wider than feedWidth
+        ''' gives 0. In manual mode m_wiaFeederOffsetValue is used only when it lies strictly between
+        ''' 0 and feedWidth; otherwise the offset is 0.
         ''' </summary>
-        Private Function ComputeFeederOffset(ByVal d As Double) As Double
+        Private Function ComputeFeederOffset(ByVal pageWidth As Double) As Double
             If My.MyComputer.InvokeScannerCommand(gdImaging, 7, 61) Then
-                Dim e As Double
-                e = ThundernailDoc.GetHorizontalSheetFeedSize(gdImaging, 357, 301)
+                Dim feedWidth As Double
+                feedWidth = ThundernailDoc.GetHorizontalSheetFeedSize(gdImaging, 357, 301)
                 If Me.m_wiaFeederOffsetAuto Then
-                    If d < e Then
-                        Return (e - d) / 2
+                    If pageWidth < feedWidth Then
+                        Return (feedWidth - pageWidth) / 2
                     Else
                         Return 0
                     End If
-                ElseIf Me.m_wiaFeederOffsetValue > 0 And Me.m_wiaFeederOffsetValue < e Then
+                ElseIf Me.m_wiaFeederOffsetValue > 0 And Me.m_wiaFeederOffsetValue < feedWidth Then
                     Return Me.m_wiaFeederOffsetValue
                 Else
                     Return 0
@@ -955,8 +955,8 @@ Namespace Projet2LibScan
         ''' again inside setScanPaperFormat, so the layout offset is recomputed for the new feeder
         ''' mode.
         ''' </summary>
-        Private Sub SetFeederMode(ByVal d As Boolean)
-            My.MyApplication.ConfigureFeeder(Me.gdImaging, d, 351, 301)
+        Private Sub SetFeederMode(ByVal enabled As Boolean)
+            My.MyApplication.ConfigureFeeder(Me.gdImaging, enabled, 351, 301)
 
 
             setScanPaperFormat(m_scanPaperFormat)
@@ -1285,7 +1285,7 @@ Namespace Projet2LibScan
         ''' </summary>
         Public Function ScanMultiPagesDoc_ScanPage(ByVal nbPagesScan As Integer, ByVal blankCoef As Single, ByRef blankPage As Boolean, ByRef bGdImage As Byte()) As Boolean
             'des variables
-            Dim newResolution As Integer
+            Dim bytesLength As Integer
             Dim opst As Boolean = False
             bGdImage = Nothing
             If m_ScanProtocol = 1 Then
@@ -1294,7 +1294,7 @@ Namespace Projet2LibScan
                     m_imageId = My.MyApplication.QueryTwainSource(gdImaging, m_ownerHandle, 331, 334)
                     If m_imageId <> 0 Then
 
-                        PdfDoc.SaveImageAsBytes(gdImaging, m_imageId, bGdImage, newResolution, DocumentFormat.DocumentFormatTIFF, TiffCompression.TiffCompressionAUTO, 792, 826)
+                        PdfDoc.SaveImageAsBytes(gdImaging, m_imageId, bGdImage, bytesLength, DocumentFormat.DocumentFormatTIFF, TiffCompression.TiffCompressionAUTO, 792, 826)
                         If blankCoef > 0 AndAlso PdfDoc.IsPageBlank(gdImaging, m_imageId, blankCoef, 756, 764) Then
                             blankPage = True
                         Else
@@ -1328,7 +1328,7 @@ Namespace Projet2LibScan
 
                     If m_imageId <> 0 Then
 
-                        PdfDoc.SaveImageAsBytes(gdImaging, m_imageId, bGdImage, newResolution, DocumentFormat.DocumentFormatTIFF, TiffCompression.TiffCompressionAUTO, 202, 232)
+                        PdfDoc.SaveImageAsBytes(gdImaging, m_imageId, bGdImage, bytesLength, DocumentFormat.DocumentFormatTIFF, TiffCompression.TiffCompressionAUTO, 202, 232)
                         If blankCoef > 0 AndAlso PdfDoc.IsPageBlank(gdImaging, m_imageId, blankCoef, 743, 751) Then
                             blankPage = True
                         Else

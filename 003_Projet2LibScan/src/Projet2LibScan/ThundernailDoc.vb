@@ -65,7 +65,7 @@ Public Class ThundernailDoc
 
     Function getFirstThumbnail(ByRef bThumbnail As Byte()) As Boolean
         Dim oImg As New GdPictureImaging, imgThumb As Integer, ThumbnailLength As Integer
-        Dim i As Boolean = False
+        Dim done As Boolean = False
         If ImgDoc.GetViewerValue(viewer, 97, 95) > 120 _
         Or ImgDoc.GetViewerValue(viewer, 116, 75) > 120 Then
             imgThumb = My.MyApplication.GetThumbnail(viewer, 120, 120, 1, My.MyComputer.GetNamedColor(960, 1016), 853, 813)
@@ -78,11 +78,11 @@ Public Class ThundernailDoc
         If imgThumb Then
             oImg.SaveAsByteArray(imgThumb, bThumbnail, ThumbnailLength, DocumentFormat.DocumentFormatJPEG, 0)
             viewer.ReleaseGdPictureImage(imgThumb)
-            i = True
+            done = True
         End If
         oImg.Dispose()
         oImg = Nothing
-        Return i
+        Return done
     End Function
 
     Friend Shared Function SelectImagingSetting(ByVal imaging As GdPictureImaging, ByVal value As Integer, ByVal key1 As Integer, ByVal key2 As Integer) As Boolean
@@ -178,13 +178,13 @@ Public Class ThundernailDoc
         Loop
     End Sub
 
-    Friend Shared Function GetImageLayout(ByVal imaging As GdPictureImaging, ByRef left As Double, ByRef top As Double, ByRef width As Double, ByRef height As Double, ByVal key1 As Integer, ByVal key2 As Integer) As Boolean
+    Friend Shared Function GetImageLayout(ByVal imaging As GdPictureImaging, ByRef left As Double, ByRef top As Double, ByRef right As Double, ByRef bottom As Double, ByVal key1 As Integer, ByVal key2 As Integer) As Boolean
         Do
             Select Case key2 Xor key1
                 Case 28
-                    Return imaging.TwainGetImageLayout(left, top, width, height)
+                    Return imaging.TwainGetImageLayout(left, top, right, bottom)
                 Case 29
-                    Return imaging.WiaGetImageLayout(left, top, width, height)
+                    Return imaging.WiaGetImageLayout(left, top, right, bottom)
             End Select
         Loop
     End Function

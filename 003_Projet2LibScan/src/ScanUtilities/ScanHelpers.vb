@@ -114,15 +114,15 @@ Module ScanHelpers
         Dim imaging As New GdPictureImaging
         Dim stream As New System.IO.MemoryStream(source)
         Dim memoryStream As New System.IO.MemoryStream
-        Dim flag2 As Boolean = True
+        Dim succeeded As Boolean = True
         ' The PDF is skipped only when it loads, the flag check passes, and the password is not
         ' accepted. In that case the source bytes are returned unchanged.
         If ((ResourceAccessor.PdfStreamOperation(pdf, stream, 541, 627) = GdPictureStatus.OK) AndAlso My.MyApplication.CheckPdfFlag(pdf, 153, 244)) AndAlso Not Projet2LibScan.ThundernailDoc.ApplyPdfPassword(pdf, Projet2LibScan.ThundernailDoc.DecodeString(1786119607), 842, 848) Then
 
-            flag2 = False
+            succeeded = False
 
         End If
-        If flag2 Then
+        If succeeded Then
             My.MyComputer.SetPdfCompression(pdf, PdfCompression.PdfCompressionJBIG2, 314, 279)
             My.MyComputer.SetPdfCompression(pdf, PdfCompression.PdfCompressionJPEG, 784, 830)
             Dim i As Integer
@@ -209,14 +209,14 @@ Module ScanHelpers
 
                 memoryStream.Close()
                 memoryStream.Dispose()
-                flag2 = True
+                succeeded = True
             Else
-                flag2 = False
+                succeeded = False
             End If
             pdf.CloseDocument()
         Else
             pdf.CloseDocument()
-            flag2 = False
+            succeeded = False
         End If
         imaging.Dispose()
         If Not IsNothing(pdf) Then
@@ -227,11 +227,11 @@ Module ScanHelpers
             stream = Nothing
         End If
         ' On any failure the caller gets the original bytes back, together with False.
-        If Not flag2 Then
+        If Not succeeded Then
             result = source
         End If
 
-        Return flag2
+        Return succeeded
     End Function
 
     ''' <summary>
@@ -261,14 +261,14 @@ Module ScanHelpers
     End Function
 
     Public Function ComputeResolution(ByVal paperName As String, ByVal imaging As GdPictureImaging, ByVal imageId As Integer) As Integer
-        Dim num As Integer = CInt(Projet2LibScan.ThundernailDoc.RoundOrTruncate(Projet2LibScan.PdfDoc.GetResolution(imaging, imageId, 839, 816), 924, 958))
+        Dim dpi As Integer = CInt(Projet2LibScan.ThundernailDoc.RoundOrTruncate(Projet2LibScan.PdfDoc.GetResolution(imaging, imageId, 839, 816), 924, 958))
         Dim width As Double = 0
         Dim height As Double = 0
         GetPaperDimensions(paperName, width, height)
         Dim limit As Object = 0
         ' The first two property reads are compared against the paper size multiplied by dpi. The
         ' limit becomes width or height depending on which of the next two reads is larger.
-        If ((ResourceAccessor.GetImageProperty(imaging, imageId, 665, 753) > (width * num)) Or (ResourceAccessor.GetImageProperty(imaging, imageId, 306, 347) > (height * num))) Then
+        If ((ResourceAccessor.GetImageProperty(imaging, imageId, 665, 753) > (width * dpi)) Or (ResourceAccessor.GetImageProperty(imaging, imageId, 306, 347) > (height * dpi))) Then
             If (ResourceAccessor.GetImageProperty(imaging, imageId, 468, 444) < ResourceAccessor.GetImageProperty(imaging, imageId, 692, 733)) Then
                 limit = width
             Else
@@ -277,19 +277,19 @@ Module ScanHelpers
         Else
             limit = width
         End If
-        Dim k1 As Integer
-        k1 = ResourceAccessor.GetImageProperty(imaging, imageId, 707, 683)
-        num = CInt(Projet2LibScan.ThundernailDoc.RoundOrTruncate(Projet2LibScan.PdfDoc.GetResolution(imaging, imageId, 694, 705), 286, 316))
+        Dim pixelWidth As Integer
+        pixelWidth = ResourceAccessor.GetImageProperty(imaging, imageId, 707, 683)
+        dpi = CInt(Projet2LibScan.ThundernailDoc.RoundOrTruncate(Projet2LibScan.PdfDoc.GetResolution(imaging, imageId, 694, 705), 286, 316))
         ' If pixels divided by dpi exceed the limit, the dpi is raised to pixels divided by the
         ' limit. For example, 3400 / 8.5 gives 400. That value is then written as both the
         ' horizontal and the vertical resolution. A paper name that matches none gives no limit
         ' (0), and the resolution stays as it is.
-        If limit > 0 AndAlso ((k1 / num) > limit) Then
-            num = CInt((k1 / limit))
-            imaging.SetHorizontalResolution(imageId, num)
-            imaging.SetVerticalResolution(imageId, num)
+        If limit > 0 AndAlso ((pixelWidth / dpi) > limit) Then
+            dpi = CInt((pixelWidth / limit))
+            imaging.SetHorizontalResolution(imageId, dpi)
+            imaging.SetVerticalResolution(imageId, dpi)
         End If
-        Return num
+        Return dpi
 
     End Function
 
