@@ -20,8 +20,8 @@ Public Class ViewDoc
     Private bHighLight As Boolean 'Si le texte doit etre rehause
     Private nbPageHighLight() As Boolean 'Pour chaque page si elle est deja auto rehause
     Private lastSearchedText As String 'Nom du dernier texte recherche
-    Private lastSearchedText2 As String 'Page du dernier texte recherche
-    Private lastSearchedText3 As String 'Occurence du dernier texte recherche
+    Private lastSearchedPage As String 'Page du dernier texte recherche
+    Private lastSearchedOccurrence As String 'Occurence du dernier texte recherche
     Private alSearchText() As DataRow 'Liste des donnees de la recherche
     Private currentSearchItem As Integer 'Element courant de la recherche
     ''' <summary>
@@ -234,7 +234,7 @@ Public Class ViewDoc
     ''' <param name="nbMc">Le nombre de metaclass</param>
     ''' <returns>true/false si le rehaussement est annule ou pas</returns>
     ''' <remarks></remarks>
-    Public Function setHihLightMc(ByRef stopHighLight As Boolean, ByVal pBarImport As ProgressBar, ByVal nbMc As Integer) As Boolean
+    Public Function setHighLightMc(ByRef stopHighLight As Boolean, ByVal pBarImport As ProgressBar, ByVal nbMc As Integer) As Boolean
 
         ' With highlighting on, the result is that of setHighLight: False when the scan was
         ' cancelled.
@@ -564,7 +564,7 @@ Public Class ViewDoc
         pBarImport.Step = 1
         pBarImport.Value = 1
         Dim actionHighlightMC(listHighLightText.Length - 1) As Boolean
-        Dim y As Integer = 1
+        Dim numPage As Integer = 1
         For i As Integer = 0 To listHighLightText.Length - 1 Step 1
             actionHighlightMC(i) = False
         Next
@@ -577,14 +577,14 @@ Public Class ViewDoc
             'Pour chaque McTexte Nodup
             If actionHighlightMC(indMc) = False Then
                 currentMcText = listHighLightText(indMc)
-                y = 1
+                numPage = 1
 
                 resetOccurMC(listOccurMC)
 
                 Dim k As Integer = 1
 
                 ' Every later entry with the same cleaned text is handled in this same pass, and
-                ' they all share k and the page cursor y. listHighLightOccur therefore holds a
+                ' they all share k and the page cursor numPage. listHighLightOccur therefore holds a
                 ' rank counted across all of those entries. Example: two entries for one text with
                 ' ranks 1 and 3 record the first accepted match, skip the second and record the
                 ' third.
@@ -592,21 +592,21 @@ Public Class ViewDoc
 
                     If currentMcText = listHighLightText(j) Then
                         Dim endLoop As Boolean = False
-                        ' y is not reset between entries of the same pass, so each entry resumes
+                        ' numPage is not reset between entries of the same pass, so each entry resumes
                         ' on the page where the previous one stopped.
-                        While y <= Me.oGdViewer.PageCount And Not endLoop = True And Not stopHighLight = True
+                        While numPage <= Me.oGdViewer.PageCount And Not endLoop = True And Not stopHighLight = True
                             pBarImport.PerformStep()
                             ' Lets the UI run during the scan; this is the only point where the
                             ' caller can set stopHighLight to cancel.
                             Application.DoEvents()
                             ' OccureTmp is the 1-based occurrence of this exact original value on
-                            ' page y. It counts every hit, accepted or not, so the stored number
+                            ' page numPage. It counts every hit, accepted or not, so the stored number
                             ' can be passed back to PdfSearchText later to find the same hit
                             ' again.
                             Dim OccureTmp As Integer = getHighLightedMC(listHighLightTextOri(j), ListHighLightTextNoDup, listOccurMC)
-                            If Me.oGdViewer.PdfSearchText(y, listHighLightTextOri(j), OccureTmp, False, x1, y1, w1, h1) Then
+                            If Me.oGdViewer.PdfSearchText(numPage, listHighLightTextOri(j), OccureTmp, False, x1, y1, w1, h1) Then
 
-                                If ctrlSearchText(1, y, listHighLightTextOri(j), x1, y1, w1, h1) Then
+                                If ctrlSearchText(1, numPage, listHighLightTextOri(j), x1, y1, w1, h1) Then
                                     ' Only the match whose rank equals the configured occurrence
                                     ' is recorded; earlier accepted matches just advance k.
                                     If k = listHighLightOccur(j) Then
@@ -615,7 +615,7 @@ Public Class ViewDoc
 
                                         temprow("search") = listHighLightText(j)
                                         temprow("value") = listHighLightTextOri(j)
-                                        temprow("page") = y
+                                        temprow("page") = numPage
                                         temprow("occurence") = OccureTmp
                                         temprow("Left") = x1
                                         temprow("Top") = y1
@@ -633,7 +633,7 @@ Public Class ViewDoc
                             Else
                                 ' There is no further hit on this page, so the scan moves to the
                                 ' next page and every occurrence counter restarts at 1.
-                                y = y + 1
+                                numPage = numPage + 1
                                 resetOccurMC(listOccurMC)
                             End If
                         End While
@@ -866,18 +866,18 @@ Public Class ViewDoc
     Private Sub showSearchMC()
         ' Removing the previous region first keeps at most one current-result frame.
         Me.oGdViewer.RemoveRegionByName(Me.noRectangle)
-        lastSearchedText2 = CType(Me.alSearchText(currentSearchItem).Item("page"), String)
-        lastSearchedText3 = CType(Me.alSearchText(currentSearchItem).Item("occurence"), String)
-        If Me.oGdViewer.CurrentPage <> CType(lastSearchedText2, Double) Then
+        lastSearchedPage = CType(Me.alSearchText(currentSearchItem).Item("page"), String)
+        lastSearchedOccurrence = CType(Me.alSearchText(currentSearchItem).Item("occurence"), String)
+        If Me.oGdViewer.CurrentPage <> CType(lastSearchedPage, Double) Then
             ' getPage also draws the configured highlights of that page if they are not drawn yet.
-            getPage(CType(lastSearchedText2, Integer))
+            getPage(CType(lastSearchedPage, Integer))
         End If
         Dim x As Single
         Dim y As Single
         Dim w As Single
         Dim h As Single
 
-        If Me.oGdViewer.PdfSearchText(CType(Me.alSearchText(currentSearchItem).Item("value"), String), CType(lastSearchedText3, Integer), False) Then
+        If Me.oGdViewer.PdfSearchText(CType(Me.alSearchText(currentSearchItem).Item("value"), String), CType(lastSearchedOccurrence, Integer), False) Then
             ImgDoc.GetViewArea(Me.oGdViewer, x, y, w, h, 24, 21)
             Dim i As Integer = Me.oGdViewer.AddRegion(Me.noRectangle, CType(x - 2, Integer), CType(y - 2, Integer), CType(w + 4, Integer), CType(h + 4, Integer), ForegroundMixMode.ForegroundMixModeMASKPEN, Me.oGdViewer.ARGB(255, 255, 255, 0))
             Me.oGdViewer.SetRegionBorderWidth(i, 2)
@@ -1204,17 +1204,17 @@ Public Class ViewDoc
         ' entireW value accepts every hit.
         Dim dist As Single = 0.01
         If entireW = 1 Then
-            Dim t As String = PdfDoc.GetPageTextArea(Me.oGdViewer, ipage, Left, Top, Width, Height, 594, 635)
+            Dim areaText As String = PdfDoc.GetPageTextArea(Me.oGdViewer, ipage, Left, Top, Width, Height, 594, 635)
             Dim occur As Integer = 0
             ' While the area reads back as "_", it is widened by 0.01 inch per side on each try,
             ' for at most 10 tries, or 0.10 inch. Example: on the third try Left is reduced by
             ' 0.03 and Width grows by 0.06.
-            While t = "_" And occur < 10
+            While areaText = "_" And occur < 10
                 occur = occur + 1
-                t = PdfDoc.GetPageTextArea(Me.oGdViewer, ipage, Left - occur * dist, Top - occur * dist, Width + occur * 2 * dist, Height + occur * 2 * dist, 817, 792)
+                areaText = PdfDoc.GetPageTextArea(Me.oGdViewer, ipage, Left - occur * dist, Top - occur * dist, Width + occur * 2 * dist, Height + occur * 2 * dist, 817, 792)
             End While
 
-            If methodHighLigth(t, sText) = 1 Then
+            If methodHighLight(areaText, sText) = 1 Then
                 Return True
             Else
                 Return False
@@ -1235,8 +1235,8 @@ Public Class ViewDoc
         ' currentSearchItem is -1 after a failed search, and nothing is drawn then.
         If currentSearchItem >= 0 And Me.alSearchText.Length > 0 Then
 
-            lastSearchedText3 = CType(Me.alSearchText(currentSearchItem).Item("occurence"), String)
-            If Me.oGdViewer.PdfSearchText(lastSearchedText, CType(lastSearchedText3, Integer), False) Then
+            lastSearchedOccurrence = CType(Me.alSearchText(currentSearchItem).Item("occurence"), String)
+            If Me.oGdViewer.PdfSearchText(lastSearchedText, CType(lastSearchedOccurrence, Integer), False) Then
                 Dim x As Single
                 Dim y As Single
                 Dim w As Single
@@ -1347,11 +1347,11 @@ Public Class ViewDoc
     ''' <param name="Pattern">Le pattern a verifier</param>
     ''' <returns>-1 si le pattern n'est pas valide, 1 sinon</returns>
     ''' <remarks></remarks>
-    Private Function methodHighLigth(ByVal text As String, ByVal Pattern As String) As Integer
+    Private Function methodHighLight(ByVal text As String, ByVal Pattern As String) As Integer
 
         ' Both sides go through cleanText, so case, accents and punctuation do not affect the
         ' match.
-        Dim resultHighLigth As Integer = -1
+        Dim resultHighLight As Integer = -1
         Dim sPattern As String = cleanText(Pattern)
         Dim sText As String = cleanText(text)
 
@@ -1366,19 +1366,19 @@ Public Class ViewDoc
                 ' An empty piece, left by two marks in a row, or a lone "_" is not compared.
                 If tabText(i) <> "" And tabText(i) <> "_" Then
                     If compareStringSimple(sPattern, tabText(i)) = 1 Then
-                        resultHighLigth = 1
+                        resultHighLight = 1
                         Exit For
                     End If
                 End If
             Next
         Else
             If compareStringSimple(sPattern, sText) = 1 Then
-                resultHighLigth = 1
+                resultHighLight = 1
             Else
-                resultHighLigth = -1
+                resultHighLight = -1
             End If
         End If
-        Return resultHighLigth
+        Return resultHighLight
     End Function
     ''' <summary>
     ''' Compare deux string

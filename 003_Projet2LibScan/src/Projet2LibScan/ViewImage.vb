@@ -500,22 +500,22 @@ Public Class ViewImage
     Public Function setImageWithAnnotations() As Boolean
 
         Dim oMemoryStream As System.IO.MemoryStream
-        Dim xBitmap As Bitmap
-        Dim yBitmap As Bitmap
+        Dim oldBitmap As Bitmap
+        Dim newBitmap As Bitmap
 
-        Dim x As Integer
+        Dim imgWidth As Integer
         Dim w As Integer
         Dim xMin As Integer
         Dim xMax As Integer
         Dim h As Integer
-        Dim y As Integer
+        Dim imgHeight As Integer
         Dim yMin As Integer
-        Dim ymax2 As Integer
+        Dim yMax As Integer
 
 
         ' Nothing changes when there are no annotations, or when all of them already fit inside
         ' the image.
-        If Me.getAnnotationsBounds(xMin, yMin, xMax, ymax2) Then
+        If Me.getAnnotationsBounds(xMin, yMin, xMax, yMax) Then
 
             With Me.oGdPictureImaging
 
@@ -523,12 +523,12 @@ Public Class ViewImage
                 Dim yresol As Integer = .GetVerticalResolution(Me.originalImgID)
 
 
-                x = .GetWidth(Me.originalImgID)
+                imgWidth = .GetWidth(Me.originalImgID)
 
-                y = .GetHeight(Me.originalImgID)
+                imgHeight = .GetHeight(Me.originalImgID)
 
-                w = x
-                h = y
+                w = imgWidth
+                h = imgHeight
 
                 Dim correct As Boolean = False
 
@@ -551,38 +551,38 @@ Public Class ViewImage
 
                 ' Only the right and bottom edges grow the width and height here. The shift for a
                 ' negative xMin or yMin is added through "w - xdst" and "h - ydst".
-                If xMax > x Then
+                If xMax > imgWidth Then
                     w = xMax
                     correct = True
                 End If
 
-                If ymax2 > y Then
-                    h = ymax2
+                If yMax > imgHeight Then
+                    h = yMax
                     correct = True
                 End If
 
 
                 If correct Then
 
-                    xBitmap = New Bitmap(.GetBitmapFromGdPictureImage(Me.originalImgID))
-                    yBitmap = New Bitmap(w - xdst, h - ydst)
+                    oldBitmap = New Bitmap(.GetBitmapFromGdPictureImage(Me.originalImgID))
+                    newBitmap = New Bitmap(w - xdst, h - ydst)
 
-                    Dim g As Graphics = Graphics.FromImage(yBitmap)
+                    Dim g As Graphics = Graphics.FromImage(newBitmap)
 
 
-                    Dim xrectsrc As New Rectangle(0, 0, x, y)
-                    Dim yrectdst As New Rectangle(xsrc, ysrc, x, y)
+                    Dim xrectsrc As New Rectangle(0, 0, imgWidth, imgHeight)
+                    Dim yrectdst As New Rectangle(xsrc, ysrc, imgWidth, imgHeight)
 
                     g.FillRectangle(Brushes.White, 0, 0, w - xdst, h - ydst)
 
-                    g.DrawImage(xBitmap, yrectdst, xrectsrc, GraphicsUnit.Pixel)
+                    g.DrawImage(oldBitmap, yrectdst, xrectsrc, GraphicsUnit.Pixel)
                     g.Dispose()
-                    xBitmap.Dispose()
+                    oldBitmap.Dispose()
 
                     ' The former image is released once the new one is displayed.
                     Dim formerImgID As Integer = Me.originalImgID
-                    Me.originalImgID = .CreateGdPictureImageFromBitmap(yBitmap)
-                    yBitmap.Dispose()
+                    Me.originalImgID = .CreateGdPictureImageFromBitmap(newBitmap)
+                    newBitmap.Dispose()
 
                     ' A bitmap made from a Bitmap does not carry the old DPI, so both resolutions
                     ' are copied across explicitly.
@@ -693,12 +693,12 @@ Public Class ViewImage
         End Try
 
     End Function
-    Public Function newAnnotation(ByVal AnnotTest As String, ByVal oFont As System.Drawing.Font, ByVal oForeColor As System.Drawing.Color, ByVal oBackColor As System.Drawing.Color, ByVal opac As Integer, ByVal oBorderClolor As System.Drawing.Color, ByVal oBorderEpais As Integer) As Boolean
+    Public Function newAnnotation(ByVal AnnotText As String, ByVal oFont As System.Drawing.Font, ByVal oForeColor As System.Drawing.Color, ByVal oBackColor As System.Drawing.Color, ByVal opac As Integer, ByVal oBorderColor As System.Drawing.Color, ByVal oBorderEpais As Integer) As Boolean
         Try
             ' opac is the alpha, from 0 to 255. A value outside that range makes FromArgb throw,
             ' and the function then returns False.
             Dim col As Color = System.Drawing.Color.FromArgb(opac, oBackColor.R, oBackColor.G, oBackColor.B)
-            Me.oGdViewer.AddTextAnnotationInteractive(AnnotTest, oForeColor, oFont.Name, oFont.Style, oFont.Size, True, oBorderClolor, col, 1.0F, 0.0F)
+            Me.oGdViewer.AddTextAnnotationInteractive(AnnotText, oForeColor, oFont.Name, oFont.Style, oFont.Size, True, oBorderColor, col, 1.0F, 0.0F)
 
             ' Relies on the annotation just added being the last index.
             Me.setAnnotationBordEpais(oGdViewer.GetAnnotationCount - 1, oBorderEpais)
