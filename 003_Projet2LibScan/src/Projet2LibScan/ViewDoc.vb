@@ -1109,7 +1109,7 @@ Public Class ViewDoc
                             End If
 
                             'pour chaque occurence a rehausser
-                            Me.oGdViewer.AddRegionInches(Me.noRectangle & CType(i, String) & "_" & CStr(j), CType(x - dist, Single), CType(y - dist / 2, Single), CType(w + 2 * dist, Single), CType(h + dist, Single), ForegroundMixMode.ForegroundMixModeMASKPEN, Me.oGdViewer.ARGB(255, 255, 255, 0))
+                            Me.oGdViewer.AddRegionInches(Me.noRectangle & CType(i, String) & "_" & CStr(j), x - dist, y - dist / 2, w + 2 * dist, h + dist, ForegroundMixMode.ForegroundMixModeMASKPEN, Me.oGdViewer.ARGB(255, 255, 255, 0))
                         End If
                     End While
 
@@ -1150,7 +1150,7 @@ Public Class ViewDoc
                             End If
 
                             'pour chaque occurence a rehausser
-                            Me.oGdViewer.AddRegionInches(Me.noRectangle & CType(i, String) & "_" & CStr(j), CType(x - dist, Single), CType(y - dist / 2, Single), CType(w + 2 * dist, Single), CType(h + dist, Single), ForegroundMixMode.ForegroundMixModeMASKPEN, Me.oGdViewer.ARGB(255, 255, 255, 0))
+                            Me.oGdViewer.AddRegionInches(Me.noRectangle & CType(i, String) & "_" & CStr(j), x - dist, y - dist / 2, w + 2 * dist, h + dist, ForegroundMixMode.ForegroundMixModeMASKPEN, Me.oGdViewer.ARGB(255, 255, 255, 0))
                         End If
                     End While
 

@@ -185,7 +185,7 @@ Module ScanHelpers
                                         Projet2LibScan.ViewDoc.RunPdfCommand(pdf, 764, 679)
                                         ' The image is redrawn over the same rectangle: x1, page
                                         ' height minus y3, width x2 - x1 and height y3 - y1.
-                                        DrawPdfImage(pdf, imageName, x1, (CSng(Projet2LibScan.DlgWait.GetPageHeight(pdf, 842, 845)) - y3), (x2 - x1), (y3 - y1), 809, 860)
+                                        DrawPdfImage(pdf, imageName, x1, (Projet2LibScan.DlgWait.GetPageHeight(pdf, 842, 845) - y3), (x2 - x1), (y3 - y1), 809, 860)
                                     End If
                                 End If
                                 ' This runs for every extracted image, whether or not it was
