@@ -68,19 +68,19 @@ Partial Public Class ImgDoc
     imagingTool = New GdPictureImaging
     gdv.DisplayFromByteArray(pdfBytes)
     Dim idImg As Integer = gdv.GetPageThumbnailAsGdPictureImage(ww, hh, 1, Color.White)
-    Dim tifOutMemoryStream As New MemoryStream
-    imagingTool.SaveToStream(idImg, tifOutMemoryStream, GdPicture.DocumentFormat.DocumentFormatJPEG, 0)
-    tifOutMemoryStream.Position = 0
+    Dim jpegMemoryStream As New MemoryStream
+    imagingTool.SaveToStream(idImg, jpegMemoryStream, GdPicture.DocumentFormat.DocumentFormatJPEG, 0)
+    jpegMemoryStream.Position = 0
     ' A copy, as a bitmap read from a stream needs that stream open for its whole life.
-    Using jpegImg As Image = Bitmap.FromStream(tifOutMemoryStream)
+    Using jpegImg As Image = Bitmap.FromStream(jpegMemoryStream)
       img = New Bitmap(jpegImg)
     End Using
     gdv.ReleaseGdPictureImage(idImg)
     gdv.CloseDocument()
     imagingTool.Dispose()
     imagingTool = Nothing
-    tifOutMemoryStream.Close()
-    tifOutMemoryStream = Nothing
+    jpegMemoryStream.Close()
+    jpegMemoryStream = Nothing
     Return True
   End Function
   ''' <summary>
@@ -627,14 +627,14 @@ Partial Public Class ImgDoc
   Public Function isPdfA(ByVal pdfBytes As Byte()) As Boolean
     Dim GdPicturePDF As GdPicture.GdPicturePDF = New GdPicturePDF
     Dim pdfGex As MemoryStream
-    Dim restest2 As Boolean = False
+    Dim foundPdfA As Boolean = False
     pdfGex = New MemoryStream(pdfBytes)
     Try
       If GdPicturePDF.LoadFromStream(pdfGex) = 0 Then
         For j As Integer = 1 To GdPicturePDF.GetPageCount()
           GdPicturePDF.SelectPage(j)
           If GdPicturePDF.IsPDFA() Then
-            restest2 = True
+            foundPdfA = True
             Exit For
           End If
         Next
@@ -649,7 +649,7 @@ Partial Public Class ImgDoc
     End Try
 
     GdPicturePDF = Nothing
-    Return restest2
+    Return foundPdfA
   End Function
   Public Function reducePdf(scaleFactor As Single, jpegQualColor As Integer, jpegQualGray As Integer, ByVal bPdfIn As Byte(), ByRef bPdfOut As Byte()) As Boolean
     Return ScanHelpers.RenderPdfToBytes(scaleFactor, jpegQualColor, jpegQualGray, bPdfIn, bPdfOut)

@@ -81,15 +81,15 @@ Namespace Projet2LibScan
             ' merge pdf
             Dim bOctetsMsFile() As Byte
             Dim binaryMsFile As BinaryReader
-            Dim padd As GdPicturePDF = Nothing
+            Dim mergedDoc As GdPicturePDF = Nothing
 
             Dim msFile As MemoryStream = New MemoryStream()
 
             ' With a single slot, Docs(0) is saved as it is and no merge step runs.
             If Docs.Length > 1 Then
 
-                padd = DlgWait.MergeDocuments(Docs(0), Docs, 694, 731)
-                ResourceAccessor.PdfStreamOperation(padd, msFile, 51, 92)
+                mergedDoc = DlgWait.MergeDocuments(Docs(0), Docs, 694, 731)
+                ResourceAccessor.PdfStreamOperation(mergedDoc, msFile, 51, 92)
 
             Else
 
@@ -123,9 +123,9 @@ Namespace Projet2LibScan
 
             ScanHelpers.RenderPdfToBytes(resample, PdfCompress, PdfCompress, bOctetsMsFile, bPdfOut)
             bOctetsMsFile = Nothing
-            If Not IsNothing(padd) Then
-                padd.CloseDocument()
-                padd = Nothing
+            If Not IsNothing(mergedDoc) Then
+                mergedDoc.CloseDocument()
+                mergedDoc = Nothing
             End If
 
             Return True
@@ -353,9 +353,9 @@ Namespace Projet2LibScan
                 DlgWait.EnableCompression(document, True, 1016, 1001)
 
                 ' withPacking is forwarded to the save call unchanged.
-                Dim cmp1 As GdPictureStatus = ScanHelpers.SavePdfToStream(document, msPdf, withPacking, 483, 399)
+                Dim saveStatus As GdPictureStatus = ScanHelpers.SavePdfToStream(document, msPdf, withPacking, 483, 399)
 
-                If (cmp1 = GdPictureStatus.OK) Then
+                If (saveStatus = GdPictureStatus.OK) Then
 
                     bPdf = New Byte(CInt(GetStreamLength(msPdf, 328, 311) - 1)) {}
 

@@ -468,7 +468,7 @@ Public Class ViewImage
     Public Function getFirstThumbnail(ByRef bThumbnail() As Byte) As Boolean
 
         Dim nbBytes As Integer
-        Dim test As Boolean = False
+        Dim done As Boolean = False
         Dim imageID As Integer
 
         ' Pages larger than 120 in either direction are reduced to fit in 120x120. Smaller pages
@@ -485,9 +485,9 @@ Public Class ViewImage
             ' The thumbnail image is released once it has been encoded. A zero ID means no
             ' thumbnail was made, and the function returns False.
             Me.oGdViewer.ReleaseGdPictureImage(imageID)
-            test = True
+            done = True
         End If
-        Return test
+        Return done
 
     End Function
 
