@@ -1451,7 +1451,7 @@ Namespace Projet2LibScan
                 Return True
             Else
                 DlgWait.SetZoomMode(gdViewer, ViewerZoomMode.ZoomModeBestFit, 459, 384)
-                ImagingHelper.RunViewerAction(gdViewer, imageId, 345, 361)
+                ImagingHelper.DisplayImage(gdViewer, imageId, 345, 361)
                 Application.DoEvents()
                 Return True
 

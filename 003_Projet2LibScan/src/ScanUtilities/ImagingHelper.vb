@@ -59,7 +59,7 @@ Friend Class ImagingHelper
         End Select
     End Sub
 
-    Friend Shared Sub RunViewerAction(ByVal viewer As GdViewer, ByVal imageId As Integer, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Shared Sub DisplayImage(ByVal viewer As GdViewer, ByVal imageId As Integer, ByVal key1 As Integer, ByVal key2 As Integer)
         viewer.DisplayFromGdPictureImage(imageId)
     End Sub
 
