@@ -68,19 +68,19 @@ Partial Public Class ImgDoc
     imagingTool = New GdPictureImaging
     gdv.DisplayFromByteArray(pdfBytes)
     Dim idImg As Integer = gdv.GetPageThumbnailAsGdPictureImage(ww, hh, 1, Color.White)
-    Dim tifOutMemoryStream As New MemoryStream
-    imagingTool.SaveToStream(idImg, tifOutMemoryStream, GdPicture.DocumentFormat.DocumentFormatJPEG, 0)
-    tifOutMemoryStream.Position = 0
+    Dim jpegMemoryStream As New MemoryStream
+    imagingTool.SaveToStream(idImg, jpegMemoryStream, GdPicture.DocumentFormat.DocumentFormatJPEG, 0)
+    jpegMemoryStream.Position = 0
     ' A copy, as a bitmap read from a stream needs that stream open for its whole life.
-    Using jpegImg As Image = Bitmap.FromStream(tifOutMemoryStream)
+    Using jpegImg As Image = Bitmap.FromStream(jpegMemoryStream)
       img = New Bitmap(jpegImg)
     End Using
     gdv.ReleaseGdPictureImage(idImg)
     gdv.CloseDocument()
     imagingTool.Dispose()
     imagingTool = Nothing
-    tifOutMemoryStream.Close()
-    tifOutMemoryStream = Nothing
+    jpegMemoryStream.Close()
+    jpegMemoryStream = Nothing
     Return True
   End Function
   ''' <summary>
@@ -98,7 +98,7 @@ Partial Public Class ImgDoc
       gdv.DocumentPosition = GdPicture.ViewerDocumentPosition.DocumentPositionTopRight
       gdv.ZoomMode = GdPicture.ViewerZoomMode.ZoomModeWidthViewer
       Try
-        Dim retOpenDoc1 As GdPicture.GdPictureStatus = gdv.DisplayFromByteArray(pdfBytes)
+        gdv.DisplayFromByteArray(pdfBytes)
         idImg = gdv.GetPageThumbnailAsGdPictureImage(ww, hh, 1, Color.White)
 
         bImg = New Byte() {}
@@ -142,11 +142,11 @@ Partial Public Class ImgDoc
       gdv.DocumentPosition = GdPicture.ViewerDocumentPosition.DocumentPositionTopRight
       gdv.ZoomMode = GdPicture.ViewerZoomMode.ZoomModeWidthViewer
       Try
-        Dim retOpenDoc1 As GdPicture.GdPictureStatus = gdv.DisplayFromByteArray(pdfBytes)
+        gdv.DisplayFromByteArray(pdfBytes)
 
         ' Larger pages are scaled to ww x hh. Pages that already fit are rendered at their own
         ' size, so they are never enlarged.
-        If gdv.PageWidth > CInt(ww) Or gdv.PageHeight > CInt(hh) Then
+        If gdv.PageWidth > ww Or gdv.PageHeight > hh Then
           idImg = gdv.GetPageThumbnailAsGdPictureImage(ww, hh, 1, Color.White)
         Else
 
@@ -189,9 +189,9 @@ Partial Public Class ImgDoc
     Try
       iRetImg = imagingTool.CreateGdPictureImageFromFile(filePath)
       If iRetImg > 0 Then
-        Dim iRetSetImgFromDpm As Integer = ScanHelpers.ComputeResolution(paperSize, imagingTool, iRetImg)
+        ScanHelpers.ComputeResolution(paperSize, imagingTool, iRetImg)
         Dim intOffset As Integer
-        imagingTool.SaveAsByteArray(iRetImg, bImgTiff, intOffset, GdPicture.DocumentFormat.DocumentFormatTIFF, 65536)
+        imagingTool.SaveAsByteArray(iRetImg, bImgTiff, intOffset, GdPicture.DocumentFormat.DocumentFormatTIFF, TiffCompression.TiffCompressionAUTO)
         getImgTiff = True
       Else
         getImgTiff = False
@@ -310,9 +310,9 @@ Partial Public Class ImgDoc
       dH = HH / iH
       ' The smaller ratio is the limiting side. The other side is derived from it.
       If dW < dH Then
-        HH = CDbl(WW) * (CDbl(iH) / CDbl(iW))
+        HH = WW * (CDbl(iH) / CDbl(iW))
       Else
-        WW = CDbl(HH) * (CDbl(iW) / CDbl(iH))
+        WW = HH * (CDbl(iW) / CDbl(iH))
       End If
 
     End If
@@ -627,14 +627,14 @@ Partial Public Class ImgDoc
   Public Function isPdfA(ByVal pdfBytes As Byte()) As Boolean
     Dim GdPicturePDF As GdPicture.GdPicturePDF = New GdPicturePDF
     Dim pdfGex As MemoryStream
-    Dim restest2 As Boolean = False
+    Dim foundPdfA As Boolean = False
     pdfGex = New MemoryStream(pdfBytes)
     Try
       If GdPicturePDF.LoadFromStream(pdfGex) = 0 Then
         For j As Integer = 1 To GdPicturePDF.GetPageCount()
           GdPicturePDF.SelectPage(j)
           If GdPicturePDF.IsPDFA() Then
-            restest2 = True
+            foundPdfA = True
             Exit For
           End If
         Next
@@ -649,7 +649,7 @@ Partial Public Class ImgDoc
     End Try
 
     GdPicturePDF = Nothing
-    Return restest2
+    Return foundPdfA
   End Function
   Public Function reducePdf(scaleFactor As Single, jpegQualColor As Integer, jpegQualGray As Integer, ByVal bPdfIn As Byte(), ByRef bPdfOut As Byte()) As Boolean
     Return ScanHelpers.RenderPdfToBytes(scaleFactor, jpegQualColor, jpegQualGray, bPdfIn, bPdfOut)

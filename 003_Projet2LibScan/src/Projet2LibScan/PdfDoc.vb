@@ -81,15 +81,15 @@ Namespace Projet2LibScan
             ' merge pdf
             Dim bOctetsMsFile() As Byte
             Dim binaryMsFile As BinaryReader
-            Dim padd As GdPicturePDF = Nothing
+            Dim mergedDoc As GdPicturePDF = Nothing
 
             Dim msFile As MemoryStream = New MemoryStream()
 
             ' With a single slot, Docs(0) is saved as it is and no merge step runs.
             If Docs.Length > 1 Then
 
-                padd = DlgWait.MergeDocuments(Docs(0), Docs, 694, 731)
-                ResourceAccessor.PdfStreamOperation(padd, msFile, 51, 92)
+                mergedDoc = DlgWait.MergeDocuments(Docs(0), Docs, 694, 731)
+                ResourceAccessor.PdfStreamOperation(mergedDoc, msFile, 51, 92)
 
             Else
 
@@ -123,9 +123,9 @@ Namespace Projet2LibScan
 
             ScanHelpers.RenderPdfToBytes(resample, PdfCompress, PdfCompress, bOctetsMsFile, bPdfOut)
             bOctetsMsFile = Nothing
-            If Not IsNothing(padd) Then
-                padd.CloseDocument()
-                padd = Nothing
+            If Not IsNothing(mergedDoc) Then
+                mergedDoc.CloseDocument()
+                mergedDoc = Nothing
             End If
 
             Return True
@@ -217,11 +217,10 @@ Namespace Projet2LibScan
             ' get image of the doc page
 
             Dim bytesLength As Integer
-            Dim Resolution As Integer
+            Dim pageImageId As Integer
             Dim img As GdPictureImaging
-            Dim height As Integer
-            ' The zoom of 200 is passed to the page render call.
-            Dim zoom As Integer = 200
+            ' The page is rendered at 200 dpi.
+            Dim dpi As Integer = 200
 
             Dim pass As Boolean = False
             img = New GdPictureImaging()
@@ -233,14 +232,14 @@ Namespace Projet2LibScan
                     hasText = My.MyApplication.CheckPdfFlag(document, 672, 718)
                     ' The value returned here is the one used below as the image id for saving and
                     ' for the final image operation.
-                    Resolution = ScanHelpers.RenderPageToImage(document, zoom, True, 700, 691)
+                    pageImageId = ScanHelpers.RenderPageToImage(document, dpi, True, 700, 691)
 
-                    height = ScanHelpers.ComputeResolution(paperSize, img, Resolution)
+                    ScanHelpers.ComputeResolution(paperSize, img, pageImageId)
 
                     ' The image is serialised before the operation on the same id runs, so
                     ' bPageImg holds the image as it was before that call.
-                    SaveImageAsBytes(img, Resolution, bPageImg, bytesLength, CType(7, DocumentFormat), 4, 820, 790)
-                    ResourceAccessor.ApplyImageOperation(img, Resolution, 767, 639)
+                    SaveImageAsBytes(img, pageImageId, bPageImg, bytesLength, DocumentFormat.DocumentFormatTIFF, 4, 820, 790)
+                    ResourceAccessor.ApplyImageOperation(img, pageImageId, 767, 639)
 
                     pass = True
                 End If
@@ -354,9 +353,9 @@ Namespace Projet2LibScan
                 DlgWait.EnableCompression(document, True, 1016, 1001)
 
                 ' withPacking is forwarded to the save call unchanged.
-                Dim cmp1 As GdPictureStatus = ScanHelpers.SavePdfToStream(document, msPdf, withPacking, 483, 399)
+                Dim saveStatus As GdPictureStatus = ScanHelpers.SavePdfToStream(document, msPdf, withPacking, 483, 399)
 
-                If (cmp1 = GdPictureStatus.OK) Then
+                If (saveStatus = GdPictureStatus.OK) Then
 
                     bPdf = New Byte(CInt(GetStreamLength(msPdf, 328, 311) - 1)) {}
 

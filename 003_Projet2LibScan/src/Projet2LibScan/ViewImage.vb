@@ -104,10 +104,10 @@ Public Class ViewImage
             .BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
             .ContinuousViewMode = False
             .Cursor = System.Windows.Forms.Cursors.Default
-            .DisplayQuality = CType(4, GdPicture.DisplayQuality)
+            .DisplayQuality = GdPicture.DisplayQuality.DisplayQualityBicubicHQ
             .DisplayQualityAuto = True
-            .DocumentAlignment = CType(4, GdPicture.ViewerDocumentAlignment)
-            .DocumentPosition = CType(0, GdPicture.ViewerDocumentPosition)
+            .DocumentAlignment = GdPicture.ViewerDocumentAlignment.DocumentAlignmentMiddleCenter
+            .DocumentPosition = GdPicture.ViewerDocumentPosition.DocumentPositionMiddleCenter
             .EnabledProgressBar = True
             .EnableMenu = True
             .EnableTextSelection = False
@@ -119,9 +119,9 @@ Public Class ViewImage
             .KeepDocumentPosition = False
             .Location = New System.Drawing.Point(0, 0)
             .LockViewer = False
-            .MouseButtonForMouseMode = CType(1, GdPicture.MouseButton)
+            .MouseButtonForMouseMode = GdPicture.MouseButton.MouseButtonLeft
             .MouseMode = GdPicture.ViewerMouseMode.MouseModePan
-            .MouseWheelMode = CType(1, GdPicture.ViewerMouseWheelMode)
+            .MouseWheelMode = GdPicture.ViewerMouseWheelMode.MouseWheelModeZoom
             .Name = "oGdViewer"
             .RectBorderColor = System.Drawing.Color.Black
             .RectBorderSize = 1
@@ -135,7 +135,7 @@ Public Class ViewImage
             .TabIndex = 6
             .ZoomCenterAtMousePosition = False
             .ZoomStep = 20
-            .ZoomMode = CType(2, GdPicture.ViewerZoomMode)
+            .ZoomMode = GdPicture.ViewerZoomMode.ZoomModeBestFit
             ' This later assignment is the one that takes effect.
             .ForceTemporaryModeForPDF = True
             .LockViewer = False
@@ -213,7 +213,7 @@ Public Class ViewImage
 
     Public Sub zoomBestFit()
         ' The current page is shown again so that the mode takes effect.
-        oGdViewer.ZoomMode = CType(2, GdPicture.ViewerZoomMode)
+        oGdViewer.ZoomMode = GdPicture.ViewerZoomMode.ZoomModeBestFit
         oGdViewer.DisplayPage(oGdViewer.CurrentPage)
     End Sub
 
@@ -302,7 +302,7 @@ Public Class ViewImage
         currentZoom = Me.oGdViewer.Zoom
         Me.oGdViewer.Size = New System.Drawing.Size(Me.Width, Me.Height)
         Me.oGdViewer.ZoomMode = currentZoomMode
-        If currentZoomMode = CType(4, GdPicture.ViewerZoomMode) Then
+        If currentZoomMode = GdPicture.ViewerZoomMode.ZoomModeCustom Then
             Me.oGdViewer.Zoom = currentZoom
         End If
     End Sub
@@ -468,7 +468,7 @@ Public Class ViewImage
     Public Function getFirstThumbnail(ByRef bThumbnail() As Byte) As Boolean
 
         Dim nbBytes As Integer
-        Dim test As Boolean = False
+        Dim done As Boolean = False
         Dim imageID As Integer
 
         ' Pages larger than 120 in either direction are reduced to fit in 120x120. Smaller pages
@@ -481,13 +481,13 @@ Public Class ViewImage
         End If
 
         If imageID <> 0 Then
-            Me.oGdPictureImaging.SaveAsByteArray(imageID, bThumbnail, nbBytes, CType(6, GdPicture.DocumentFormat), 0)
+            Me.oGdPictureImaging.SaveAsByteArray(imageID, bThumbnail, nbBytes, GdPicture.DocumentFormat.DocumentFormatPNG, 0)
             ' The thumbnail image is released once it has been encoded. A zero ID means no
             ' thumbnail was made, and the function returns False.
             Me.oGdViewer.ReleaseGdPictureImage(imageID)
-            test = True
+            done = True
         End If
-        Return test
+        Return done
 
     End Function
 
@@ -500,22 +500,22 @@ Public Class ViewImage
     Public Function setImageWithAnnotations() As Boolean
 
         Dim oMemoryStream As System.IO.MemoryStream
-        Dim xBitmap As Bitmap
-        Dim yBitmap As Bitmap
+        Dim oldBitmap As Bitmap
+        Dim newBitmap As Bitmap
 
-        Dim x As Integer
+        Dim imgWidth As Integer
         Dim w As Integer
         Dim xMin As Integer
         Dim xMax As Integer
         Dim h As Integer
-        Dim y As Integer
+        Dim imgHeight As Integer
         Dim yMin As Integer
-        Dim ymax2 As Integer
+        Dim yMax As Integer
 
 
         ' Nothing changes when there are no annotations, or when all of them already fit inside
         ' the image.
-        If Me.getAnnotationsBounds(xMin, yMin, xMax, ymax2) Then
+        If Me.getAnnotationsBounds(xMin, yMin, xMax, yMax) Then
 
             With Me.oGdPictureImaging
 
@@ -523,12 +523,12 @@ Public Class ViewImage
                 Dim yresol As Integer = .GetVerticalResolution(Me.originalImgID)
 
 
-                x = .GetWidth(Me.originalImgID)
+                imgWidth = .GetWidth(Me.originalImgID)
 
-                y = .GetHeight(Me.originalImgID)
+                imgHeight = .GetHeight(Me.originalImgID)
 
-                w = x
-                h = y
+                w = imgWidth
+                h = imgHeight
 
                 Dim correct As Boolean = False
 
@@ -551,38 +551,38 @@ Public Class ViewImage
 
                 ' Only the right and bottom edges grow the width and height here. The shift for a
                 ' negative xMin or yMin is added through "w - xdst" and "h - ydst".
-                If xMax > x Then
+                If xMax > imgWidth Then
                     w = xMax
                     correct = True
                 End If
 
-                If ymax2 > y Then
-                    h = ymax2
+                If yMax > imgHeight Then
+                    h = yMax
                     correct = True
                 End If
 
 
                 If correct Then
 
-                    xBitmap = New Bitmap(.GetBitmapFromGdPictureImage(Me.originalImgID))
-                    yBitmap = New Bitmap(w - xdst, h - ydst)
+                    oldBitmap = New Bitmap(.GetBitmapFromGdPictureImage(Me.originalImgID))
+                    newBitmap = New Bitmap(w - xdst, h - ydst)
 
-                    Dim g As Graphics = Graphics.FromImage(yBitmap)
+                    Dim g As Graphics = Graphics.FromImage(newBitmap)
 
 
-                    Dim xrectsrc As New Rectangle(0, 0, x, y)
-                    Dim yrectdst As New Rectangle(xsrc, ysrc, x, y)
+                    Dim xrectsrc As New Rectangle(0, 0, imgWidth, imgHeight)
+                    Dim yrectdst As New Rectangle(xsrc, ysrc, imgWidth, imgHeight)
 
                     g.FillRectangle(Brushes.White, 0, 0, w - xdst, h - ydst)
 
-                    g.DrawImage(xBitmap, yrectdst, xrectsrc, GraphicsUnit.Pixel)
+                    g.DrawImage(oldBitmap, yrectdst, xrectsrc, GraphicsUnit.Pixel)
                     g.Dispose()
-                    xBitmap.Dispose()
+                    oldBitmap.Dispose()
 
                     ' The former image is released once the new one is displayed.
                     Dim formerImgID As Integer = Me.originalImgID
-                    Me.originalImgID = .CreateGdPictureImageFromBitmap(yBitmap)
-                    yBitmap.Dispose()
+                    Me.originalImgID = .CreateGdPictureImageFromBitmap(newBitmap)
+                    newBitmap.Dispose()
 
                     ' A bitmap made from a Bitmap does not carry the old DPI, so both resolutions
                     ' are copied across explicitly.
@@ -664,7 +664,7 @@ Public Class ViewImage
             ' A negative index means no annotation is selected.
             If (selIdx >= 0) Then
                 'une annotation est survolée
-                If .GetAnnotationFromIdx(selIdx).GetAnnotationType = CType(2, GdPicture.Annotation.GdPictureAnnotationType) Then
+                If .GetAnnotationFromIdx(selIdx).GetAnnotationType = GdPicture.Annotation.GdPictureAnnotationType.AnnotationTypeRectangleHighlighter Then
                     RaiseEvent HighLightClick() ' propagation de l'évènement vers le parent
                 Else
                     RaiseEvent AnnotClick() ' propagation de l'évènement vers le parent
@@ -693,12 +693,12 @@ Public Class ViewImage
         End Try
 
     End Function
-    Public Function newAnnotation(ByVal AnnotTest As String, ByVal oFont As System.Drawing.Font, ByVal oForeColor As System.Drawing.Color, ByVal oBackColor As System.Drawing.Color, ByVal opac As Integer, ByVal oBorderClolor As System.Drawing.Color, ByVal oBorderEpais As Integer) As Boolean
+    Public Function newAnnotation(ByVal AnnotText As String, ByVal oFont As System.Drawing.Font, ByVal oForeColor As System.Drawing.Color, ByVal oBackColor As System.Drawing.Color, ByVal opac As Integer, ByVal oBorderColor As System.Drawing.Color, ByVal oBorderEpais As Integer) As Boolean
         Try
             ' opac is the alpha, from 0 to 255. A value outside that range makes FromArgb throw,
             ' and the function then returns False.
             Dim col As Color = System.Drawing.Color.FromArgb(opac, oBackColor.R, oBackColor.G, oBackColor.B)
-            Me.oGdViewer.AddTextAnnotationInteractive(AnnotTest, oForeColor, oFont.Name, oFont.Style, oFont.Size, True, oBorderClolor, col, 1.0F, 0.0F)
+            Me.oGdViewer.AddTextAnnotationInteractive(AnnotText, oForeColor, oFont.Name, oFont.Style, oFont.Size, True, oBorderColor, col, 1.0F, 0.0F)
 
             ' Relies on the annotation just added being the last index.
             Me.setAnnotationBordEpais(oGdViewer.GetAnnotationCount - 1, oBorderEpais)
@@ -735,7 +735,7 @@ Public Class ViewImage
         ' were. getImage runs this before saving.
         For i = 0 To Me.oGdViewer.GetAnnotationCount - 1
             annot = oGdViewer.GetAnnotationFromIdx(i)
-            If annot.GetAnnotationType = CType(2, GdPicture.Annotation.GdPictureAnnotationType) Then
+            If annot.GetAnnotationType = GdPicture.Annotation.GdPictureAnnotationType.AnnotationTypeRectangleHighlighter Then
                 oHight = oGdViewer.GetAnnotationFromIdx(i)
                 oColor = oHight.FillColor
                 If (oColor.Equals(System.Drawing.Color.Yellow)) Then
@@ -1048,9 +1048,7 @@ Public Class ViewImage
     End Sub
     Public Function getAnnotationSelId() As Integer
 
-        Dim i As Integer
-        i = Me.oGdViewer.GetSelectedAnnotation
-        Return i
+        Return Me.oGdViewer.GetSelectedAnnotation
 
     End Function
     ''' <summary>

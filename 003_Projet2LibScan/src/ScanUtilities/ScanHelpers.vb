@@ -71,10 +71,10 @@ Module ScanHelpers
         SetBackgroundLayout(viewer, System.Windows.Forms.ImageLayout.None, 963, 922)
         Projet2LibScan.ScanViewDoc.SetViewerOption(viewer, True, 345, 262)
         Projet2LibScan.ScanViewDoc.SetViewerCursor(viewer, ImagingHelper.GetDefaultCursor(100, 99), 355, 330)
-        Projet2LibScan.ViewDoc.SetDisplayQuality(viewer, CType(4, DisplayQuality), 713, 687)
+        Projet2LibScan.ViewDoc.SetDisplayQuality(viewer, DisplayQuality.DisplayQualityBicubicHQ, 713, 687)
         Projet2LibScan.ScanViewDoc.SetViewerOption(viewer, True, 720, 653)
-        ResourceAccessor.SetDocumentAlignment(viewer, CType(4, ViewerDocumentAlignment), 9, 105)
-        Projet2LibScan.ThundernailDoc.SetDocumentPosition(viewer, CType(2, ViewerDocumentPosition), 320, 268)
+        ResourceAccessor.SetDocumentAlignment(viewer, ViewerDocumentAlignment.DocumentAlignmentMiddleCenter, 9, 105)
+        Projet2LibScan.ThundernailDoc.SetDocumentPosition(viewer, ViewerDocumentPosition.DocumentPositionTopRight, 320, 268)
         Projet2LibScan.ScanViewDoc.SetViewerOption(viewer, True, 787, 883)
         Projet2LibScan.ScanViewDoc.SetViewerOption(viewer, True, 865, 768)
         Projet2LibScan.ScanViewDoc.SetViewerOption(viewer, False, 957, 991)
@@ -84,13 +84,12 @@ Module ScanHelpers
         My.MyApplication.SetGamma(viewer, 1, 225, 159)
         Projet2LibScan.ScanViewDoc.SetViewerOption(viewer, False, 680, 717)
         Projet2LibScan.ScanViewDoc.SetViewerOption(viewer, False, 504, 414)
-        Dim gdToolbarControl5 As GdViewer = viewer
-        gdToolbarControl5.Location = New Point(15, 16)
+        viewer.Location = New Point(15, 16)
         viewer.LockViewer = False
-        viewer.MouseButtonForMouseMode = CType(1, GdPicture.MouseButton)
-        viewer.MouseMode = CType(2, ViewerMouseMode)
-        viewer.MouseWheelMode = CType(1, ViewerMouseWheelMode)
-        gdToolbarControl5.Name = Projet2LibScan.ThundernailDoc.DecodeString(1786119585)
+        viewer.MouseButtonForMouseMode = GdPicture.MouseButton.MouseButtonLeft
+        viewer.MouseMode = ViewerMouseMode.MouseModePan
+        viewer.MouseWheelMode = ViewerMouseWheelMode.MouseWheelModeZoom
+        viewer.Name = Projet2LibScan.ThundernailDoc.DecodeString(1786119585)
         viewer.OptimizeDrawingSpeed = True
         viewer.PdfDisplayFormField = True
         viewer.RectBorderColor = Color.Black
@@ -100,10 +99,9 @@ Module ScanHelpers
         viewer.ScrollLargeChange = 50
         viewer.ScrollSmallChange = 1
         viewer.SilentMode = False
-        Dim gdToolbarControl6 As GdViewer = viewer
         ' The size is 30 pixels smaller in each direction, which matches the 15,16 offset and
         ' leaves a margin on every side.
-        gdToolbarControl6.Size = New Size(width - 30, height - 30)
+        viewer.Size = New Size(width - 30, height - 30)
         viewer.TabIndex = 6
         viewer.Zoom = 0.001
         viewer.ZoomCenterAtMousePosition = False
@@ -116,17 +114,17 @@ Module ScanHelpers
         Dim imaging As New GdPictureImaging
         Dim stream As New System.IO.MemoryStream(source)
         Dim memoryStream As New System.IO.MemoryStream
-        Dim flag2 As Boolean = True
+        Dim succeeded As Boolean = True
         ' The PDF is skipped only when it loads, the flag check passes, and the password is not
         ' accepted. In that case the source bytes are returned unchanged.
         If ((ResourceAccessor.PdfStreamOperation(pdf, stream, 541, 627) = GdPictureStatus.OK) AndAlso My.MyApplication.CheckPdfFlag(pdf, 153, 244)) AndAlso Not Projet2LibScan.ThundernailDoc.ApplyPdfPassword(pdf, Projet2LibScan.ThundernailDoc.DecodeString(1786119607), 842, 848) Then
 
-            flag2 = False
+            succeeded = False
 
         End If
-        If flag2 Then
-            My.MyComputer.SetPdfCompression(pdf, CType(4, PdfCompression), 314, 279)
-            My.MyComputer.SetPdfCompression(pdf, CType(3, PdfCompression), 784, 830)
+        If succeeded Then
+            My.MyComputer.SetPdfCompression(pdf, PdfCompression.PdfCompressionJBIG2, 314, 279)
+            My.MyComputer.SetPdfCompression(pdf, PdfCompression.PdfCompressionJPEG, 784, 830)
             Dim i As Integer
             For i = 1 To Projet2LibScan.ScanViewDoc.GetPdfPageNumber(pdf, 50, 105)
 
@@ -187,7 +185,7 @@ Module ScanHelpers
                                         Projet2LibScan.ViewDoc.RunPdfCommand(pdf, 764, 679)
                                         ' The image is redrawn over the same rectangle: x1, page
                                         ' height minus y3, width x2 - x1 and height y3 - y1.
-                                        DrawPdfImage(pdf, imageName, x1, (CSng(Projet2LibScan.DlgWait.GetPageHeight(pdf, 842, 845)) - y3), (x2 - x1), (y3 - y1), 809, 860)
+                                        DrawPdfImage(pdf, imageName, x1, (Projet2LibScan.DlgWait.GetPageHeight(pdf, 842, 845) - y3), (x2 - x1), (y3 - y1), 809, 860)
                                     End If
                                 End If
                                 ' This runs for every extracted image, whether or not it was
@@ -211,14 +209,14 @@ Module ScanHelpers
 
                 memoryStream.Close()
                 memoryStream.Dispose()
-                flag2 = True
+                succeeded = True
             Else
-                flag2 = False
+                succeeded = False
             End If
             pdf.CloseDocument()
         Else
             pdf.CloseDocument()
-            flag2 = False
+            succeeded = False
         End If
         imaging.Dispose()
         If Not IsNothing(pdf) Then
@@ -229,11 +227,11 @@ Module ScanHelpers
             stream = Nothing
         End If
         ' On any failure the caller gets the original bytes back, together with False.
-        If Not flag2 Then
+        If Not succeeded Then
             result = source
         End If
 
-        Return flag2
+        Return succeeded
     End Function
 
     ''' <summary>
@@ -263,14 +261,14 @@ Module ScanHelpers
     End Function
 
     Public Function ComputeResolution(ByVal paperName As String, ByVal imaging As GdPictureImaging, ByVal imageId As Integer) As Integer
-        Dim num As Integer = CInt(Projet2LibScan.ThundernailDoc.RoundOrTruncate(Projet2LibScan.PdfDoc.GetResolution(imaging, imageId, 839, 816), 924, 958))
+        Dim dpi As Integer = CInt(Projet2LibScan.ThundernailDoc.RoundOrTruncate(Projet2LibScan.PdfDoc.GetResolution(imaging, imageId, 839, 816), 924, 958))
         Dim width As Double = 0
         Dim height As Double = 0
         GetPaperDimensions(paperName, width, height)
         Dim limit As Object = 0
         ' The first two property reads are compared against the paper size multiplied by dpi. The
         ' limit becomes width or height depending on which of the next two reads is larger.
-        If ((ResourceAccessor.GetImageProperty(imaging, imageId, 665, 753) > (width * num)) Or (ResourceAccessor.GetImageProperty(imaging, imageId, 306, 347) > (height * num))) Then
+        If ((ResourceAccessor.GetImageProperty(imaging, imageId, 665, 753) > (width * dpi)) Or (ResourceAccessor.GetImageProperty(imaging, imageId, 306, 347) > (height * dpi))) Then
             If (ResourceAccessor.GetImageProperty(imaging, imageId, 468, 444) < ResourceAccessor.GetImageProperty(imaging, imageId, 692, 733)) Then
                 limit = width
             Else
@@ -279,19 +277,19 @@ Module ScanHelpers
         Else
             limit = width
         End If
-        Dim k1 As Integer
-        k1 = ResourceAccessor.GetImageProperty(imaging, imageId, 707, 683)
-        num = CInt(Projet2LibScan.ThundernailDoc.RoundOrTruncate(Projet2LibScan.PdfDoc.GetResolution(imaging, imageId, 694, 705), 286, 316))
+        Dim pixelWidth As Integer
+        pixelWidth = ResourceAccessor.GetImageProperty(imaging, imageId, 707, 683)
+        dpi = CInt(Projet2LibScan.ThundernailDoc.RoundOrTruncate(Projet2LibScan.PdfDoc.GetResolution(imaging, imageId, 694, 705), 286, 316))
         ' If pixels divided by dpi exceed the limit, the dpi is raised to pixels divided by the
         ' limit. For example, 3400 / 8.5 gives 400. That value is then written as both the
         ' horizontal and the vertical resolution. A paper name that matches none gives no limit
         ' (0), and the resolution stays as it is.
-        If limit > 0 AndAlso ((k1 / num) > limit) Then
-            num = CInt((k1 / limit))
-            imaging.SetHorizontalResolution(imageId, num)
-            imaging.SetVerticalResolution(imageId, num)
+        If limit > 0 AndAlso ((pixelWidth / dpi) > limit) Then
+            dpi = CInt((pixelWidth / limit))
+            imaging.SetHorizontalResolution(imageId, dpi)
+            imaging.SetVerticalResolution(imageId, dpi)
         End If
-        Return num
+        Return dpi
 
     End Function
 
@@ -314,9 +312,7 @@ Module ScanHelpers
         Else
             limit = width
         End If
-        Dim pixelWidth As Integer
-        pixelWidth = imageWidth
-        If CBool(Projet2LibScan.DlgWait.IsGreater((pixelWidth / targetResolution), limit, False, 41, 39)) Then
+        If CBool(Projet2LibScan.DlgWait.IsGreater((imageWidth / targetResolution), limit, False, 41, 39)) Then
             ' When the check passes, factor = targetResolution / resolution. For example, 200 /
             ' 300 gives about 0.667. Otherwise the factor stays 1.
             factor = targetResolution / resolution
