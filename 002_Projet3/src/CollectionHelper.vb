@@ -386,7 +386,7 @@ Partial Public Class CollectionHelper
     End Sub
 
     Private Sub btnLast_Click(ByVal sender As Object, ByVal e As EventArgs)
-        oViewDoc.getLastPAge()
+        oViewDoc.getLastPage()
     End Sub
 
     ''' <summary>

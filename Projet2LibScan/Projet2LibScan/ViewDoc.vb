@@ -357,7 +357,7 @@ Public Class ViewDoc
     ''' Va a la derniere page
     ''' </summary>
     ''' <remarks></remarks>
-    Public Sub getLastPAge()
+    Public Sub getLastPage()
         Me.oGdViewer.RemoveRegionByName(Me.noRectangle)
         Me.oGdViewer.DisplayLastPage()
         If Me.bHighLight AndAlso Not Me.nbPageHighLight(Me.oGdViewer.CurrentPage) Then

@@ -99,7 +99,7 @@ Public Class PdfViewerTests
                 Dim page As Integer = 0
                 AddHandler view.DisplayPage, Sub(shown As Integer, count As Integer) page = shown
                 Assert.Equal(3, view.getPageCount())
-                view.getLastPAge()
+                view.getLastPage()
                 Assert.Equal(3, page)
                 Assert.True(view.reStartSearchText(False, "harbour"))
                 Assert.Equal(1, page)
