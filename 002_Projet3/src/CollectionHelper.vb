@@ -70,7 +70,7 @@ Partial Public Class CollectionHelper
         DataGen.SubscribeFormEvent(Me, New EventHandler(AddressOf CollectionHelper_Shown), 549, 587)
         frmPageView.AttachEvent(Me, New EventHandler(AddressOf CollectionHelper_Activated), 333, 327)
         My.MyApplication.AddFormClosingHandler(Me, New FormClosingEventHandler(AddressOf CollectionHelper_FormClosing), 458, 431)
-        DlgNameInput.UnsubscribeFormClosed(Me, New FormClosedEventHandler(AddressOf CollectionHelper_FormClosed), 605, 583)
+        DlgNameInput.SubscribeFormClosed(Me, New FormClosedEventHandler(AddressOf CollectionHelper_FormClosed), 605, 583)
 
         ' Cet appel est requis par le concepteur.
         InitializeComponent()

@@ -25,7 +25,7 @@ Partial Public Class DlgErr
 #Region "Constructeurs & Destructeur"
     '--------------------------------------------------------------------------------------
     Shared Sub New()
-        DlgParamPdf.YG()
+        DlgParamPdf.StartUp()
     End Sub
 
     '--------------------------------------------------------------------------------------

@@ -29,7 +29,7 @@ Partial Public Class DlgHighlightParam
 #Region "Constructeurs & Destructeur"
     '--------------------------------------------------------------------------------------
     Shared Sub New()
-        DlgParamPdf.YG()
+        DlgParamPdf.StartUp()
     End Sub
 
     '--------------------------------------------------------------------------------------
@@ -48,7 +48,7 @@ Partial Public Class DlgHighlightParam
 
     '--------------------------------------------------------------------------------------
     Private Sub RefreshBackColorButton()
-        FPickImage.f(btnAnnotBackColor, last_BackColor, 293, 291)
+        FPickImage.SetBackColor(btnAnnotBackColor, last_BackColor, 293, 291)
     End Sub
 
     '--------------------------------------------------------------------------------------

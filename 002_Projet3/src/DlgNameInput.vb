@@ -25,10 +25,10 @@ Public Class DlgNameInput
 
 
     ''' <summary>
-    ''' Despite its name, its one caller (CollectionHelper's constructor) subscribes its FormClosed
-    ''' handler with it, beside the other form events.
+    ''' Its one caller (CollectionHelper's constructor) subscribes its FormClosed handler with it,
+    ''' beside the other form events.
     ''' </summary>
-    Friend Shared Sub UnsubscribeFormClosed(ByVal target As Form, ByVal handler As FormClosedEventHandler, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Shared Sub SubscribeFormClosed(ByVal target As Form, ByVal handler As FormClosedEventHandler, ByVal key1 As Integer, ByVal key2 As Integer)
         AddHandler target.FormClosed, handler
     End Sub
 

@@ -5,7 +5,7 @@ Friend Class DlgParamPdf
     ''' strings. The strings are not decoded here (README, Hidden strings), so there is nothing to
     ''' prepare.
     ''' </summary>
-    Friend Shared Sub YG()
+    Friend Shared Sub StartUp()
     End Sub
 
     Friend Shared Function ConcatStrings(ByVal parts As String(), ByVal key1 As Integer, ByVal key2 As Integer) As String
@@ -20,7 +20,7 @@ Friend Class DlgParamPdf
         Return InStrRev(text, search, -1, compare)
     End Function
 
-    Friend Shared Sub O(ByVal fileName As String, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Shared Sub DeleteFile(ByVal fileName As String, ByVal key1 As Integer, ByVal key2 As Integer)
         Kill(fileName)
     End Sub
 

@@ -8,7 +8,7 @@ Friend Class DlgViewDoc
         Return Environment.GetFolderPath(folder)
     End Function
 
-    Friend Shared Sub TG(ByVal dialog As DlgQuestion, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Shared Sub ShowQuestionDialog(ByVal dialog As DlgQuestion, ByVal key1 As Integer, ByVal key2 As Integer)
         dialog.ShowDialog()
     End Sub
 

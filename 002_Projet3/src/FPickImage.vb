@@ -162,7 +162,7 @@ Public Class FPickImage
         Return IsNothing(value)
     End Function
 
-    Friend Shared Sub f(ByVal button As Button, ByVal color As Color, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Shared Sub SetBackColor(ByVal button As Button, ByVal color As Color, ByVal key1 As Integer, ByVal key2 As Integer)
         button.BackColor = color
     End Sub
 

@@ -252,13 +252,13 @@ Partial Public Class frmPageView
         Dim ok As Boolean = True
         If ScanHelpers.Y(fileName) Then
             Try
-                DlgParamPdf.O(fileName, 378, 370)
+                DlgParamPdf.DeleteFile(fileName, 378, 370)
             Catch ex As Exception
             End Try
         Else
             ok = False
             Dim dlg As DlgQuestion = New DlgQuestion(Rsx.GetDataRsx(DlgAnnotationParam.ReadResourceString(2051597249)), Rsx.GetDataRsx(DlgAnnotationParam.ReadResourceString(2051597246)), False)
-            DlgViewDoc.TG(dlg, 268, 350)
+            DlgViewDoc.ShowQuestionDialog(dlg, 268, 350)
         End If
         If ok Then
             ' The PDF bytes sit in the shared ThumbnailBuffer only for the write. Clearing it
@@ -288,7 +288,7 @@ Partial Public Class frmPageView
     ''' Runs once, before the first frmPageView is created or any shared member is used.
     ''' </summary>
     Shared Sub New()
-        DlgParamPdf.YG()
+        DlgParamPdf.StartUp()
     End Sub
 #End Region
 

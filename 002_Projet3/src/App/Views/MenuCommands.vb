@@ -3,7 +3,7 @@ Namespace Global.App.Views
 Friend Module MenuCommands
 
     Sub New()
-        Projet3.DlgParamPdf.YG()
+        Projet3.DlgParamPdf.StartUp()
     End Sub
 
     ''' <summary>

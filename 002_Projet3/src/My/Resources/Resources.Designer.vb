@@ -18,7 +18,7 @@ Namespace My.Resources
         Private resourceCulture As Global.System.Globalization.CultureInfo
         
         Sub New()
-            Global.Projet3.DlgParamPdf.YG()
+            Global.Projet3.DlgParamPdf.StartUp()
         End Sub
         
         '''<summary>
