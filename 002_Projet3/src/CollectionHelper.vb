@@ -155,13 +155,13 @@ Partial Public Class CollectionHelper
     ''' The sheet and document context menus share these handlers, so the same entry rotates by the
     ''' same angle from either menu.
     ''' </summary>
-    Private Sub btnRotSheet90_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cms2Item1.Click, cms6Item21.Click
+    Private Sub cms2Item1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cms2Item1.Click, cms6Item21.Click
         RotateSheets(90)
     End Sub
-    Private Sub btnRotSheet180_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cms2Item2.Click, cms6Item22.Click
+    Private Sub cms2Item2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cms2Item2.Click, cms6Item22.Click
         RotateSheets(180)
     End Sub
-    Private Sub btnRotSheet270_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cms2Item3.Click, cms6Item23.Click
+    Private Sub cms2Item3_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cms2Item3.Click, cms6Item23.Click
         RotateSheets(270)
     End Sub
 
@@ -170,7 +170,7 @@ Partial Public Class CollectionHelper
         exportPdf()
     End Sub
 
-    Private Sub btnExportA_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cms4Item6.Click
+    Private Sub cms4Item6_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cms4Item6.Click
         exportPdf()
     End Sub
 
@@ -248,7 +248,7 @@ Partial Public Class CollectionHelper
         removeDocument()
     End Sub
 
-    Private Sub SetupPrinterToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cms4Item5.Click
+    Private Sub cms4Item5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cms4Item5.Click
         setupPrinter()
     End Sub
 
@@ -259,7 +259,7 @@ Partial Public Class CollectionHelper
     ''' <summary>
     ''' Only the last effect reported by the feedback event is kept; earlier values are overwritten.
     ''' </summary>
-    Private Sub lv_ItemDrag(sender As Object, e As GiveFeedbackEventArgs)
+    Private Sub DragGiveFeedback(sender As Object, e As GiveFeedbackEventArgs)
         dragDropEffects = e.Effect
     End Sub
 

@@ -20,7 +20,7 @@ Partial Public Class DlgAnnotationParam
         AddHandler hsAnnotOpac.ValueChanged, AddressOf hsAnnotOpac_ValueChanged
         AddHandler hsAnnotEpais.ValueChanged, AddressOf hsAnnotEpais_ValueChanged
         AddHandler Me.FormClosing, AddressOf DlgAnnotationParam_FormClosing
-        AddHandler Me.HelpButtonClicked, AddressOf ButtonAnnotation_Click
+        AddHandler Me.HelpButtonClicked, AddressOf DlgAnnotationParam_HelpButtonClicked
     End Sub
 
     ''' <summary>
@@ -50,7 +50,7 @@ Partial Public Class DlgAnnotationParam
         showColor(AnnotBorderColorButton, last_BordColor)
     End Sub
 
-    Private Sub ButtonAnnotation_Click(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub DlgAnnotationParam_HelpButtonClicked(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
         MenuCommands.ShowContextHelp(Me, ReadResourceString(2051597195))
     End Sub
 

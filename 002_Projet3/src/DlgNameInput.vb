@@ -17,7 +17,7 @@ Public Class DlgNameInput
     ''' Enter in the name box closes the dialog just as OK does; neither path sets a DialogResult
     ''' here.
     ''' </summary>
-    Private Sub tbName_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles NameTextBox.KeyUp
+    Private Sub NameTextBox_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles NameTextBox.KeyUp
         If e.KeyCode = Keys.Enter Then
             Me.Close()
         End If

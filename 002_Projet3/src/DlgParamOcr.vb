@@ -11,7 +11,7 @@ Partial Public Class DlgParamOcr
             ByVal e As System.Windows.Forms.FormClosedEventArgs)
 
     End Sub
-    Private Sub OnFormClosing(ByVal sender As System.Object, _
+    Private Sub DlgParamOcr_HelpButtonClicked(ByVal sender As System.Object, _
         ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.HelpButtonClicked
         MenuCommands.ShowContextHelp(Me, ScanHelpers.DecryptLookupString(987060090))
     End Sub

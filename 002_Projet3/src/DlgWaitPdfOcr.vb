@@ -53,7 +53,7 @@ Partial Public Class DlgWaitPdfOcr
         m_recDataRsx = Nothing
     End Sub
 
-    Private Sub btnQuit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles QuitButton.Click
+    Private Sub QuitButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles QuitButton.Click
         Projet3.DataScanPageThumbnail.CloseForm(Me, 587, 540)
     End Sub
 

@@ -19,7 +19,7 @@ Public Class FPickImage
 
         AddHandler Me.Load, AddressOf FPickImage_Load
     End Sub
-    Private Sub OnFormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub FPickImage_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
         If Not IsNothing(rectstart) Then
             rectstart = Nothing
         End If
@@ -28,7 +28,7 @@ Public Class FPickImage
         End If
         Dispose()
     End Sub
-    Private Sub picImage_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Me.MouseDown
+    Private Sub FPickImage_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Me.MouseDown
 
         pressed = True
         rectstart = e.Location
@@ -38,7 +38,7 @@ Public Class FPickImage
         rectend.X = -1
         rectend.Y = -1
     End Sub
-    Private Sub picImage_MouseMove(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Me.MouseMove
+    Private Sub FPickImage_MouseMove(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Me.MouseMove
         If Not pressed Then Exit Sub
 
         Dim point As Point = New Point(e.X, e.Y)
@@ -62,7 +62,7 @@ Public Class FPickImage
         point = Nothing
 
     End Sub
-    Private Sub picImage_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Me.MouseUp
+    Private Sub FPickImage_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Me.MouseUp
 
         ' A press and release without any move leaves rectend at -1, so nothing is captured.
         If rectend.X <> -1 Then
