@@ -13,7 +13,7 @@ Imports pelvaVexLibUtil
 Partial Public Class DlgWaitPdfOcr
     Private m_imgDoc_Cur As Projet2LibScan.ImgDoc
     Public m_bFilePdfOcr() As Byte
-    Private zz_Buf() As Byte
+    Private m_bPdf() As Byte
     Dim m_recDataRsx As DataRsx
 
     ''' <summary>
@@ -21,7 +21,7 @@ Partial Public Class DlgWaitPdfOcr
     ''' </summary>
     Public Sub New(ByVal bPdf() As Byte)
         InitializeComponent()
-        zz_Buf = bPdf
+        m_bPdf = bPdf
         AddHandler Me.FormClosing, AddressOf DlgWaitPdfOcr_FormClosing
     End Sub
 
@@ -31,11 +31,11 @@ Partial Public Class DlgWaitPdfOcr
     ''' </summary>
     Private Sub DlgWaitPdfOcr_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         m_imgDoc_Cur = New Projet2LibScan.ImgDoc(frmPageView.zoneFct(), frmPageView.zoneFinDemo())
-        m_imgDoc_Cur.getPdfaFromPdf(zz_Buf, _
+        m_imgDoc_Cur.getPdfaFromPdf(m_bPdf, _
             Global.My.MyApplication.ConvertToString(App.Views.GlobalState.ReadSetting(DlgAnnotationParam.ReadResourceString(2051597240), App.Views.ScanHelpers.DecryptLookupString(987060089), DlgAnnotationParam.ReadResourceString(2051596875)), 55, 99), _
             Global.My.MyApplication.ConvertToString(App.Views.GlobalState.ReadSetting(App.Views.ScanHelpers.DecryptLookupString(987059893), DlgAnnotationParam.ReadResourceString(2051597244), App.Views.ScanHelpers.DecryptLookupString(987060023)), 451, 407), _
             lbOut, pbar1, btnStopOcr, lbOut.Text, CInt(Global.My.MySettings.Default.App_Ocr_PdfTempo), m_bFilePdfOcr)
-        zz_Buf = Nothing
+        m_bPdf = Nothing
         Projet3.DataScanPageThumbnail.CloseForm(Me, 587, 540)
     End Sub
 

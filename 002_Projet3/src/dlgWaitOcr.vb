@@ -16,7 +16,7 @@ Public Class DlgWaitOcr
     Private WithEvents bw As System.ComponentModel.BackgroundWorker
 
     Dim OcrCanceled As Boolean
-    Dim NumWord As String
+    Dim idList As String
     Dim bExitOnCancel As Boolean
     Dim pageCounter As Integer
     Dim max As Integer
@@ -29,8 +29,8 @@ Public Class DlgWaitOcr
     ''' </summary>
     Public Sub New(ByVal listIdTScanPage As String)
         InitializeComponent()
-        NumWord = listIdTScanPage
-        max = GlobalState.ScanDocument.getNbPageToOcr(NumWord)
+        idList = listIdTScanPage
+        max = GlobalState.ScanDocument.getNbPageToOcr(idList)
         pbar1.Maximum = max
         bw = New System.ComponentModel.BackgroundWorker()
         bw.WorkerReportsProgress = True
@@ -77,7 +77,7 @@ Public Class DlgWaitOcr
 
         Do While (Not GlobalState._workerPending And ocrPageCounter > 0 And Not bExitOnCancel)
 
-            ocrPageCounter = GlobalState.ScanDocument.getNbPageToOcr(NumWord)
+            ocrPageCounter = GlobalState.ScanDocument.getNbPageToOcr(idList)
             ' Only a drop in the remaining count is reported; an equal or higher count leaves
             ' pageCounter unchanged.
             If ocrPageCounter < previousCount Then

@@ -76,7 +76,7 @@ Partial Public Class frmPageView
 
 #Region "bw"
     Private WithEvents bw As BackgroundWorker
-    Private vwr As dlgInfoProgress
+    Private progressDlg As dlgInfoProgress
     Private bwRunning As Boolean
     Private bwIndex As Integer
     Private bwCount As Integer
@@ -457,24 +457,24 @@ Partial Public Class frmPageView
 
     ''' <summary>
     ''' Reads the pages' tables once, one step of bwCount at a time, so that the pages then show
-    ''' without waiting. vwr shows the steps and may stop it between two.
+    ''' without waiting. progressDlg shows the steps and may stop it between two.
     ''' </summary>
     Private Sub bw_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
         Dim cache As New DataScanPage(GlobalState.PdfFilePath)
         Try
             bwIndex = 0
-            Do While bwIndex < bwCount And Not vwr.arret
+            Do While bwIndex < bwCount And Not progressDlg.arret
                 Select Case bwIndex
                     Case 0
-                        cache.initCache(vwr.pBarSource, 0)
+                        cache.initCache(progressDlg.pBarSource, 0)
                     Case 1
-                        cache.initCacheImg(vwr.pBarSource, 0)
+                        cache.initCacheImg(progressDlg.pBarSource, 0)
                     Case 2
-                        cache.initCacheThumbnail(vwr.pBarSource, 0)
+                        cache.initCacheThumbnail(progressDlg.pBarSource, 0)
                     Case 3
-                        cache.initCachePdfImg(vwr.pBarSource, 0)
+                        cache.initCachePdfImg(progressDlg.pBarSource, 0)
                     Case 4
-                        cache.initCachePdfText(vwr.pBarSource, 0)
+                        cache.initCachePdfText(progressDlg.pBarSource, 0)
                 End Select
                 bwIndex += 1
                 bw.ReportProgress(bwIndex)
@@ -485,14 +485,14 @@ Partial Public Class frmPageView
     End Sub
 
     Private Sub bw_ProgressChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles bw.ProgressChanged
-        vwr.pBarSource.Value = e.ProgressPercentage
+        progressDlg.pBarSource.Value = e.ProgressPercentage
     End Sub
 
     Private Sub bw_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bw.RunWorkerCompleted
         bwRunning = False
-        vwr.Close()
-        vwr.Dispose()
-        vwr = Nothing
+        progressDlg.Close()
+        progressDlg.Dispose()
+        progressDlg = Nothing
     End Sub
 
     ''' <summary>
@@ -616,9 +616,9 @@ Partial Public Class frmPageView
         If Not bwRunning Then
             bwRunning = True
             bwCount = 5
-            vwr = New dlgInfoProgress()
-            vwr.pBarSource.Maximum = bwCount
-            vwr.Show(Me)
+            progressDlg = New dlgInfoProgress()
+            progressDlg.pBarSource.Maximum = bwCount
+            progressDlg.Show(Me)
             bw.WorkerReportsProgress = True
             bw.RunWorkerAsync()
         End If
