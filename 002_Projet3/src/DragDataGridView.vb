@@ -45,9 +45,9 @@ Public Class DragDataGridView : Inherits System.Windows.Forms.DataGridView
     ''' The row above the hovered one, the row below it, and the hovered row itself. These are
     ''' the cells that carry the insertion marker, and -1 means none.
     ''' </summary>
-    Dim nnewroww As Integer
-    Dim nnewroww_bot As Integer
-    Dim nnewroww_selected As Integer
+    Dim newrow As Integer
+    Dim newrow_bot As Integer
+    Dim newrow_selected As Integer
     Dim newcol As Integer
     Dim newcol_bot As Integer
     Dim newcol_selected As Integer
@@ -403,13 +403,13 @@ Public Class DragDataGridView : Inherits System.Windows.Forms.DataGridView
         'test if MouseOverCell
         hitTestInfo = Me.HitTest(e.X, e.Y)
 
-        nnewroww_selected = -1
+        newrow_selected = -1
 
         If Me.SelectedRectoVerso = 3 Or Me.SelectedRectoVerso = 1 And hitTestInfo.ColumnIndex = 0 Or Me.SelectedRectoVerso = 2 And hitTestInfo.ColumnIndex = 1 Or Me.CursorInsertbyDef Then
 
             'if SimplexMode or RectoMode and hitTestInfo.Column = 0 or  VersoMode and hitTestInfo.Column = 1
 
-            nnewroww_selected = Me.RowOver
+            newrow_selected = Me.RowOver
             newcol_selected = Me.ColOver
 
             If Me.ColOver <> hitTestInfo.ColumnIndex Then
@@ -476,37 +476,37 @@ Public Class DragDataGridView : Inherits System.Windows.Forms.DataGridView
 
             ' The row above, the hovered row and the row below are all repainted, because the
             ' marker sits on their shared edges. Each index is bounds-checked first.
-            nnewroww_selected = Me.RowOver
+            newrow_selected = Me.RowOver
             newcol_selected = Me.ColOver
 
-            nnewroww = nnewroww_selected - 1
+            newrow = newrow_selected - 1
             newcol = newcol_selected
 
-            nnewroww_bot = nnewroww_selected + 1
+            newrow_bot = newrow_selected + 1
             newcol_bot = newcol_selected
 
             drawsel = True
 
-            If nnewroww >= 0 Then
+            If newrow >= 0 Then
 
-                Me.InvalidateRow(nnewroww)
+                Me.InvalidateRow(newrow)
 
             End If
 
-            If nnewroww_bot >= 0 Then
+            If newrow_bot >= 0 Then
 
-                If nnewroww_bot < Me.Rows.Count Then
+                If newrow_bot < Me.Rows.Count Then
 
-                    InvalidateRow(nnewroww_bot)
+                    InvalidateRow(newrow_bot)
 
                 End If
 
             End If
 
 
-            If nnewroww_selected >= 0 Then
+            If newrow_selected >= 0 Then
 
-                Me.InvalidateRow(nnewroww_selected)
+                Me.InvalidateRow(newrow_selected)
 
             End If
 
@@ -525,7 +525,7 @@ Public Class DragDataGridView : Inherits System.Windows.Forms.DataGridView
 
     Protected Overrides Sub OnMouseWheel(ByVal e As System.Windows.Forms.MouseEventArgs)
 
-        Dim col_count As Integer
+        Dim otherCol As Integer
         Dim AbsDelta As Integer
         Dim RowbyScrollValue As Integer
 
@@ -542,9 +542,9 @@ Public Class DragDataGridView : Inherits System.Windows.Forms.DataGridView
                     ' Gives the other of the two page columns: (0+1) Mod 2 = 1 and (1+1) Mod 2
                     ' = 0. When both cells of the anchor row are selected, each wheel step
                     ' selects or clears both columns together.
-                    col_count = (iCurOVer_Column + 1) Mod 2
+                    otherCol = (iCurOVer_Column + 1) Mod 2
                 Else
-                    col_count = -1
+                    otherCol = -1
                 End If
 
 
@@ -566,15 +566,15 @@ Public Class DragDataGridView : Inherits System.Windows.Forms.DataGridView
                         If RowbyScrollValue > AbsDelta Then
 
                             Me.Rows(iLastCurOver).Cells(iLastCurOver_Column).Selected = True
-                            If col_count > -1 Then
-                                Me.Rows(iLastCurOver).Cells(col_count).Selected = True
+                            If otherCol > -1 Then
+                                Me.Rows(iLastCurOver).Cells(otherCol).Selected = True
                             End If
 
                         Else
 
                             Me.Rows(iLastCurOver - 1).Cells(iLastCurOver_Column).Selected = False
-                            If col_count > -1 Then
-                                Me.Rows(iLastCurOver - 1).Cells(col_count).Selected = False
+                            If otherCol > -1 Then
+                                Me.Rows(iLastCurOver - 1).Cells(otherCol).Selected = False
                             End If
 
                         End If
@@ -599,15 +599,15 @@ Public Class DragDataGridView : Inherits System.Windows.Forms.DataGridView
                         If RowbyScrollValue > AbsDelta Then
 
                             Me.Rows(iLastCurOver).Cells(iLastCurOver_Column).Selected = True
-                            If col_count > -1 Then
-                                Me.Rows(iLastCurOver).Cells(col_count).Selected = True
+                            If otherCol > -1 Then
+                                Me.Rows(iLastCurOver).Cells(otherCol).Selected = True
                             End If
 
                         Else
 
                             Me.Rows(iLastCurOver + 1).Cells(iLastCurOver_Column).Selected = False
-                            If col_count > -1 Then
-                                Me.Rows(iLastCurOver + 1).Cells(col_count).Selected = False
+                            If otherCol > -1 Then
+                                Me.Rows(iLastCurOver + 1).Cells(otherCol).Selected = False
                             End If
 
                         End If
@@ -681,9 +681,9 @@ Public Class DragDataGridView : Inherits System.Windows.Forms.DataGridView
 
         ' Clears the marker rows so OnCellPainting draws none. Nothing is invalidated here, so
         ' the marker disappears at the next repaint.
-        nnewroww = -1
-        nnewroww_bot = -1
-        nnewroww_selected = -1
+        newrow = -1
+        newrow_bot = -1
+        newrow_selected = -1
 
     End Sub
 
@@ -711,27 +711,27 @@ Public Class DragDataGridView : Inherits System.Windows.Forms.DataGridView
                 ' lower half gives type 1 on the row below, so its top edge is marked. The
                 ' hovered row takes CursorUpDown directly. cursorType starts at 0, which draws
                 ' nothing.
-                If nnewroww = e.RowIndex And newcol = e.ColumnIndex Then
+                If newrow = e.RowIndex And newcol = e.ColumnIndex Then
 
-                    cursorRow = nnewroww
+                    cursorRow = newrow
                     If Me.CursorUpDown = 1 Then
                         cursorType = 2
                     ElseIf Me.CursorUpDown = 2 Then
                         cursorType = 0
                     End If
 
-                ElseIf nnewroww_bot = e.RowIndex And newcol_bot = e.ColumnIndex Then
+                ElseIf newrow_bot = e.RowIndex And newcol_bot = e.ColumnIndex Then
 
-                    cursorRow = nnewroww_bot
+                    cursorRow = newrow_bot
                     If Me.CursorUpDown = 1 Then
                         cursorType = 0
                     ElseIf Me.CursorUpDown = 2 Then
                         cursorType = 1
                     End If
 
-                ElseIf nnewroww_selected = e.RowIndex And newcol_selected = e.ColumnIndex Then
+                ElseIf newrow_selected = e.RowIndex And newcol_selected = e.ColumnIndex Then
 
-                    cursorRow = nnewroww_selected
+                    cursorRow = newrow_selected
                     cursorType = Me.CursorUpDown
 
                 End If
@@ -740,27 +740,27 @@ Public Class DragDataGridView : Inherits System.Windows.Forms.DataGridView
 
                 ' When SelectedRectoVerso is 3, the marker rows match on the row index alone,
                 ' so every column of those rows gets the marker.
-                If nnewroww = e.RowIndex Then
+                If newrow = e.RowIndex Then
 
-                    cursorRow = nnewroww
+                    cursorRow = newrow
                     If Me.CursorUpDown = 1 Then
                         cursorType = 2
                     ElseIf Me.CursorUpDown = 2 Then
                         cursorType = 0
                     End If
 
-                ElseIf nnewroww_bot = e.RowIndex Then
+                ElseIf newrow_bot = e.RowIndex Then
 
-                    cursorRow = nnewroww_bot
+                    cursorRow = newrow_bot
                     If Me.CursorUpDown = 1 Then
                         cursorType = 0
                     ElseIf Me.CursorUpDown = 2 Then
                         cursorType = 1
                     End If
 
-                ElseIf nnewroww_selected = e.RowIndex Then
+                ElseIf newrow_selected = e.RowIndex Then
 
-                    cursorRow = nnewroww_selected
+                    cursorRow = newrow_selected
                     cursorType = Me.CursorUpDown
 
                 End If
