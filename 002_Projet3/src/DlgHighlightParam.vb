@@ -103,16 +103,10 @@ Partial Public Class DlgHighlightParam
     '--------------------------------------------------------------------------------------
     Private Sub DlgHighlightParam_FormClosing(ByVal sender As System.Object, ByVal e As FormClosingEventArgs) Handles MyBase.FormClosing
 
-        Dim oPoint As Point
-
         ' This runs on every close, including the title-bar button, so the last colour is always
         ' saved.
         GlobalState.WriteSetting(ScanHelpers.DecryptLookupString(987059875), DlgAnnotationParam.ReadResourceString(2051597196), ScanHelpers.DecryptLookupString(987059943), last_BackColor)
-        Dim sSection As String = DlgAnnotationParam.ReadResourceString(2051597194)
-        Dim sGroup As String = ScanHelpers.DecryptLookupString(987059941)
-        Dim sKey As String = DlgAnnotationParam.ReadResourceString(2051597202)
-        oPoint = New Point(frmMain.GetControlGeometry(Me, 501, 450), DlgAbout.GetControlTop(Me, 64, 96))
-        GlobalState.WriteSetting(sSection, sGroup, sKey, oPoint)
+        GlobalState.WriteSetting(DlgAnnotationParam.ReadResourceString(2051597194), ScanHelpers.DecryptLookupString(987059941), DlgAnnotationParam.ReadResourceString(2051597202), New Point(frmMain.GetControlGeometry(Me, 501, 450), DlgAbout.GetControlTop(Me, 64, 96)))
     End Sub
 
 #End Region

@@ -59,17 +59,17 @@ Partial Public Class DlgImage
         DataGen.SubscribeFormEvent(Me, New EventHandler(AddressOf dlgResizeEnd), 670, 753)
     End Sub
 
-    Private Function GetClientSpace(ByVal iSize As Integer) As Object
+    Private Function GetClientSpace(ByVal iSize As Integer) As Integer
         Dim oFrameBorder As Size = DlgInfo.GetFrameBorderSize(272, 307)
         Dim iBorder As Integer = DlgRemoveConfirm.GetSizeAxis(oFrameBorder, 120, 88)
         Dim iScrollBar As Integer = DlgRemoveConfirm.GetScrollBarSize(622, 571)
         Dim iScrollBar2 As Integer = DlgRemoveConfirm.GetScrollBarSize(810, 892)
         ' Subtracts both scroll bar sizes, the frame border and a 5-pixel margin, so with 800, 17
-        ' + 17 and 8 the result is 753. The result is returned boxed as Object.
+        ' + 17 and 8 the result is 753.
         Return iSize - iScrollBar - iBorder - iScrollBar2 - 5
     End Function
 
-    Private Function GetSpacing() As Object
+    Private Function GetSpacing() As Integer
         Return 5
     End Function
 

@@ -5,9 +5,7 @@ Partial Public Class frmImage
     Dim lastIndex As Integer
 
     Private Sub ResetScrollPosition(ByVal sender As Object, ByVal e As EventArgs)
-        Dim frm As frmImage = Me
-        Dim pt As Point = New Point(0, 0)
-        DlgParamOcr.SetScrollPosition(frm, pt, 670, 755)
+        DlgParamOcr.SetScrollPosition(Me, New Point(0, 0), 670, 755)
     End Sub
 
     Friend Shared Function GetObjectValueOrNot(ByVal value As Object, ByVal key1 As Integer, ByVal key2 As Integer) As Object
