@@ -68,7 +68,7 @@ Partial Public Class CollectionHelper
         DataGen.SubscribeFormEvent(Me, New EventHandler(AddressOf CollectionHelper_Load), 346, 311)
         DataScanPage.AddHelpButtonClickHandler(Me, New CancelEventHandler(AddressOf CollectionHelper_HelpButtonClicked), 640, 651)
         DataGen.SubscribeFormEvent(Me, New EventHandler(AddressOf CollectionHelper_Shown), 549, 587)
-        frmPageView.AttachEvent(Me, New EventHandler(AddressOf CollectionHelper_Activated), 333, 327)
+        frmPageView.AddActivatedHandler(Me, New EventHandler(AddressOf CollectionHelper_Activated), 333, 327)
         My.MyApplication.AddFormClosingHandler(Me, New FormClosingEventHandler(AddressOf CollectionHelper_FormClosing), 458, 431)
         DlgNameInput.SubscribeFormClosed(Me, New FormClosedEventHandler(AddressOf CollectionHelper_FormClosed), 605, 583)
 

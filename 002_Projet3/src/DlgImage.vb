@@ -100,7 +100,7 @@ Partial Public Class DlgImage
         settings(name) = value
     End Sub
 
-    Friend Shared Sub ToggleMouseHandler(ByVal target As Form, ByVal handler As MouseEventHandler, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Shared Sub AddMouseDownHandler(ByVal target As Form, ByVal handler As MouseEventHandler, ByVal key1 As Integer, ByVal key2 As Integer)
         AddHandler target.MouseDown, handler
     End Sub
 

@@ -23,7 +23,7 @@ Partial Public Class frmPageView
     Public Sub New()
         IntToText.J(Me, New EventHandler(AddressOf frmPageView_Loaded), 888, 771)
         DataGen.SubscribeFormEvent(Me, New EventHandler(AddressOf frmPageView_Open), 671, 754)
-        DlgImage.ToggleMouseHandler(Me, New MouseEventHandler(AddressOf ctrl_MouseDown), 415, 458)
+        DlgImage.AddMouseDownHandler(Me, New MouseEventHandler(AddressOf ctrl_MouseDown), 415, 458)
         InitializeComponent()
         AddHandler btnRemove.MouseDown, AddressOf ctrl_MouseDown
         AddHandler btnGroup.MouseDown, AddressOf ctrl_MouseDown
@@ -932,7 +932,7 @@ Partial Public Class frmPageView
         Return ScanHelpers.CalculateZoomLevel(ViewHelpers.ConvertToInt(GlobalState.ReadSetting(DlgAnnotationParam.ReadResourceString(2051597240), ScanHelpers.DecryptLookupString(987060089), DlgAnnotationParam.ReadResourceString(2051596800)), 700, 668))
     End Function
 
-    Friend Shared Sub AttachEvent(ByVal target As Form, ByVal handler As EventHandler, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Shared Sub AddActivatedHandler(ByVal target As Form, ByVal handler As EventHandler, ByVal key1 As Integer, ByVal key2 As Integer)
         AddHandler target.Activated, handler
     End Sub
 
