@@ -64,7 +64,7 @@ Partial Public Class CollectionHelper
     ''' would throw.
     ''' </summary>
     Public Sub New(ByVal viewOption As Integer, ByVal ln1 As String, ByVal ln2 As String,
-                   ByVal fileBytes() As Byte, ByVal ww As Integer, ByVal hh As Integer, ByVal fileName As String)
+                   ByVal fileBytes() As Byte, ByVal viewWidth As Integer, ByVal viewHeight As Integer, ByVal fileName As String)
         DataGen.SubscribeFormEvent(Me, New EventHandler(AddressOf CollectionHelper_Load), 346, 311)
         DataScanPage.AddHelpButtonClickHandler(Me, New CancelEventHandler(AddressOf CollectionHelper_HelpButtonClicked), 640, 651)
         DataGen.SubscribeFormEvent(Me, New EventHandler(AddressOf CollectionHelper_Shown), 549, 587)
@@ -82,8 +82,8 @@ Partial Public Class CollectionHelper
 
         lb1 = ln1
         lb2 = ln2
-        iWidth = ww
-        iHeight = hh
+        iWidth = viewWidth
+        iHeight = viewHeight
 
         thumbWidth = 145
         currentFileName = fileName

@@ -313,10 +313,10 @@ Public Class DragDataGridView : Inherits System.Windows.Forms.DataGridView
         CursorOverRow = False
         CursorOverColum = False
 
-        ' ScL keeps the previous scroll state so the code can tell when edge scrolling has
+        ' prevScrollUpDown keeps the previous scroll state so the code can tell when edge scrolling has
         ' just stopped. ScrollUpDown is recomputed on every move, and the worker loop ends
         ' once it stays 0.
-        Dim ScL As Integer = Me.ScrollUpDown
+        Dim prevScrollUpDown As Integer = Me.ScrollUpDown
         Me.ScrollUpDown = 0
 
 
@@ -387,7 +387,7 @@ Public Class DragDataGridView : Inherits System.Windows.Forms.DataGridView
             End If
 
             ' Scrolling has just ended, so the marker state is cleared and the grid repainted.
-            If ScL > 0 Then
+            If prevScrollUpDown > 0 Then
                 RowOver = -1
                 CursorUpDown = 0
                 Me.Invalidate()
@@ -804,7 +804,7 @@ Public Class DragDataGridView : Inherits System.Windows.Forms.DataGridView
                 rectWidth = e.CellBounds.Width - 2
                 rectHeight = cursorHeight
 
-                Me.draw_PageIntoHoleCellBounds(CInt(rectX), CInt(rectY), CInt(rectWidth), CInt(rectHeight))
+                Me.drawInsertCursor(CInt(rectX), CInt(rectY), CInt(rectWidth), CInt(rectHeight))
 
             End If
 
@@ -814,7 +814,7 @@ Public Class DragDataGridView : Inherits System.Windows.Forms.DataGridView
 
     Private Sub ImagePainting(ByVal e As DataGridViewCellPaintingEventArgs)
 
-        Dim Typ As String
+        Dim colName As String
 
         Dim myitems() As DataRow
 
@@ -839,9 +839,9 @@ Public Class DragDataGridView : Inherits System.Windows.Forms.DataGridView
 
         If e.RowIndex >= 0 And e.ColumnIndex >= 0 Then
 
-            Typ = Me.Columns(e.ColumnIndex).Name
+            colName = Me.Columns(e.ColumnIndex).Name
 
-            If Typ = ScanHelpers.DecryptLookupString(987059824) Or Typ = DlgAnnotationParam.ReadResourceString(2051597060) Then
+            If colName = ScanHelpers.DecryptLookupString(987059824) Or colName = DlgAnnotationParam.ReadResourceString(2051597060) Then
 
                 If Not IsDBNull(e.Value) Then
 
@@ -870,7 +870,7 @@ Public Class DragDataGridView : Inherits System.Windows.Forms.DataGridView
                             ' Only this column gets a left edge. Every cell draws its right
                             ' and bottom edges at Right - 1 and Bottom - 1, because those
                             ' bounds are exclusive.
-                            If Typ = DlgAnnotationParam.ReadResourceString(2051597063) Then
+                            If colName = DlgAnnotationParam.ReadResourceString(2051597063) Then
                                 e.Graphics.DrawLine(pen, e.CellBounds.Left, e.CellBounds.Top, e.CellBounds.Left, e.CellBounds.Bottom)
                             End If
 
@@ -956,7 +956,7 @@ Public Class DragDataGridView : Inherits System.Windows.Forms.DataGridView
 
     End Sub
 
-    Private Sub draw_PageIntoHoleCellBounds(ByVal X As Integer, ByVal Y As Integer, ByVal w As Integer, ByVal h As Integer)
+    Private Sub drawInsertCursor(ByVal X As Integer, ByVal Y As Integer, ByVal w As Integer, ByVal h As Integer)
         Dim rectn As Rectangle
         Dim g As Graphics
 
