@@ -7,7 +7,7 @@ Partial Public Class DlgParamOcr
     Private m_ocrOn As Boolean
     Private m_defaultOcrOn As Boolean
 
-    Private Sub OnFormClosed(ByVal sender As System.Object, _
+    Private Sub DlgParamOcr_FormClosed(ByVal sender As System.Object, _
             ByVal e As System.Windows.Forms.FormClosedEventArgs)
 
     End Sub

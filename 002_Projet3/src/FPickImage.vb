@@ -49,13 +49,13 @@ Public Class FPickImage
         ' itself when drawn twice, so the old frame is drawn again to remove it before the new one
         ' is drawn.
         If rectend.X <> -1 Then
-            rect = DrawRect(rectstart, rectend)
+            rect = ToScreenRect(rectstart, rectend)
             ControlPaint.DrawReversibleFrame(rect, Me.BackColor, FrameStyle.Dashed)
         End If
 
         rectend = point
 
-        rect = DrawRect(rectstart, rectend)
+        rect = ToScreenRect(rectstart, rectend)
 
         ControlPaint.DrawReversibleFrame(rect, Me.BackColor, FrameStyle.Dashed)
 
@@ -66,7 +66,7 @@ Public Class FPickImage
 
         ' A press and release without any move leaves rectend at -1, so nothing is captured.
         If rectend.X <> -1 Then
-            Dim rectangle As Rectangle = DrawRect(rectstart, rectend)
+            Dim rectangle As Rectangle = ToScreenRect(rectstart, rectend)
 
             ' If the width or height is zero, vBitmap is left unchanged.
             If rectangle.Width > 0 And rectangle.Height > 0 Then
@@ -106,7 +106,7 @@ Public Class FPickImage
     ''' client origin is at screen (100,100) and the drag runs from (50,80) back to (20,30), the
     ''' result is X=120, Y=130, Width=30, Height=50.
     ''' </summary>
-    Private Function DrawRect(ByVal topl As Point, ByVal botr As Point) As Rectangle
+    Private Function ToScreenRect(ByVal topl As Point, ByVal botr As Point) As Rectangle
         Dim ptopl As Point = Me.PointToScreen(topl)
         Dim pbotr As Point = Me.PointToScreen(botr)
 
@@ -125,10 +125,10 @@ Public Class FPickImage
         Dim nwidth As Integer = Math.Abs(ptopl.X - pbotr.X)
         Dim nheight As Integer = Math.Abs(ptopl.Y - pbotr.Y)
 
-        DrawRect = New Rectangle(x, y, nwidth, nheight)
+        ToScreenRect = New Rectangle(x, y, nwidth, nheight)
 
     End Function
-    Private Function DrawClientRect(ByVal topl As Point, ByVal botr As Point) As Rectangle
+    Private Function ToClientRect(ByVal topl As Point, ByVal botr As Point) As Rectangle
         Dim ptopl As Point = Me.PointToClient(topl)
         Dim pbotr As Point = Me.PointToClient(botr)
 
@@ -147,7 +147,7 @@ Public Class FPickImage
         Dim nwidth As Integer = Math.Abs(ptopl.X - pbotr.X)
         Dim nheight As Integer = Math.Abs(ptopl.Y - pbotr.Y)
 
-        DrawClientRect = New Rectangle(x, y, nwidth, nheight)
+        ToClientRect = New Rectangle(x, y, nwidth, nheight)
 
     End Function
     Private Function CaptureScreen() As Bitmap
