@@ -13,7 +13,7 @@ Partial Public Class CollectionHelper
     Dim aRowIdx() As Integer
     Dim currentView As Integer
     Dim init As Boolean
-    Dim previousRowIdx As Integer = 1
+    Dim shownPage As Integer = 1
     Dim bDlgQuestion As DlgQuestion
     Private thdDlgOpen As ThreadStart
     Private thDlgOpen As Thread
@@ -659,7 +659,7 @@ Partial Public Class CollectionHelper
     ''' among those selected.
     ''' </summary>
     Private Sub oViewDoc_DisplayPage(ByVal NewPage As Integer, ByVal PageCount As Integer)
-        previousRowIdx = NewPage
+        shownPage = NewPage
         lbNumPage.Text = NewPage & " / " & PageCount
         If NewPage >= 1 AndAlso NewPage <= dgr1.RowCount AndAlso Not dgr1.Rows(NewPage - 1).Selected Then
             dgr1.CurrentCell = dgr1.Rows(NewPage - 1).Cells(0)
@@ -702,7 +702,7 @@ Partial Public Class CollectionHelper
         oViewDoc.remove(ImageList1, alPages)
         oViewDoc.getUpdatedPdf(pdfStream)
         dgr1.RowCount = ImageList1.Images.Count
-        oViewDoc.getPage(previousRowIdx)
+        oViewDoc.getPage(shownPage)
     End Sub
 
     ''' <summary>
