@@ -13,7 +13,7 @@ Partial Public Class CollectionHelper
     Dim aRowIdx() As Integer
     Dim currentView As Integer
     Dim init As Boolean
-    Dim previousRowIdx As Integer = 1
+    Dim shownPage As Integer = 1
     Dim bDlgQuestion As DlgQuestion
     Private thdDlgOpen As ThreadStart
     Private thDlgOpen As Thread
@@ -64,13 +64,13 @@ Partial Public Class CollectionHelper
     ''' would throw.
     ''' </summary>
     Public Sub New(ByVal viewOption As Integer, ByVal ln1 As String, ByVal ln2 As String,
-                   ByVal fileBytes() As Byte, ByVal ww As Integer, ByVal hh As Integer, ByVal fileName As String)
+                   ByVal fileBytes() As Byte, ByVal viewWidth As Integer, ByVal viewHeight As Integer, ByVal fileName As String)
         DataGen.SubscribeFormEvent(Me, New EventHandler(AddressOf CollectionHelper_Load), 346, 311)
         DataScanPage.AddHelpButtonClickHandler(Me, New CancelEventHandler(AddressOf CollectionHelper_HelpButtonClicked), 640, 651)
         DataGen.SubscribeFormEvent(Me, New EventHandler(AddressOf CollectionHelper_Shown), 549, 587)
-        frmPageView.AttachEvent(Me, New EventHandler(AddressOf CollectionHelper_Activated), 333, 327)
+        frmPageView.AddActivatedHandler(Me, New EventHandler(AddressOf CollectionHelper_Activated), 333, 327)
         My.MyApplication.AddFormClosingHandler(Me, New FormClosingEventHandler(AddressOf CollectionHelper_FormClosing), 458, 431)
-        DlgNameInput.UnsubscribeFormClosed(Me, New FormClosedEventHandler(AddressOf CollectionHelper_FormClosed), 605, 583)
+        DlgNameInput.SubscribeFormClosed(Me, New FormClosedEventHandler(AddressOf CollectionHelper_FormClosed), 605, 583)
 
         ' Cet appel est requis par le concepteur.
         InitializeComponent()
@@ -82,8 +82,8 @@ Partial Public Class CollectionHelper
 
         lb1 = ln1
         lb2 = ln2
-        iWidth = ww
-        iHeight = hh
+        iWidth = viewWidth
+        iHeight = viewHeight
 
         thumbWidth = 145
         currentFileName = fileName
@@ -155,13 +155,13 @@ Partial Public Class CollectionHelper
     ''' The sheet and document context menus share these handlers, so the same entry rotates by the
     ''' same angle from either menu.
     ''' </summary>
-    Private Sub btnRotSheet90_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cms2Item1.Click, cms6Item21.Click
+    Private Sub cms2Item1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cms2Item1.Click, cms6Item21.Click
         RotateSheets(90)
     End Sub
-    Private Sub btnRotSheet180_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cms2Item2.Click, cms6Item22.Click
+    Private Sub cms2Item2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cms2Item2.Click, cms6Item22.Click
         RotateSheets(180)
     End Sub
-    Private Sub btnRotSheet270_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cms2Item3.Click, cms6Item23.Click
+    Private Sub cms2Item3_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cms2Item3.Click, cms6Item23.Click
         RotateSheets(270)
     End Sub
 
@@ -170,7 +170,7 @@ Partial Public Class CollectionHelper
         exportPdf()
     End Sub
 
-    Private Sub btnExportA_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cms4Item6.Click
+    Private Sub cms4Item6_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cms4Item6.Click
         exportPdf()
     End Sub
 
@@ -248,7 +248,7 @@ Partial Public Class CollectionHelper
         removeDocument()
     End Sub
 
-    Private Sub SetupPrinterToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cms4Item5.Click
+    Private Sub cms4Item5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cms4Item5.Click
         setupPrinter()
     End Sub
 
@@ -259,7 +259,7 @@ Partial Public Class CollectionHelper
     ''' <summary>
     ''' Only the last effect reported by the feedback event is kept; earlier values are overwritten.
     ''' </summary>
-    Private Sub lv_ItemDrag(sender As Object, e As GiveFeedbackEventArgs)
+    Private Sub DragGiveFeedback(sender As Object, e As GiveFeedbackEventArgs)
         dragDropEffects = e.Effect
     End Sub
 
@@ -659,7 +659,7 @@ Partial Public Class CollectionHelper
     ''' among those selected.
     ''' </summary>
     Private Sub oViewDoc_DisplayPage(ByVal NewPage As Integer, ByVal PageCount As Integer)
-        previousRowIdx = NewPage
+        shownPage = NewPage
         lbNumPage.Text = NewPage & " / " & PageCount
         If NewPage >= 1 AndAlso NewPage <= dgr1.RowCount AndAlso Not dgr1.Rows(NewPage - 1).Selected Then
             dgr1.CurrentCell = dgr1.Rows(NewPage - 1).Cells(0)
@@ -702,7 +702,7 @@ Partial Public Class CollectionHelper
         oViewDoc.remove(ImageList1, alPages)
         oViewDoc.getUpdatedPdf(pdfStream)
         dgr1.RowCount = ImageList1.Images.Count
-        oViewDoc.getPage(previousRowIdx)
+        oViewDoc.getPage(shownPage)
     End Sub
 
     ''' <summary>

@@ -19,7 +19,7 @@ Public Class FPickImage
 
         AddHandler Me.Load, AddressOf FPickImage_Load
     End Sub
-    Private Sub OnFormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub FPickImage_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
         If Not IsNothing(rectstart) Then
             rectstart = Nothing
         End If
@@ -28,7 +28,7 @@ Public Class FPickImage
         End If
         Dispose()
     End Sub
-    Private Sub picImage_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Me.MouseDown
+    Private Sub FPickImage_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Me.MouseDown
 
         pressed = True
         rectstart = e.Location
@@ -38,7 +38,7 @@ Public Class FPickImage
         rectend.X = -1
         rectend.Y = -1
     End Sub
-    Private Sub picImage_MouseMove(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Me.MouseMove
+    Private Sub FPickImage_MouseMove(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Me.MouseMove
         If Not pressed Then Exit Sub
 
         Dim point As Point = New Point(e.X, e.Y)
@@ -49,24 +49,24 @@ Public Class FPickImage
         ' itself when drawn twice, so the old frame is drawn again to remove it before the new one
         ' is drawn.
         If rectend.X <> -1 Then
-            rect = DrawRect(rectstart, rectend)
+            rect = ToScreenRect(rectstart, rectend)
             ControlPaint.DrawReversibleFrame(rect, Me.BackColor, FrameStyle.Dashed)
         End If
 
         rectend = point
 
-        rect = DrawRect(rectstart, rectend)
+        rect = ToScreenRect(rectstart, rectend)
 
         ControlPaint.DrawReversibleFrame(rect, Me.BackColor, FrameStyle.Dashed)
 
         point = Nothing
 
     End Sub
-    Private Sub picImage_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Me.MouseUp
+    Private Sub FPickImage_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Me.MouseUp
 
         ' A press and release without any move leaves rectend at -1, so nothing is captured.
         If rectend.X <> -1 Then
-            Dim rectangle As Rectangle = DrawRect(rectstart, rectend)
+            Dim rectangle As Rectangle = ToScreenRect(rectstart, rectend)
 
             ' If the width or height is zero, vBitmap is left unchanged.
             If rectangle.Width > 0 And rectangle.Height > 0 Then
@@ -106,7 +106,7 @@ Public Class FPickImage
     ''' client origin is at screen (100,100) and the drag runs from (50,80) back to (20,30), the
     ''' result is X=120, Y=130, Width=30, Height=50.
     ''' </summary>
-    Private Function DrawRect(ByVal topl As Point, ByVal botr As Point) As Rectangle
+    Private Function ToScreenRect(ByVal topl As Point, ByVal botr As Point) As Rectangle
         Dim ptopl As Point = Me.PointToScreen(topl)
         Dim pbotr As Point = Me.PointToScreen(botr)
 
@@ -125,10 +125,10 @@ Public Class FPickImage
         Dim nwidth As Integer = Math.Abs(ptopl.X - pbotr.X)
         Dim nheight As Integer = Math.Abs(ptopl.Y - pbotr.Y)
 
-        DrawRect = New Rectangle(x, y, nwidth, nheight)
+        ToScreenRect = New Rectangle(x, y, nwidth, nheight)
 
     End Function
-    Private Function DrawClientRect(ByVal topl As Point, ByVal botr As Point) As Rectangle
+    Private Function ToClientRect(ByVal topl As Point, ByVal botr As Point) As Rectangle
         Dim ptopl As Point = Me.PointToClient(topl)
         Dim pbotr As Point = Me.PointToClient(botr)
 
@@ -147,7 +147,7 @@ Public Class FPickImage
         Dim nwidth As Integer = Math.Abs(ptopl.X - pbotr.X)
         Dim nheight As Integer = Math.Abs(ptopl.Y - pbotr.Y)
 
-        DrawClientRect = New Rectangle(x, y, nwidth, nheight)
+        ToClientRect = New Rectangle(x, y, nwidth, nheight)
 
     End Function
     Private Function CaptureScreen() As Bitmap
@@ -162,7 +162,7 @@ Public Class FPickImage
         Return IsNothing(value)
     End Function
 
-    Friend Shared Sub f(ByVal button As Button, ByVal color As Color, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Shared Sub SetBackColor(ByVal button As Button, ByVal color As Color, ByVal key1 As Integer, ByVal key2 As Integer)
         button.BackColor = color
     End Sub
 
