@@ -214,7 +214,7 @@ Partial Public Class CollectionHelper
         ' The PDF is written only on the branch where the check on sFileName succeeds. The other
         ' branch shows a message and writes nothing.
         bOk = True
-        If ScanHelpers.Y(sFileName) Then
+        If ScanHelpers.IsFileWritable(sFileName) Then
             Try
                 ' Any exception from Kill, including one for a missing file, is swallowed, so the
                 ' write below is still attempted.

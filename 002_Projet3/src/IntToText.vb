@@ -1,6 +1,6 @@
 Friend Class IntToText
 
-    Friend Shared Sub J(ByVal target As Form, ByVal handler As EventHandler, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Shared Sub AddShownHandler(ByVal target As Form, ByVal handler As EventHandler, ByVal key1 As Integer, ByVal key2 As Integer)
         AddHandler target.Shown, handler
     End Sub
 

@@ -21,7 +21,7 @@ Partial Public Class frmPageView
 #Region "Constructor"
 
     Public Sub New()
-        IntToText.J(Me, New EventHandler(AddressOf frmPageView_Loaded), 888, 771)
+        IntToText.AddShownHandler(Me, New EventHandler(AddressOf frmPageView_Loaded), 888, 771)
         DataGen.SubscribeFormEvent(Me, New EventHandler(AddressOf frmPageView_Open), 671, 754)
         DlgImage.ToggleMouseHandler(Me, New MouseEventHandler(AddressOf ctrl_MouseDown), 415, 458)
         InitializeComponent()
@@ -250,7 +250,7 @@ Partial Public Class frmPageView
     ''' </summary>
     Private Sub ExportPdfPage(ByVal fileName As String, ByVal docIndex As Integer)
         Dim ok As Boolean = True
-        If ScanHelpers.Y(fileName) Then
+        If ScanHelpers.IsFileWritable(fileName) Then
             Try
                 DlgParamPdf.O(fileName, 378, 370)
             Catch ex As Exception

@@ -58,7 +58,7 @@ Namespace Global.App.Views
             End If
         End Sub
 
-        Public Sub ShowStartupViews()
+        Public Sub WaitForWorker()
             ' Blocks the caller until the worker sets _workerPending to True. Messages are pumped
             ' once a second so the UI keeps repainting while it waits.
             While (_workerPending = False)
@@ -135,7 +135,7 @@ Namespace Global.App.Views
             scanPage.dispose()
             scanPage = Nothing
             System.GC.Collect()
-            ' Set only after the container and page are disposed. StartWorker and ShowStartupViews
+            ' Set only after the container and page are disposed. StartWorker and WaitForWorker
             ' read this flag as "worker finished", so it must stay the last step.
             _workerPending = True
         End Sub

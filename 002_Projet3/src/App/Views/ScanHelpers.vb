@@ -506,7 +506,7 @@ Namespace Global.App.Views
         ''' True when fileName may be written: it is not there yet, or no one holds it open, so it can
         ''' be deleted and written again.
         ''' </summary>
-        Public Function Y(ByVal fileName As String) As Boolean
+        Public Function IsFileWritable(ByVal fileName As String) As Boolean
             If Not File.Exists(fileName) Then
                 Return True
             End If
