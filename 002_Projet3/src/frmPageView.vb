@@ -929,7 +929,7 @@ Partial Public Class frmPageView
     ''' The PDF compression the OCR worker uses, from the same setting.
     ''' </summary>
     Private Function pdfCompress() As Integer
-        Return ScanHelpers.CalculateZoomLevel(ViewHelpers.ConvertToInt(GlobalState.ReadSetting(DlgAnnotationParam.ReadResourceString(2051597240), ScanHelpers.DecryptLookupString(987060089), DlgAnnotationParam.ReadResourceString(2051596800)), 700, 668))
+        Return ScanHelpers.CalculatePdfCompress(ViewHelpers.ConvertToInt(GlobalState.ReadSetting(DlgAnnotationParam.ReadResourceString(2051597240), ScanHelpers.DecryptLookupString(987060089), DlgAnnotationParam.ReadResourceString(2051596800)), 700, 668))
     End Function
 
     Friend Shared Sub AttachEvent(ByVal target As Form, ByVal handler As EventHandler, ByVal key1 As Integer, ByVal key2 As Integer)

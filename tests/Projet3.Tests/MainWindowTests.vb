@@ -162,10 +162,10 @@ Public Class MainWindowTests
     <Fact>
     Public Sub RulesOfGlobalStateAndScanHelpers()
         ' Scan zoom: 70 less 0.6 per annotation, rounded; none gives 0.
-        Assert.Equal(64, ScanHelpers.CalculateZoomLevel(10))
-        Assert.Equal(69, ScanHelpers.CalculateZoomLevel(1))
-        Assert.Equal(0, ScanHelpers.CalculateZoomLevel(0))
-        Assert.Equal(0, ScanHelpers.CalculateZoomLevel(-5))
+        Assert.Equal(64, ScanHelpers.CalculatePdfCompress(10))
+        Assert.Equal(69, ScanHelpers.CalculatePdfCompress(1))
+        Assert.Equal(0, ScanHelpers.CalculatePdfCompress(0))
+        Assert.Equal(0, ScanHelpers.CalculatePdfCompress(-5))
 
         ' Text over a colour: each channel weighs by its own share of brightness.
         Assert.Equal(Color.Black, GlobalState.GetContrastingColor(Color.White))

@@ -70,14 +70,14 @@ Namespace Global.App.Views
         Public Sub RunOcrWorker()
             Dim binary, binaryOCR As Byte()
             Dim sourceValue, targetValue As String
-            Dim page_id, rotation, maxPdfFileId As Integer
+            Dim page_id, rotation, pdfCompress As Integer
             Dim windowHandle As IntPtr
             sourceValue = My.MyApplication.ConvertToString(ReadSetting(Projet3.DlgAnnotationParam.ReadResourceString(2051597240), ScanHelpers.DecryptLookupString(987060089), Projet3.DlgAnnotationParam.ReadResourceString(2051597247)), 255, 171)
             targetValue = My.MyApplication.ConvertToString(ReadSetting(Projet3.DlgAnnotationParam.ReadResourceString(2051597240), ScanHelpers.DecryptLookupString(987059890), Projet3.DlgAnnotationParam.ReadResourceString(2051597247)), 194, 150)
             ' windowHandle is never assigned, so IntPtr.Zero is passed.
             Dim Container As ScanViewDoc = New ScanViewDoc(sourceValue, targetValue, windowHandle, 200, 400, Projet3.DlgAnnotationParam.ReadResourceString(2051597079))
-            maxPdfFileId = ScanHelpers.CalculateZoomLevel(ViewHelpers.ConvertToInt(ReadSetting(Projet3.DlgAnnotationParam.ReadResourceString(2051597240), ScanHelpers.DecryptLookupString(987060089), Projet3.DlgAnnotationParam.ReadResourceString(2051596800)), 700, 668))
-            Projet3.CollectionHelper.SetScanCompress(Container, maxPdfFileId, 507, 472)
+            pdfCompress = ScanHelpers.CalculatePdfCompress(ViewHelpers.ConvertToInt(ReadSetting(Projet3.DlgAnnotationParam.ReadResourceString(2051597240), ScanHelpers.DecryptLookupString(987060089), Projet3.DlgAnnotationParam.ReadResourceString(2051596800)), 700, 668))
+            Projet3.CollectionHelper.SetScanCompress(Container, pdfCompress, 507, 472)
             Dim scanPage As Projet3.DataScanPage = New Projet3.DataScanPage(PdfFilePath)
             ' Any starting value other than -1 lets the first iteration run; the real id comes
             ' from getNextPageToOcr.

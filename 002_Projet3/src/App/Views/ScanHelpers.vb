@@ -47,7 +47,7 @@ Namespace Global.App.Views
             Dim scanFolder As String
             Dim filler As String = DecryptLookupString(987059956)
             Dim threshold As Single = 99.9F
-            Dim zoomLevel As Integer
+            Dim pdfCompress As Integer
 
             result = 1
             scanFolder = CStr(GlobalState.ReadSetting(DlgAnnotationParam.ReadResourceString(2051597240), DecryptLookupString(987060089), DlgAnnotationParam.ReadResourceString(2051596875)))
@@ -67,7 +67,7 @@ Namespace Global.App.Views
                     CDbl(GlobalState.ReadSetting(DlgAnnotationParam.ReadResourceString(2051597240), DecryptLookupString(987060089), DlgAnnotationParam.ReadResourceString(2051596822))), _
                     981, 900)
 
-                zoomLevel = CalculateZoomLevel(CInt(GlobalState.ReadSetting(DecryptLookupString(987059893), DlgAnnotationParam.ReadResourceString(2051597244), DecryptLookupString(987060060))))
+                pdfCompress = CalculatePdfCompress(CInt(GlobalState.ReadSetting(DecryptLookupString(987059893), DlgAnnotationParam.ReadResourceString(2051597244), DecryptLookupString(987060060))))
                 If Not DlgAnnotationParam.StartDocumentScan(scanDoc, _
                         CInt(GlobalState.ReadSetting(DecryptLookupString(987059893), DlgAnnotationParam.ReadResourceString(2051597244), DecryptLookupString(987060049))), _
                         CStr(GlobalState.ReadSetting(DlgAnnotationParam.ReadResourceString(2051597240), DecryptLookupString(987060089), DlgAnnotationParam.ReadResourceString(2051597007))), _
@@ -76,7 +76,7 @@ Namespace Global.App.Views
                         CInt(GlobalState.ReadSetting(DecryptLookupString(987059893), DlgAnnotationParam.ReadResourceString(2051597244), DecryptLookupString(987060051))), _
                         CInt(GlobalState.ReadSetting(DlgAnnotationParam.ReadResourceString(2051597240), DecryptLookupString(987060089), DlgAnnotationParam.ReadResourceString(2051596827))), _
                         CStr(GlobalState.ReadSetting(DecryptLookupString(987059893), DlgAnnotationParam.ReadResourceString(2051597244), DecryptLookupString(987059859))), _
-                        zoomLevel, 89, 30) Then
+                        pdfCompress, 89, 30) Then
                     result = -1
                 Else
                     DataRsx.InitMultiPageScan(scanDoc, CBool(GlobalState.ReadSetting(DlgAnnotationParam.ReadResourceString(2051597240), DecryptLookupString(987060089), DlgAnnotationParam.ReadResourceString(2051596826))), 880, 889)
@@ -272,15 +272,15 @@ Namespace Global.App.Views
         End Sub
 #End Region
 
-#Region "CalculateZoomLevel"
-        Public Function CalculateZoomLevel(ByVal nbRootAnnotation As Integer) As Integer
-            Dim zoom As Integer
-            If nbRootAnnotation > 0 Then
-                zoom = CInt(70 - nbRootAnnotation * 0.6)
+#Region "CalculatePdfCompress"
+        Public Function CalculatePdfCompress(ByVal compressSetting As Integer) As Integer
+            Dim compress As Integer
+            If compressSetting > 0 Then
+                compress = CInt(70 - compressSetting * 0.6)
             Else
-                zoom = 0
+                compress = 0
             End If
-            Return zoom
+            Return compress
         End Function
 #End Region
 
