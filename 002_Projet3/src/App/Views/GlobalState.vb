@@ -75,9 +75,9 @@ Namespace Global.App.Views
             sourceValue = My.MyApplication.ConvertToString(ReadSetting(Projet3.DlgAnnotationParam.ReadResourceString(2051597240), ScanHelpers.DecryptLookupString(987060089), Projet3.DlgAnnotationParam.ReadResourceString(2051597247)), 255, 171)
             targetValue = My.MyApplication.ConvertToString(ReadSetting(Projet3.DlgAnnotationParam.ReadResourceString(2051597240), ScanHelpers.DecryptLookupString(987059890), Projet3.DlgAnnotationParam.ReadResourceString(2051597247)), 194, 150)
             ' windowHandle is never assigned, so IntPtr.Zero is passed.
-            Dim Container As ScanViewDoc = New ScanViewDoc(sourceValue, targetValue, windowHandle, 200, 400, Projet3.DlgAnnotationParam.ReadResourceString(2051597079))
+            Dim scanDoc As ScanViewDoc = New ScanViewDoc(sourceValue, targetValue, windowHandle, 200, 400, Projet3.DlgAnnotationParam.ReadResourceString(2051597079))
             pdfCompress = ScanHelpers.CalculatePdfCompress(ViewHelpers.ConvertToInt(ReadSetting(Projet3.DlgAnnotationParam.ReadResourceString(2051597240), ScanHelpers.DecryptLookupString(987060089), Projet3.DlgAnnotationParam.ReadResourceString(2051596800)), 700, 668))
-            Projet3.CollectionHelper.SetScanCompress(Container, pdfCompress, 507, 472)
+            Projet3.CollectionHelper.SetScanCompress(scanDoc, pdfCompress, 507, 472)
             Dim scanPage As Projet3.DataScanPage = New Projet3.DataScanPage(PdfFilePath)
             ' Any starting value other than -1 lets the first iteration run; the real id comes
             ' from getNextPageToOcr.
@@ -109,7 +109,7 @@ Namespace Global.App.Views
                         ' True only while the conversion call runs. Other code can tell that
                         ' recognition is in progress on this thread.
                         _ocrActive = True
-                        binaryOCR = Projet3.DlgListeValues.ConvertPdfToOcr(Container, binary, My.MyApplication.ConvertToString(ReadSetting(Projet3.DlgAnnotationParam.ReadResourceString(2051597240), ScanHelpers.DecryptLookupString(987060089), Projet3.DlgAnnotationParam.ReadResourceString(2051596875)), 55, 99), My.MyApplication.ConvertToString(ReadSetting(ScanHelpers.DecryptLookupString(987059893), Projet3.DlgAnnotationParam.ReadResourceString(2051597244), ScanHelpers.DecryptLookupString(987060023)), 451, 407), 28, 121)
+                        binaryOCR = Projet3.DlgListeValues.ConvertPdfToOcr(scanDoc, binary, My.MyApplication.ConvertToString(ReadSetting(Projet3.DlgAnnotationParam.ReadResourceString(2051597240), ScanHelpers.DecryptLookupString(987060089), Projet3.DlgAnnotationParam.ReadResourceString(2051596875)), 55, 99), My.MyApplication.ConvertToString(ReadSetting(ScanHelpers.DecryptLookupString(987059893), Projet3.DlgAnnotationParam.ReadResourceString(2051597244), ScanHelpers.DecryptLookupString(987060023)), 451, 407), 28, 121)
                         _ocrActive = False
                         ' The page is marked as done and its rotation recorded only when the text
                         ' was stored. A failed store leaves the page flagged as not done.
@@ -130,8 +130,8 @@ Namespace Global.App.Views
             If (_isPdfDone = True) Then
                 _isPdfDone = False
             End If
-            Container.Dispose()
-            Container = Nothing
+            scanDoc.Dispose()
+            scanDoc = Nothing
             scanPage.dispose()
             scanPage = Nothing
             System.GC.Collect()
@@ -172,10 +172,10 @@ Namespace Global.App.Views
         ''' </summary>
         Public Function ApplyCulture(ByVal owner As Object, ByVal cultureName As String, ByVal resources As Projet3.DataRsx) As Object
             Try
-                Dim m_dtmi As CultureInfo = New CultureInfo(cultureName, True)
-                Projet3.DlgAbout.SetThreadCulture(Projet3.DlgAnnotationParam.GetCurrentThread(686, 725), m_dtmi, 592, 556)
-                Projet3.DlgInfo.SetUiCulture(Projet3.DlgAnnotationParam.GetCurrentThread(168, 211), m_dtmi, 902, 973)
-                resources.setCi(m_dtmi)
+                Dim culture As CultureInfo = New CultureInfo(cultureName, True)
+                Projet3.DlgAbout.SetThreadCulture(Projet3.DlgAnnotationParam.GetCurrentThread(686, 725), culture, 592, 556)
+                Projet3.DlgInfo.SetUiCulture(Projet3.DlgAnnotationParam.GetCurrentThread(168, 211), culture, 902, 973)
+                resources.setCi(culture)
                 WriteSetting(Projet3.DlgAnnotationParam.ReadResourceString(2051597240), ScanHelpers.DecryptLookupString(987060063), Projet3.DlgAnnotationParam.ReadResourceString(2051596831), cultureName)
                 If (Projet3.SqlTool.CompareStrings(cultureName, Projet3.DlgAnnotationParam.ReadResourceString(2051597031), False, 787, 821) <> 0) Then
                     WriteSetting(ScanHelpers.DecryptLookupString(987059893), Projet3.DlgAnnotationParam.ReadResourceString(2051597244), ScanHelpers.DecryptLookupString(987060113), Projet3.DlgAnnotationParam.ReadResourceString(2051597030))
@@ -201,8 +201,8 @@ Namespace Global.App.Views
             ' Menu items are not Controls, so the Controls walk would never reach them. A
             ' MenuStrip is handled through its items instead.
             If TypeOf target Is MenuStrip Then
-                Dim RibbonEl As MenuStrip = CType(target, MenuStrip)
-                For Each item As ToolStripMenuItem In Projet3.DlgViewDoc.GetMenuItems(RibbonEl, 460, 476)
+                Dim menuStrip As MenuStrip = CType(target, MenuStrip)
+                For Each item As ToolStripMenuItem In Projet3.DlgViewDoc.GetMenuItems(menuStrip, 460, 476)
                     ApplyResourcesToItem(item, resources, culture)
                 Next
             Else
@@ -241,8 +241,8 @@ Namespace Global.App.Views
             Projet3.DlgAbout.SetBackgroundImageLayout(button, System.Windows.Forms.ImageLayout.Stretch, 833, 859)
             Projet3.DragDataGridView.SetForeColor(button, Projet3.DataRsx.ColorFromRgb(255, 255, 255, 434, 491), 47, 83)
             button.BackColor = System.Drawing.Color.Transparent
-            button.FlatAppearance.MouseDownBackColor = System.Drawing.Color.FromArgb(CType(CType(100, Byte), Integer), CType(CType(100, Byte), Integer), CType(CType(100, Byte), Integer))
-            button.FlatAppearance.MouseOverBackColor = System.Drawing.Color.FromArgb(CType(CType(100, Byte), Integer), CType(CType(100, Byte), Integer), CType(CType(100, Byte), Integer))
+            button.FlatAppearance.MouseDownBackColor = System.Drawing.Color.FromArgb(100, 100, 100)
+            button.FlatAppearance.MouseOverBackColor = System.Drawing.Color.FromArgb(100, 100, 100)
         End Sub
 
         Public Sub StyleButtonWithResource(ByVal button As Button)
@@ -252,8 +252,8 @@ Namespace Global.App.Views
             Projet3.DlgAbout.SetBackgroundImageLayout(button, System.Windows.Forms.ImageLayout.Stretch, 673, 699)
             Projet3.DragDataGridView.SetForeColor(button, Projet3.DataRsx.ColorFromRgb(255, 255, 255, 98, 59), 539, 615)
             button.BackColor = System.Drawing.Color.Transparent
-            button.FlatAppearance.MouseDownBackColor = System.Drawing.Color.FromArgb(CType(CType(100, Byte), Integer), CType(CType(100, Byte), Integer), CType(CType(100, Byte), Integer))
-            button.FlatAppearance.MouseOverBackColor = System.Drawing.Color.FromArgb(CType(CType(100, Byte), Integer), CType(CType(100, Byte), Integer), CType(CType(100, Byte), Integer))
+            button.FlatAppearance.MouseDownBackColor = System.Drawing.Color.FromArgb(100, 100, 100)
+            button.FlatAppearance.MouseOverBackColor = System.Drawing.Color.FromArgb(100, 100, 100)
         End Sub
 
         ''' <summary>
@@ -346,16 +346,16 @@ Namespace Global.App.Views
         ''' its not-found value is returned.
         ''' </summary>
         Public Function ResolveDataFolder(ByVal folderName As String) As String
-            Dim x As Integer
+            Dim foundPos As Integer
             Dim strdoc As String = Projet3.DlgAnnotationParam.ReadResourceString(2051597079)
             Dim strdoc2 As String = Projet3.DlgViewDoc.GetFolderPath(Environment.SpecialFolder.ProgramFiles, 271, 299)
             strdoc = FindFileRecursive(0, 3, strdoc2, folderName)
             If (Projet3.SqlTool.CompareStrings(strdoc, ScanHelpers.DecryptLookupString(987059956), False, 476, 506) = 0) Then
-                x = Projet3.DlgParamPdf.InStrReverse(strdoc2, Projet3.DlgAnnotationParam.ReadResourceString(2051597042), CompareMethod.Binary, 775, 832)
+                foundPos = Projet3.DlgParamPdf.InStrReverse(strdoc2, Projet3.DlgAnnotationParam.ReadResourceString(2051597042), CompareMethod.Binary, 775, 832)
                 ' With a separator found, the root is cut just before its last occurrence.
                 ' Otherwise a fixed suffix is appended.
-                If (x > 0) Then
-                    strdoc2 = Projet3.dlgInfoProgress.GetPathPart(ViewHelpers.LeftPart(strdoc2, x - 1, 922, 979), 992, 925)
+                If (foundPos > 0) Then
+                    strdoc2 = Projet3.dlgInfoProgress.GetPathPart(ViewHelpers.LeftPart(strdoc2, foundPos - 1, 922, 979), 992, 925)
                 Else
                     strdoc2 = strdoc2 & Projet3.DlgAnnotationParam.ReadResourceString(2051597045)
                 End If

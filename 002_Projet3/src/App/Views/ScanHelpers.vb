@@ -129,7 +129,7 @@ Namespace Global.App.Views
                     End Try
                 End If
 
-                CType(scanDoc, System.ComponentModel.Component).Dispose()
+                scanDoc.Dispose()
                 scanDoc = Nothing
                 GC.Collect()
             End If
