@@ -2,11 +2,11 @@ Public Class DataGen
 
     Dim myDs As New DataSet("myDs")
     Dim DtName As String = "dTable"
-    Private Dc As String
+    Private connString As String
     Dim sqlTool As SqlTool
 
     Public Sub New(ByVal ConnectionString As String)
-        Dc = ConnectionString
+        connString = ConnectionString
 
     End Sub
 
@@ -36,14 +36,14 @@ Public Class DataGen
     Private ReadOnly Property mySqlTool() As SqlTool
         Get
             If sqlTool Is Nothing Then
-                sqlTool = New SqlTool(Dc)
+                sqlTool = New SqlTool(connString)
             End If
             Return sqlTool
         End Get
     End Property
 
     Public Sub setConnection(ByVal ConnectionString As String)
-        Dc = ConnectionString
+        connString = ConnectionString
         If Not IsNothing(sqlTool) Then sqlTool.ConnectionString = ConnectionString
     End Sub
 

@@ -8,11 +8,11 @@ Public Class DataScanDoc
     Public DocTable As DataTable
     Public dbTableName As String = "TScanDoc"
     Private eqName_Prj As String = "Name_Prj" ' nom projet
-    Private av As DataGen
+    Private m_dataGen As DataGen
     Private ConnString As String
     Public Sub New(ByVal ConnectionString As String)
         ConnString = ConnectionString
-        av = New DataGen(ConnectionString)
+        m_dataGen = New DataGen(ConnectionString)
     End Sub
 
 
@@ -26,15 +26,15 @@ Public Class DataScanDoc
 
             DocTable = Nothing
         End If
-        If IsNothing(av) = False Then
-            av.dispose()
-            av = Nothing
+        If IsNothing(m_dataGen) = False Then
+            m_dataGen.dispose()
+            m_dataGen = Nothing
         End If
     End Sub
 
 #Region "Annotation Doc"
     Public Function getScanDoc(ByVal idTScanProjet As Integer) As Boolean
-        DocTable = av.getTable(eqName_Prj, "select * from " & dbTableName & " where fkScanPrj=" & idTScanProjet & " and objtypeDB=1")
+        DocTable = m_dataGen.getTable(eqName_Prj, "select * from " & dbTableName & " where fkScanPrj=" & idTScanProjet & " and objtypeDB=1")
 
         If IsNothing(DocTable) Then
             Return False
@@ -50,22 +50,22 @@ Public Class DataScanDoc
     ' get document pdf
     Public Function getPdfFile(ByVal idTScanDoc As Integer) As Byte()
 
-        Return av.getObj("select objFile from TDocFile where fkDocFile=" & idTScanDoc & " and objtypeDB=1")
+        Return m_dataGen.getObj("select objFile from TDocFile where fkDocFile=" & idTScanDoc & " and objtypeDB=1")
     End Function
 
 
     Public Function getNameFile(ByVal idTScanDoc As Integer) As String
-        Return av.getObj("select nameDocAnote from " & dbTableName & " where fkDocFile=" & idTScanDoc & ";")
+        Return m_dataGen.getObj("select nameDocAnote from " & dbTableName & " where fkDocFile=" & idTScanDoc & ";")
     End Function
 
     Public Function setNameFile(ByVal idTScanDoc As Integer, ByVal nameFile As String) As Boolean
         ' Quotes are doubled so the name stays one SQL string literal.
-        If av.update("update " & dbTableName & " set nameDocAnote='" & Replace(nameFile, "'", "''") & "' where fkDocFile=" & idTScanDoc & " and objtypeDB=1") = -1 Then Return False
+        If m_dataGen.update("update " & dbTableName & " set nameDocAnote='" & Replace(nameFile, "'", "''") & "' where fkDocFile=" & idTScanDoc & " and objtypeDB=1") = -1 Then Return False
         Return True
 
     End Function
     Public Function getNbScanDoc(ByVal idTScanProjet As Integer) As String
-        Return av.getInt("select count(id) from " & dbTableName & " where fkScanPrj=" & idTScanProjet & ";")
+        Return m_dataGen.getInt("select count(id) from " & dbTableName & " where fkScanPrj=" & idTScanProjet & ";")
     End Function
 #End Region
 
@@ -79,7 +79,7 @@ Public Class DataScanDoc
         sql.Append(", '" & Replace(Name, "'", "''") & "'")
         sql.Append(", datetime('now')); select last_insert_rowid()")
         ' Holds the new row id; a negative value is returned unchanged to the caller.
-        Dim indexInsertedRow As Integer = av.insert(sql.ToString())
+        Dim indexInsertedRow As Integer = m_dataGen.insert(sql.ToString())
 
         If indexInsertedRow < 0 Then
             Return indexInsertedRow
@@ -101,7 +101,7 @@ Public Class DataScanDoc
         sql.Append(", 1, @FileContent)")
         ' The bytes go through the @FileContent parameter, not into the SQL text. A record whose
         ' file could not be stored is removed again and -1 returned.
-        Dim nrow As Integer = av.insertWithFile(sql.ToString(), ScanFile)
+        Dim nrow As Integer = m_dataGen.insertWithFile(sql.ToString(), ScanFile)
         If nrow = -1 Then
             removeDocFile(-1, CStr(indexInsertedRow))
             Return -1
@@ -131,7 +131,7 @@ Public Class DataScanDoc
         ' File rows go first: the project branch selects its ids from TScanDoc, which would be
         ' empty if the records were deleted before.
         sql.Append(" and objtypeDB=1")
-        av.update(sql.ToString())
+        m_dataGen.update(sql.ToString())
 
         sql = New StringBuilder
         sql.Append("delete from " & dbTableName)
@@ -143,7 +143,7 @@ Public Class DataScanDoc
         End If
         sql.Append(";")
         ' Only the record delete decides the result; the file delete result is not checked.
-        If av.update(sql.ToString()) = -1 Then
+        If m_dataGen.update(sql.ToString()) = -1 Then
             Return False
         End If
 

@@ -595,7 +595,7 @@ Public Class DataScanPage
         Dim i As Integer
         Dim sSql As New StringBuilder
         Dim sIn As String
-        Dim res As String
+        Dim res As Boolean
 
         For i = 0 To alIdTScanPage.Count - 1
             If i > 0 Then
@@ -609,12 +609,12 @@ Public Class DataScanPage
                         ScanHelpers.DecryptLookupString(987059761) & idTScanDoc & _
                         DlgAnnotationParam.ReadResourceString(2051597126) & sIn & _
                         ScanHelpers.DecryptLookupString(987059813)) = -1 Then
-            res = CStr(False)
+            res = False
         Else
-            res = CStr(True)
+            res = True
         End If
         sIn = Nothing
-        Return CBool(res)
+        Return res
     End Function
 
     '$setPdfText(idTScanPage : int, bPdfText : byte[]) : bool
