@@ -237,7 +237,7 @@ Namespace Global.App.Views
         Public Sub StyleTransparentButton(ByVal button As Button)
             Projet3.DataScanPageImg.SetButtonFlatStyle(button, FlatStyle.Flat, 846, 842)
             Projet3.DragDataGridView.SetBorderSize(Projet3.DlgErr.GetFlatAppearance(button, 433, 463), 0, 1018, 967)
-            Projet3.dlgParamMail.SetBackgroundImage(button, Global.Projet3.My.Resources.GroupingIcon, 384, 440)
+            Projet3.dlgParamMail.SetBackgroundImage(button, Global.Projet3.My.Resources.Dep_Original, 384, 440)
             Projet3.DlgAbout.SetBackgroundImageLayout(button, System.Windows.Forms.ImageLayout.Stretch, 833, 859)
             Projet3.DragDataGridView.SetForeColor(button, Projet3.DataRsx.ColorFromRgb(255, 255, 255, 434, 491), 47, 83)
             button.BackColor = System.Drawing.Color.Transparent
@@ -248,7 +248,7 @@ Namespace Global.App.Views
         Public Sub StyleButtonWithResource(ByVal button As Button)
             Projet3.DataScanPageImg.SetButtonFlatStyle(button, FlatStyle.Flat, 516, 512)
             Projet3.DragDataGridView.SetBorderSize(Projet3.DlgErr.GetFlatAppearance(button, 210, 172), 0, 279, 298)
-            Projet3.dlgParamMail.SetBackgroundImage(button, Global.Projet3.My.Resources.GroupingMoveIcon, 654, 694)
+            Projet3.dlgParamMail.SetBackgroundImage(button, Global.Projet3.My.Resources.Dossier_Nouveau, 654, 694)
             Projet3.DlgAbout.SetBackgroundImageLayout(button, System.Windows.Forms.ImageLayout.Stretch, 673, 699)
             Projet3.DragDataGridView.SetForeColor(button, Projet3.DataRsx.ColorFromRgb(255, 255, 255, 98, 59), 539, 615)
             button.BackColor = System.Drawing.Color.Transparent

@@ -52,7 +52,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend ReadOnly Property PrimaryCommandIcon() As System.Drawing.Bitmap
+        Friend ReadOnly Property A() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("A", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -62,7 +62,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend ReadOnly Property MenuDocumentsIcon() As System.Drawing.Bitmap
+        Friend ReadOnly Property Annexe() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Annexe", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -72,7 +72,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend ReadOnly Property MenuToolsIcon() As System.Drawing.Bitmap
+        Friend ReadOnly Property Annexe_Remarque() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Annexe-Remarque", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -82,7 +82,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend ReadOnly Property MenuSettingsIcon() As System.Drawing.Bitmap
+        Friend ReadOnly Property Code() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Code", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -92,7 +92,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend ReadOnly Property MenuPdfIcon() As System.Drawing.Bitmap
+        Friend ReadOnly Property Code_Ref() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Code_Ref", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -102,7 +102,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend ReadOnly Property ScanIcon() As System.Drawing.Bitmap
+        Friend ReadOnly Property Dep() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Dep", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -112,7 +112,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend ReadOnly Property ImagesIcon() As System.Drawing.Bitmap
+        Friend ReadOnly Property Dep_Annexe_Original() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Dep-Annexe-Original", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -122,7 +122,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend ReadOnly Property GroupingIcon() As System.Drawing.Bitmap
+        Friend ReadOnly Property Dep_Original() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Dep-Original", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -132,7 +132,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend ReadOnly Property GroupingMoveIcon() As System.Drawing.Bitmap
+        Friend ReadOnly Property Dossier_Nouveau() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Dossier_Nouveau", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -142,7 +142,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend ReadOnly Property GroupingImagesIcon() As System.Drawing.Bitmap
+        Friend ReadOnly Property Effacer() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Effacer", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -152,7 +152,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend ReadOnly Property GroupingModifyIcon() As System.Drawing.Bitmap
+        Friend ReadOnly Property Ent() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Ent", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -162,7 +162,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend ReadOnly Property GroupingAnnotationIcon() As System.Drawing.Bitmap
+        Friend ReadOnly Property Ent_Ref() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Ent_Ref", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -172,7 +172,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend ReadOnly Property GroupingHighlightIcon() As System.Drawing.Bitmap
+        Friend ReadOnly Property Ent_Ref_Annexe() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Ent_Ref-Annexe", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -182,7 +182,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend ReadOnly Property GroupingGroupIcon() As System.Drawing.Bitmap
+        Friend ReadOnly Property Ent_Ref_Annexe_Index() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Ent_Ref_Annexe_Index", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -192,7 +192,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend ReadOnly Property GroupingRotationIcon() As System.Drawing.Bitmap
+        Friend ReadOnly Property Ent_Ref_Annexe_index_supp() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Ent_Ref_Annexe_index_supp", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -202,7 +202,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend ReadOnly Property GroupingScanIcon() As System.Drawing.Bitmap
+        Friend ReadOnly Property Ent_Ref_Annexe_Remarque() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Ent_Ref_Annexe-Remarque", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -212,7 +212,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend ReadOnly Property GroupingDeleteIcon() As System.Drawing.Bitmap
+        Friend ReadOnly Property Ent_Ref_Index() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Ent_Ref_Index", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -222,7 +222,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend ReadOnly Property HelpIcon() As System.Drawing.Bitmap
+        Friend ReadOnly Property Ent_Ref_Index_Remarque() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Ent_Ref_Index-Remarque", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -232,7 +232,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend ReadOnly Property RefreshIcon() As System.Drawing.Bitmap
+        Friend ReadOnly Property Ent_Ref_Remarque() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Ent_Ref-Remarque", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -242,7 +242,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend ReadOnly Property BlankIcon() As System.Drawing.Bitmap
+        Friend ReadOnly Property Import() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Import", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -252,7 +252,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend ReadOnly Property OpenIcon() As System.Drawing.Bitmap
+        Friend ReadOnly Property Index() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Index", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -262,7 +262,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend ReadOnly Property DeleteIcon() As System.Drawing.Bitmap
+        Friend ReadOnly Property Sup() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Sup", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -272,7 +272,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend ReadOnly Property ZoomIcon() As System.Drawing.Bitmap
+        Friend ReadOnly Property Sup_Annexe() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Sup-Annexe", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -282,7 +282,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend ReadOnly Property PrintIcon() As System.Drawing.Bitmap
+        Friend ReadOnly Property Sup_Annexe_Remarque() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Sup-Annexe_Remarque", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -292,7 +292,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend ReadOnly Property SaveIcon() As System.Drawing.Bitmap
+        Friend ReadOnly Property Sup_Remarque() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Sup_Remarque", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -302,7 +302,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend ReadOnly Property UndoIcon() As System.Drawing.Bitmap
+        Friend ReadOnly Property Titre_Grisé() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Titre_Grisé", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -312,7 +312,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend ReadOnly Property RedoIcon() As System.Drawing.Bitmap
+        Friend ReadOnly Property Title() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Title", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -322,7 +322,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend ReadOnly Property RotateIcon() As System.Drawing.Bitmap
+        Friend ReadOnly Property ToC() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("ToC", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -332,7 +332,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend ReadOnly Property SplitIcon() As System.Drawing.Bitmap
+        Friend ReadOnly Property Toc_Modification() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Toc_Modification", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -342,7 +342,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend ReadOnly Property MergeIcon() As System.Drawing.Bitmap
+        Friend ReadOnly Property Toc_Modification_Annotation_Effacer() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Toc_Modification-Annotation-Effacer", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -352,7 +352,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend ReadOnly Property ExportIcon() As System.Drawing.Bitmap
+        Friend ReadOnly Property Toc_Modification_Annotation_Ecrire() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Toc_Modification-Annotation-Ecrire", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -362,7 +362,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend ReadOnly Property ImportIcon() As System.Drawing.Bitmap
+        Friend ReadOnly Property Toc_Modification_Surligner() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Toc_Modification-Surligner", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -372,7 +372,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend ReadOnly Property SearchIcon() As System.Drawing.Bitmap
+        Friend ReadOnly Property Toc_Regroupement() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Toc_Regroupement", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -382,7 +382,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend ReadOnly Property FilterIcon() As System.Drawing.Bitmap
+        Friend ReadOnly Property Toc_Regroupement_Rotation() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Toc_Regroupement-Rotation", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -392,7 +392,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend ReadOnly Property SortIcon() As System.Drawing.Bitmap
+        Friend ReadOnly Property Toc_Scanner() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Toc_Scanner", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
