@@ -399,91 +399,91 @@ Namespace My.Resources
             End Get
         End Property
         
-        Friend Sub SetCurrentCell(ByVal c As System.Windows.Forms.DataGridView, ByVal e As System.Windows.Forms.DataGridViewCell, ByVal l As Integer, ByVal m As Integer)
-            Do Until (m Xor l) = 13
+        Friend Sub SetCurrentCell(ByVal grid As System.Windows.Forms.DataGridView, ByVal cell As System.Windows.Forms.DataGridViewCell, ByVal key1 As Integer, ByVal key2 As Integer)
+            Do Until (key2 Xor key1) = 13
             Loop
-            c.CurrentCell = e
+            grid.CurrentCell = cell
         End Sub
         
-        Friend Sub RecordProjectError(ByVal c As System.Exception, ByVal e As Integer, ByVal l As Integer)
-            Do Until (l Xor e) = 93
+        Friend Sub RecordProjectError(ByVal ex As System.Exception, ByVal key1 As Integer, ByVal key2 As Integer)
+            Do Until (key2 Xor key1) = 93
             Loop
-            Global.Microsoft.VisualBasic.CompilerServices.ProjectData.SetProjectError(c)
+            Global.Microsoft.VisualBasic.CompilerServices.ProjectData.SetProjectError(ex)
         End Sub
         
-        Friend Function GetVisibleRowPosition(ByVal c As System.Windows.Forms.DataGridView, ByVal e As Integer, ByVal l As Integer) As Integer
+        Friend Function GetVisibleRowPosition(ByVal grid As System.Windows.Forms.DataGridView, ByVal key1 As Integer, ByVal key2 As Integer) As Integer
             Do
-                Select Case l Xor e
+                Select Case key2 Xor key1
                     Case 78
-                        Return c.FirstDisplayedScrollingRowIndex
+                        Return grid.FirstDisplayedScrollingRowIndex
                     Case 79
-                        Return c.RowCount
+                        Return grid.RowCount
                 End Select
             Loop
         End Function
         
-        Friend Sub DispatchImageAction(ByVal c As Global.Projet2LibScan.ViewImage, ByVal e As Integer, ByVal l As Integer)
+        Friend Sub DispatchImageAction(ByVal view As Global.Projet2LibScan.ViewImage, ByVal key1 As Integer, ByVal key2 As Integer)
             Do
-                Select Case l Xor e
+                Select Case key2 Xor key1
                     Case 86
-                        c.eraseAnnotation()
+                        view.eraseAnnotation()
                         Return
                     Case 87
-                        c.writeAnnotation()
+                        view.writeAnnotation()
                         Return
                     Case 88
-                        c.rotateImg()
+                        view.rotateImg()
                         Return
                 End Select
             Loop
         End Sub
         
-        Friend Function MeasureTextSize(ByVal c As System.Drawing.Graphics, ByVal e As String, ByVal l As System.Drawing.Font, ByVal m As Integer, ByVal v As Integer) As System.Drawing.SizeF
-            Do Until (v Xor m) = 13
+        Friend Function MeasureTextSize(ByVal graphics As System.Drawing.Graphics, ByVal text As String, ByVal font As System.Drawing.Font, ByVal key1 As Integer, ByVal key2 As Integer) As System.Drawing.SizeF
+            Do Until (key2 Xor key1) = 13
             Loop
-            Return c.MeasureString(e, l)
+            Return graphics.MeasureString(text, font)
         End Function
         
-        Friend Function GetSelectedListItem(ByVal c As System.Windows.Forms.ListBox, ByVal e As Integer, ByVal l As Integer) As Object
-            Do Until (l Xor e) = 8
+        Friend Function GetSelectedListItem(ByVal list As System.Windows.Forms.ListBox, ByVal key1 As Integer, ByVal key2 As Integer) As Object
+            Do Until (key2 Xor key1) = 8
             Loop
-            Return c.SelectedItem
+            Return list.SelectedItem
         End Function
         
-        Friend Sub RemoveFromList(ByVal c As System.Collections.ArrayList, ByVal e As Object, ByVal l As Integer, ByVal m As Integer)
-            Do Until (m Xor l) = 26
+        Friend Sub RemoveFromList(ByVal list As System.Collections.ArrayList, ByVal item As Object, ByVal key1 As Integer, ByVal key2 As Integer)
+            Do Until (key2 Xor key1) = 26
             Loop
-            c.Remove(e)
+            list.Remove(item)
         End Sub
         
-        Friend Function ReadStreamBytes(ByVal c As System.IO.Stream, ByVal e As Byte(), ByVal l As Integer, ByVal m As Integer, ByVal v As Integer, ByVal w As Integer) As Integer
-            Do Until (w Xor v) = 89
+        Friend Function ReadStreamBytes(ByVal stream As System.IO.Stream, ByVal buffer As Byte(), ByVal offset As Integer, ByVal count As Integer, ByVal key1 As Integer, ByVal key2 As Integer) As Integer
+            Do Until (key2 Xor key1) = 89
             Loop
-            Return c.Read(e, l, m)
+            Return stream.Read(buffer, offset, count)
         End Function
         
-        Friend Sub ApplyCellFont(ByVal c As System.Windows.Forms.DataGridViewCellStyle, ByVal e As System.Drawing.Font, ByVal l As Integer, ByVal m As Integer)
-            Do Until (m Xor l) = 11
+        Friend Sub ApplyCellFont(ByVal style As System.Windows.Forms.DataGridViewCellStyle, ByVal font As System.Drawing.Font, ByVal key1 As Integer, ByVal key2 As Integer)
+            Do Until (key2 Xor key1) = 11
             Loop
-            c.Font = e
+            style.Font = font
         End Sub
         
-        Friend Function GetDroppedFiles(ByVal c As Integer, ByVal e As Integer) As System.Collections.Specialized.StringCollection
-            Do Until (e Xor c) = 109
+        Friend Function GetDroppedFiles(ByVal key1 As Integer, ByVal key2 As Integer) As System.Collections.Specialized.StringCollection
+            Do Until (key2 Xor key1) = 109
             Loop
             Return System.Windows.Forms.Clipboard.GetFileDropList()
         End Function
         
-        Friend Function GetRectangleHeight(ByVal c As Global.Aspose.Pdf.Rectangle, ByVal e As Integer, ByVal l As Integer) As Double
-            Do Until (l Xor e) = 107
+        Friend Function GetRectangleHeight(ByVal rect As Global.Aspose.Pdf.Rectangle, ByVal key1 As Integer, ByVal key2 As Integer) As Double
+            Do Until (key2 Xor key1) = 107
             Loop
-            Return c.Height
+            Return rect.Height
         End Function
         
-        Friend Function BeginSqliteTransaction(ByVal c As Global.System.Data.SQLite.SQLiteConnection, ByVal e As System.Data.IsolationLevel, ByVal l As Integer, ByVal m As Integer) As Global.System.Data.SQLite.SQLiteTransaction
-            Do Until (m Xor l) = 30
+        Friend Function BeginSqliteTransaction(ByVal connection As Global.System.Data.SQLite.SQLiteConnection, ByVal level As System.Data.IsolationLevel, ByVal key1 As Integer, ByVal key2 As Integer) As Global.System.Data.SQLite.SQLiteTransaction
+            Do Until (key2 Xor key1) = 30
             Loop
-            Return c.BeginTransaction(e)
+            Return connection.BeginTransaction(level)
         End Function
     End Module
 End Namespace
