@@ -99,7 +99,7 @@ Public Class SqlTool
     ' '' </summary>
     ' '' <remarks></remarks>
     Public Sub initDB()
-        Dim CmaC As System.Data.SQLite.SQLiteCommand
+        Dim cmd As System.Data.SQLite.SQLiteCommand
         Dim initialisationConnection As System.Data.SQLite.SQLiteConnection = Nothing
         Dim icount As Object
         Dim iresult As Integer
@@ -110,20 +110,20 @@ Public Class SqlTool
             initialisationConnection = OpenConnection()
 
             'creation de la table PageImg
-            CmaC = New System.Data.SQLite.SQLiteCommand(Form1.S0, initialisationConnection)
+            cmd = New System.Data.SQLite.SQLiteCommand(Form1.S0, initialisationConnection)
 
-            icount = CmaC.ExecuteScalar()
+            icount = cmd.ExecuteScalar()
 
             'creation de la table Thumbnail
-            CmaC = New System.Data.SQLite.SQLiteCommand(Form1.S8, initialisationConnection)
+            cmd = New System.Data.SQLite.SQLiteCommand(Form1.S8, initialisationConnection)
 
-            icount = CmaC.ExecuteScalar()
+            icount = cmd.ExecuteScalar()
 
             'creation des tables des documents
-            CmaC = New System.Data.SQLite.SQLiteCommand(Form1.SDoc, initialisationConnection)
+            cmd = New System.Data.SQLite.SQLiteCommand(Form1.SDoc, initialisationConnection)
 
-            icount = CmaC.ExecuteScalar()
-            CmaC.Dispose()
+            icount = cmd.ExecuteScalar()
+            cmd.Dispose()
 
             initialisationConnection.Close()
             initialisationConnection.Dispose()
@@ -149,7 +149,7 @@ Public Class SqlTool
     ''' <returns>renvoie l'ID du séquence du récod inséré, NWGNB = -1Si erreur</returns>
     ''' <remarks></remarks>
     Public Function vdbInsert(ByVal commandLine As String) As Object
-        Dim CmaC As System.Data.SQLite.SQLiteCommand
+        Dim cmd As System.Data.SQLite.SQLiteCommand
 
         Dim icount As Object = -1 'int32
         Dim myDBConnection As System.Data.SQLite.SQLiteConnection = Nothing
@@ -157,14 +157,14 @@ Public Class SqlTool
         Try
 
             myDBConnection = OpenConnection()
-            CmaC = New System.Data.SQLite.SQLiteCommand(commandLine & ";", myDBConnection)
+            cmd = New System.Data.SQLite.SQLiteCommand(commandLine & ";", myDBConnection)
 
             ' ExecuteScalar returns the first column of the first row. A plain Insert yields
             ' no row, so for an id to come back commandLine must end with a select such as
             ' last_insert_rowid(). Errors are rethrown, so -1 is never returned.
-            icount = CmaC.ExecuteScalar()
+            icount = cmd.ExecuteScalar()
 
-            CmaC.Dispose()
+            cmd.Dispose()
 
             myDBConnection.Close()
             myDBConnection.Dispose()
@@ -188,7 +188,7 @@ Public Class SqlTool
     ''' <returns>renvoie l'ID du séquence du record inséré, ou NWGNB = -1Si erreur</returns>
     ''' <remarks></remarks>
     Public Function vdbInsertWithFile(ByVal commandLine As String, ByVal bFile As Byte()) As Object
-        Dim CmaC As System.Data.SQLite.SQLiteCommand
+        Dim cmd As System.Data.SQLite.SQLiteCommand
         Dim param As System.Data.SQLite.SQLiteParameter
 
         Dim icount As Object
@@ -200,16 +200,16 @@ Public Class SqlTool
             myDBConnection = OpenConnection()
 
             'creer la requete d'insertion du fichier si le fichie n'est pas une reference de parametre
-            CmaC = New System.Data.SQLite.SQLiteCommand(Replace(commandLine, valColInsert, valColInsert) & ";", myDBConnection)
+            cmd = New System.Data.SQLite.SQLiteCommand(Replace(commandLine, valColInsert, valColInsert) & ";", myDBConnection)
 
-            param = CmaC.CreateParameter()
+            param = cmd.CreateParameter()
             param.ParameterName = valColInsert
             param.Value = bFile
 
-            CmaC.Parameters.Add(param)
-            icount = CmaC.ExecuteScalar()
+            cmd.Parameters.Add(param)
+            icount = cmd.ExecuteScalar()
 
-            CmaC.Dispose()
+            cmd.Dispose()
             myDBConnection.Close()
             myDBConnection.Dispose()
 
@@ -233,7 +233,7 @@ Public Class SqlTool
     ' '' <returns>renvoie l'ID du séquence du record inséré, ou NWGNB = -1Si erreur</returns>
     ' '' <remarks></remarks>
     Public Function vdbUpdatetWithFile(ByVal commandLine As String, ByVal bFile As Byte()) As Object
-        Dim CmaC As System.Data.SQLite.SQLiteCommand
+        Dim cmd As System.Data.SQLite.SQLiteCommand
         Dim param As System.Data.SQLite.SQLiteParameter
 
         Dim icount As Object
@@ -245,16 +245,16 @@ Public Class SqlTool
             myDBConnection = OpenConnection()
 
             'creer la requete d'insertion du fichier si le fichie n'est pas une reference de parametre
-            CmaC = New System.Data.SQLite.SQLiteCommand(Replace(commandLine, valColInsert, valColInsert), myDBConnection)
+            cmd = New System.Data.SQLite.SQLiteCommand(Replace(commandLine, valColInsert, valColInsert), myDBConnection)
 
-            param = CmaC.CreateParameter()
+            param = cmd.CreateParameter()
             param.ParameterName = valColInsert
             param.Value = bFile
 
-            CmaC.Parameters.Add(param)
-            icount = CmaC.ExecuteNonQuery()
+            cmd.Parameters.Add(param)
+            icount = cmd.ExecuteNonQuery()
 
-            CmaC.Dispose()
+            cmd.Dispose()
             myDBConnection.Close()
             myDBConnection.Dispose()
 
@@ -285,8 +285,8 @@ Public Class SqlTool
     ''' <remarks></remarks>
 
     Public Function vdbUpdateFile(ByVal DbTableName As String, ByVal DbColumnName As String, ByVal whereCommand As String, ByVal bFile As Byte()) As Integer
-        Dim CmodB As System.Text.StringBuilder = New System.Text.StringBuilder
-        Dim CmaC As System.Data.SQLite.SQLiteCommand
+        Dim updateCmd As System.Text.StringBuilder = New System.Text.StringBuilder
+        Dim cmd As System.Data.SQLite.SQLiteCommand
         Dim idbImage As System.Data.SQLite.SQLiteParameter
         Const valColUpD As String = "@FileContent"
 
@@ -302,20 +302,20 @@ Public Class SqlTool
             ' Only the bytes are bound; table, column and where text go into the command as
             ' written. Example: "T", "Img" and "id = 5" give "Update T set Img = @FileContent
             ' where id = 5;".
-            CmodB.Append("Update " & DbTableName & " set " & DbColumnName & " = " & valColUpD)
+            updateCmd.Append("Update " & DbTableName & " set " & DbColumnName & " = " & valColUpD)
 
-            CmodB.Append(" where " & whereCommand & ";")
-            CmaC = New System.Data.SQLite.SQLiteCommand(CmodB.ToString, myDBConnection)
+            updateCmd.Append(" where " & whereCommand & ";")
+            cmd = New System.Data.SQLite.SQLiteCommand(updateCmd.ToString, myDBConnection)
 
-            idbImage = CmaC.CreateParameter()
+            idbImage = cmd.CreateParameter()
             idbImage.ParameterName = valColUpD
 
             idbImage.Value = bFile
-            CmaC.Parameters.Add(idbImage)
+            cmd.Parameters.Add(idbImage)
 
             'appel final à la DB
-            icount = CmaC.ExecuteNonQuery()
-            CmaC.Dispose()
+            icount = cmd.ExecuteNonQuery()
+            cmd.Dispose()
 
             myDBConnection.Close()
             myDBConnection.Dispose()
@@ -343,7 +343,7 @@ Public Class SqlTool
     ''' <remarks></remarks>
     Public Function vdbExecute(ByVal commandLine As String) As Integer
 
-        Dim CmaC As System.Data.SQLite.SQLiteCommand
+        Dim cmd As System.Data.SQLite.SQLiteCommand
         Dim icount As Integer
 
         Dim myDBConnection As System.Data.SQLite.SQLiteConnection = Nothing
@@ -353,12 +353,12 @@ Public Class SqlTool
             myDBConnection = OpenConnection()
 
             'ajout de la commande de mise à jour du document
-            CmaC = New System.Data.SQLite.SQLiteCommand(commandLine, myDBConnection)
+            cmd = New System.Data.SQLite.SQLiteCommand(commandLine, myDBConnection)
             ' Returns the affected-row count. Errors are rethrown after the connection is
             ' closed.
-            icount = CmaC.ExecuteNonQuery()
+            icount = cmd.ExecuteNonQuery()
 
-            CmaC.Dispose()
+            cmd.Dispose()
             myDBConnection.Close()
             myDBConnection.Dispose()
 
@@ -387,7 +387,7 @@ Public Class SqlTool
     ''' <remarks>l'object DataSet peut être NULL à la sortie si aucun enregistrement trouvé par la commande executée</remarks>
     Public Function getDataObj(ByVal commandLine As String) As Object
 
-        Dim CmaC As System.Data.SQLite.SQLiteCommand
+        Dim cmd As System.Data.SQLite.SQLiteCommand
         getDataObj = Nothing
 
         Dim myDBConnection As System.Data.SQLite.SQLiteConnection = Nothing
@@ -395,9 +395,9 @@ Public Class SqlTool
         Try
             myDBConnection = OpenConnection()
             'ajout de la commande de recuperation des documents
-            CmaC = New System.Data.SQLite.SQLiteCommand(commandLine, myDBConnection)
+            cmd = New System.Data.SQLite.SQLiteCommand(commandLine, myDBConnection)
 
-            getDataObj = CmaC.ExecuteScalar
+            getDataObj = cmd.ExecuteScalar
 
             ' SQL NULL (DBNull) and no row both come back as Nothing, so callers test only for
             ' Nothing.
@@ -405,7 +405,7 @@ Public Class SqlTool
                 getDataObj = Nothing
             End If
 
-            CmaC.Dispose()
+            cmd.Dispose()
 
             myDBConnection.Close()
             myDBConnection.Dispose()
@@ -430,8 +430,8 @@ Public Class SqlTool
     ''' <remarks></remarks>
 
     Public Function vdbGetDataSet(ByVal commandLine As String, ByVal datasetname As String) As DataSet
-        Dim eDs As New DataSet(datasetname)
-        Dim emybn As System.Data.SQLite.SQLiteCommandBuilder
+        Dim result As New DataSet(datasetname)
+        Dim builder As System.Data.SQLite.SQLiteCommandBuilder
         Try
 
             ' The connection and adapter stay in fields and are not closed here. Fill opens
@@ -444,19 +444,19 @@ Public Class SqlTool
             ' The builder gives the adapter Insert, Update and Delete commands derived from
             ' the select. This needs a single-table select that returns a primary key or
             ' unique column.
-            emybn = New System.Data.SQLite.SQLiteCommandBuilder(oDataAdapter)
+            builder = New System.Data.SQLite.SQLiteCommandBuilder(oDataAdapter)
 
             ' The new table takes the name given, which the caller passes again to
             ' vdbUpdateDataset.
-            oDataAdapter.Fill(eDs, datasetname)
+            oDataAdapter.Fill(result, datasetname)
 
-            eDs.DataSetName = datasetname
+            result.DataSetName = datasetname
         Catch ex As Exception
             CloseConnection(oConnection)
             Throw
         End Try
 
-        vdbGetDataSet = eDs
+        vdbGetDataSet = result
 
     End Function
 
@@ -507,8 +507,8 @@ Public Class SqlTool
         ' written into column 0, which must hold the table's id. CInt throws OverflowException
         ' once a rowid exceeds 2147483647.
         If args.StatementType = StatementType.Insert Then
-            Dim emyCmd As New System.Data.SQLite.SQLiteCommand("select last_insert_rowid()", oConnection)
-            args.Row(0) = CInt(emyCmd.ExecuteScalar())
+            Dim rowIdCmd As New System.Data.SQLite.SQLiteCommand("select last_insert_rowid()", oConnection)
+            args.Row(0) = CInt(rowIdCmd.ExecuteScalar())
             args.Status = UpdateStatus.SkipCurrentRow
         End If
     End Sub
@@ -518,19 +518,19 @@ Public Class SqlTool
 
 #Region "fonction d'execution de transaction sqlcommand"
     Public Function exeTransact(ByVal tCommandText As ArrayList) As Integer
-        Dim odbcCmd As System.Data.SQLite.SQLiteCommand
+        Dim cmd As System.Data.SQLite.SQLiteCommand
         Dim myDBConnection As System.Data.SQLite.SQLiteConnection = Nothing
 
         Dim myTran As System.Data.SQLite.SQLiteTransaction
 
         ' Opened before the Try, so a failure to open propagates instead of returning -1.
         myDBConnection = OpenConnection()
-        odbcCmd = New System.Data.SQLite.SQLiteCommand
-        odbcCmd.Connection = myDBConnection
+        cmd = New System.Data.SQLite.SQLiteCommand
+        cmd.Connection = myDBConnection
 
         myTran = myDBConnection.BeginTransaction(IsolationLevel.ReadCommitted)
 
-        odbcCmd.Transaction = myTran
+        cmd.Transaction = myTran
 
         Try
 
@@ -538,8 +538,8 @@ Public Class SqlTool
             ' returns -1; success returns 1. An empty list commits nothing and returns 1.
             ' Items must be Strings, or the cast fails and counts as a failure.
             For Each cdeName As String In tCommandText
-                odbcCmd.CommandText = cdeName
-                odbcCmd.ExecuteNonQuery()
+                cmd.CommandText = cdeName
+                cmd.ExecuteNonQuery()
             Next
             myTran.Commit()
             exeTransact = 1
@@ -551,7 +551,7 @@ Public Class SqlTool
             End Try
             exeTransact = -1
         Finally
-            odbcCmd.Dispose()
+            cmd.Dispose()
             myDBConnection.Close()
             myDBConnection.Dispose()
         End Try
@@ -764,10 +764,10 @@ Public Class SqlTool
 
             ' Errors from the command are caught, so later commands still run and endTransact
             ' still commits the ones that succeeded.
-            Using CmaC As System.Data.SQLite.SQLiteCommand = oBeginConnection.CreateCommand()
-                CmaC.Transaction = oTransaction
-                CmaC.CommandText = sqlCmd
-                CmaC.ExecuteNonQuery()
+            Using cmd As System.Data.SQLite.SQLiteCommand = oBeginConnection.CreateCommand()
+                cmd.Transaction = oTransaction
+                cmd.CommandText = sqlCmd
+                cmd.ExecuteNonQuery()
             End Using
 
             exeTransactOk = True
@@ -823,16 +823,16 @@ Public Class SqlTool
     ''' <returns>le nombre de records mis à jour</returns>
     ''' <remarks></remarks>
     Public Function exeQuery(ByVal commandLine As String) As Integer
-        Dim CmaC As System.Data.SQLite.SQLiteCommand
+        Dim cmd As System.Data.SQLite.SQLiteCommand
 
         Try
 
             ' Runs on the connection from exeOpenConnection. Without it, or on any SQL error,
             ' the exception becomes -1.
-            CmaC = New System.Data.SQLite.SQLiteCommand(commandLine, oConnection)
+            cmd = New System.Data.SQLite.SQLiteCommand(commandLine, oConnection)
 
-            exeQuery = CmaC.ExecuteNonQuery()
-            CmaC.Dispose()
+            exeQuery = cmd.ExecuteNonQuery()
+            cmd.Dispose()
         Catch emyExc As Exception
             exeQuery = -1
         End Try
