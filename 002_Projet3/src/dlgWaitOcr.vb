@@ -63,7 +63,7 @@ Public Class DlgWaitOcr
     End Sub
 
     ''' <summary>
-    ''' Runs on the worker thread. The loop ends once GlobalState._workerPending is set, no pages
+    ''' Runs on the worker thread. The loop ends once GlobalState._workerIdle is set, no pages
     ''' remain, or bExitOnCancel is set; if max is zero or less the body never runs.
     ''' </summary>
     Private Sub bw_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bw.DoWork
@@ -75,7 +75,7 @@ Public Class DlgWaitOcr
         Dim ocrPageCounter As Integer = max
         Dim previousCount As Integer = max
 
-        Do While (Not GlobalState._workerPending And ocrPageCounter > 0 And Not bExitOnCancel)
+        Do While (Not GlobalState._workerIdle And ocrPageCounter > 0 And Not bExitOnCancel)
 
             ocrPageCounter = GlobalState.ScanDocument.getNbPageToOcr(NumWord)
             ' Only a drop in the remaining count is reported; an equal or higher count leaves

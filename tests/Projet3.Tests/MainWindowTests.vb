@@ -133,9 +133,9 @@ Public Class MainWindowTests
     Public Sub OcrWorkerRunsOnceAtATimeAndStopsWhenAsked()
         ' While a scan is in progress (ProcessingFlag) the worker keeps waiting for pages.
         GlobalState.ProcessingFlag = True
-        GlobalState._workerPending = True
+        GlobalState._workerIdle = True
         GlobalState.StartWorker()
-        Assert.False(GlobalState._workerPending)
+        Assert.False(GlobalState._workerIdle)
         Dim worker As Thread = GlobalState._workerThread
         Assert.True(worker.IsBackground)
         Assert.Equal(ThreadPriority.BelowNormal, worker.Priority)
@@ -148,7 +148,7 @@ Public Class MainWindowTests
         GlobalState._isPdfDone = True
         Assert.True(worker.Join(10000))
         Assert.False(GlobalState._isPdfDone)
-        Assert.True(GlobalState._workerPending)
+        Assert.True(GlobalState._workerIdle)
 
         ' With no scan going on, the worker ends by itself once no page waits for OCR (the
         ' query for the next page is hidden, so none is found).
@@ -156,7 +156,7 @@ Public Class MainWindowTests
         GlobalState.StartWorker()
         Assert.NotSame(worker, GlobalState._workerThread)
         Assert.True(GlobalState._workerThread.Join(10000))
-        Assert.True(GlobalState._workerPending)
+        Assert.True(GlobalState._workerIdle)
     End Sub
 
     <Fact>

@@ -32,7 +32,7 @@ Namespace My
             ' The database holds the pages of one project.
             App.Views.GlobalState.DocumentIndex = 1
             ' No worker has run yet, so the first StartWorker may start one.
-            App.Views.GlobalState._workerPending = True
+            App.Views.GlobalState._workerIdle = True
             App.Views.GlobalState.ApplyCulture(Me, CStr(App.Views.GlobalState.ReadSetting(DlgAnnotationParam.ReadResourceString(2051597240), App.Views.ScanHelpers.DecryptLookupString(987060063), DlgAnnotationParam.ReadResourceString(2051596831))), _
                 New DataRsx(GetType(frmMain).Namespace, GetType(frmMain).Name, GetType(frmMain).Assembly, Globalization.CultureInfo.CurrentUICulture))
         End Sub

@@ -22,7 +22,7 @@ Namespace Global.App.Views
         Public ProcessingFlag As Object
         Public WorkerStart As ThreadStart = AddressOf RunOcrWorker
         Public _workerThread As Thread
-        Public _workerPending As Boolean
+        Public _workerIdle As Boolean
         Public _ocrActive, _isPdfDone As Boolean
         Public _pendingCount As Integer
         Public MainForm As Projet3.frmMain
@@ -43,8 +43,8 @@ Namespace Global.App.Views
             ' This flag doubles as a guard. It is cleared before the thread is created, so a
             ' second call cannot start a second worker until RunOcrWorker sets it back to True on
             ' exit.
-            If _workerPending = True Then
-                _workerPending = False
+            If _workerIdle = True Then
+                _workerIdle = False
                 _workerThread = New Thread(WorkerStart)
                 ' Below-normal priority keeps the OCR loop from competing with the UI thread for
                 ' CPU.
@@ -59,9 +59,9 @@ Namespace Global.App.Views
         End Sub
 
         Public Sub WaitForWorker()
-            ' Blocks the caller until the worker sets _workerPending to True. Messages are pumped
+            ' Blocks the caller until the worker sets _workerIdle to True. Messages are pumped
             ' once a second so the UI keeps repainting while it waits.
-            While (_workerPending = False)
+            While (_workerIdle = False)
                 Projet3.DlgWaitOcr.ProcessMessages(702, 708)
                 Projet3.DataScanView.Pause(1000, 486, 490)
             End While
@@ -137,7 +137,7 @@ Namespace Global.App.Views
             System.GC.Collect()
             ' Set only after the container and page are disposed. StartWorker and WaitForWorker
             ' read this flag as "worker finished", so it must stay the last step.
-            _workerPending = True
+            _workerIdle = True
         End Sub
 
         ''' <summary>
