@@ -60,7 +60,7 @@ Public Class DatabaseUpdate
 
             ' Any exception counts as a missing table, whatever its cause; the count itself is not
             ' used.
-            Dim nb As Integer = CInt(dg.getIntWithException("select count(*) from TVersion"))
+            dg.getIntWithException("select count(*) from TVersion")
 
         Catch ex As Exception
 

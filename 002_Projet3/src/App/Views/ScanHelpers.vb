@@ -461,8 +461,6 @@ Namespace Global.App.Views
 #Region "EmptyDocumentBytes"
         Public Function EmptyDocumentBytes(ByVal fileName As String) As Byte()
             Dim result As Byte()
-            Dim inStream As New MemoryStream
-            Dim outStream As New MemoryStream
             result = Nothing
             Return result
         End Function
