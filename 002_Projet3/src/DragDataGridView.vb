@@ -885,12 +885,12 @@ Public Class DragDataGridView : Inherits System.Windows.Forms.DataGridView
 
                                 If myitems.Length > 0 Then
 
-                                    GlobalState.PageBuffer = Nothing
-                                    GlobalState.PageBuffer = CType(GlobalState.CurrentThumbnail.dt.Select(DlgAnnotationParam.ReadResourceString(2051597062) & CStr(idx))(0)(DlgAnnotationParam.ReadResourceString(2051597065)), Byte())
+                                    GlobalState.ThumbnailBytes = Nothing
+                                    GlobalState.ThumbnailBytes = CType(GlobalState.CurrentThumbnail.dt.Select(DlgAnnotationParam.ReadResourceString(2051597062) & CStr(idx))(0)(DlgAnnotationParam.ReadResourceString(2051597065)), Byte())
 
-                                    If Not IsNothing(GlobalState.PageBuffer) Then
+                                    If Not IsNothing(GlobalState.ThumbnailBytes) Then
 
-                                        ms = New MemoryStream(GlobalState.PageBuffer)
+                                        ms = New MemoryStream(GlobalState.ThumbnailBytes)
 
                                         ' The thumbnail of the last cell painted is released first.
                                         If Not IsNothing(GlobalState.CurrentImage) Then GlobalState.CurrentImage.Dispose()

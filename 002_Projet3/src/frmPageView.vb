@@ -261,12 +261,12 @@ Partial Public Class frmPageView
             DlgViewDoc.TG(dlg, 268, 350)
         End If
         If ok Then
-            ' The PDF bytes sit in the shared ThumbnailBuffer only for the write. Clearing it
+            ' The PDF bytes sit in the shared PdfBytes only for the write. Clearing it
             ' and forcing a collection straight after keeps a whole document's bytes from
             ' staying alive until the next collection.
-            GlobalState.ThumbnailBuffer = dataDoc.getPdfFile(docIndex)
-            ScanHelpers.WriteBytesToFile(GlobalState.ThumbnailBuffer, fileName)
-            GlobalState.ThumbnailBuffer = Nothing
+            GlobalState.PdfBytes = dataDoc.getPdfFile(docIndex)
+            ScanHelpers.WriteBytesToFile(GlobalState.PdfBytes, fileName)
+            GlobalState.PdfBytes = Nothing
             GC.Collect()
         End If
     End Sub

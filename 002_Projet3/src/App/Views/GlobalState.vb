@@ -28,8 +28,8 @@ Namespace Global.App.Views
         Public MainForm As Projet3.frmMain
         Public PageViewForm As Projet3.frmPageView
         Public ImageForm As Projet3.frmImage
-        Public PageBuffer As Byte()
-        Public ThumbnailBuffer As Byte()
+        Public ThumbnailBytes As Byte()
+        Public PdfBytes As Byte()
         Public CurrentThumbnail As Projet3.DataScanPageThumbnail
         Public CurrentImage As Image
         Public IsBusy, IsCancelled, IsLoaded As Boolean
