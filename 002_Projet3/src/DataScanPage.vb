@@ -299,8 +299,8 @@ Public Class DataScanPage
         Dim selectPages As ArrayList
 
         selectPages = Nothing
-        ' GlobalState.RetryCount selects one of two shift modes.
-        If GlobalState.RetryCount = 1 Then
+        ' GlobalState.PageViewMode selects one of two shift modes.
+        If GlobalState.PageViewMode = 1 Then
             sSql = New StringBuilder
             sSql.Append(DlgAnnotationParam.ReadResourceString(2051597099) & dbTableName)
             sSql.Append(ScanHelpers.DecryptLookupString(987059792) & idTScanProjet)

@@ -58,9 +58,9 @@ Public Class DataScanView
         Table = myDatagen.getTable(viewTableName, DlgAnnotationParam.ReadResourceString(2051597099) & dbTableName &
                     ScanHelpers.DecryptLookupString(987059724))
 
-        ' A RetryCount of 1 builds the table by merging two queries; any other value uses the
+        ' A PageViewMode of 1 builds the table by merging two queries; any other value uses the
         ' filtered single query.
-        If GlobalState.RetryCount = 1 Then
+        If GlobalState.PageViewMode = 1 Then
 
             sql = New StringBuilder
             sql.Append(ScanHelpers.DecryptLookupString(987059725))

@@ -46,7 +46,7 @@ Partial Public Class frmMain
 
     Private Sub goViewPdf(ByVal sender As Object, ByVal e As EventArgs) Handles btnViewScan.Click, PictureBox4.Click
         GlobalState.ScanDocument.verifPages(GlobalState.DocumentIndex)
-        GlobalState.RetryCount = 1
+        GlobalState.PageViewMode = 1
 
         ' The page viewer is created once and kept in GlobalState, so later clicks refresh its
         ' display and data instead of opening a second viewer.

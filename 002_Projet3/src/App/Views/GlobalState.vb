@@ -35,7 +35,7 @@ Namespace Global.App.Views
         Public IsBusy, IsCancelled, IsLoaded As Boolean
         Public StartupStage As Integer
         Public StatusCallbackHandler As StatusCallback = AddressOf SetPageCountLabel
-        Public RetryCount As Integer
+        Public PageViewMode As Integer
         Public Initialized As Boolean
         Public PageLimit, ThresholdLimit As Integer
 
