@@ -29,7 +29,7 @@ Namespace Global.App.Views
 
 #Region "RunScanSession"
         Public Function RunScanSession(ByVal owner As Object, ByVal handle As IntPtr, ByRef totalPages As Integer, _
-                                       ByVal docId As Integer, ByVal currentCountPage As Integer, _
+                                       ByVal side As Integer, ByVal currentCountPage As Integer, _
                                        ByVal totalDoc As Label, ByVal lbText As String) As Integer
             Dim isBlankPage As Boolean
             Dim imgDocId As Integer
@@ -97,7 +97,7 @@ Namespace Global.App.Views
                             If img IsNot Nothing Then
                                 If img.Length > 0 Then
                                     If isBlankPage Then
-                                        GlobalState.ScanDocument.insertScanPage(GlobalState.DocumentIndex, -1, 0, pageNumber, 0, docId, Nothing, Nothing, Nothing)
+                                        GlobalState.ScanDocument.insertScanPage(GlobalState.DocumentIndex, -1, 0, pageNumber, 0, side, Nothing, Nothing, Nothing)
                                     Else
                                         totalPages += 1
                                         If totalDoc IsNot Nothing Then
@@ -107,7 +107,7 @@ Namespace Global.App.Views
                                         If TryOpenImageDoc(zoneFct, zoneFinDemo, imgDocId, img, 591, 836, cryptImg) Then
                                             thumbnailDoc = New ThundernailDoc(zoneFct, zoneFinDemo, img)
                                             thumbnailDoc.getFirstThumbnail(thumbnail)
-                                            GlobalState.ScanDocument.insertScanPage(GlobalState.DocumentIndex, -1, 0, pageNumber, 1, docId, img, cryptImg, thumbnail)
+                                            GlobalState.ScanDocument.insertScanPage(GlobalState.DocumentIndex, -1, 0, pageNumber, 1, side, img, cryptImg, thumbnail)
                                             thumbnailDoc.dispose()
                                             thumbnailDoc = Nothing
                                             GlobalState.StartWorker()
@@ -139,8 +139,8 @@ Namespace Global.App.Views
 #End Region
 
 #Region "PickFilesToList"
-        Public Function PickFilesToList(ByVal frm As Form, ByVal usePdfLib As Integer, ByRef totalPages As Integer, _
-                                        ByVal docId As Integer, ByVal currentCountPage As Integer, _
+        Public Function PickFilesToList(ByVal frm As Form, ByVal fromDialog As Integer, ByRef totalPages As Integer, _
+                                        ByVal side As Integer, ByVal currentCountPage As Integer, _
                                         ByVal totalDoc As Label, ByVal lbText As String) As ArrayList
             Dim imgDocId As Integer
             Dim zoneFct As String
@@ -161,7 +161,7 @@ Namespace Global.App.Views
             aryFiles = Nothing
             failedFiles = New ArrayList
 
-            If usePdfLib = 1 Then
+            If fromDialog = 1 Then
                 CollectionHelper.ConfigureFileDialog(_openFileDialog, True, 462, 432)
                 Form1.SetFileDialogOptions(_openFileDialog, True, 698, 711)
                 _openFileDialog.CheckFileExists = True
@@ -217,7 +217,7 @@ Namespace Global.App.Views
                                     If TryOpenImageDoc(zoneFct, zoneFinDemo, imgDocId, img, 591, 836, cryptImg) Then
                                         thumbnailDoc = New ThundernailDoc(zoneFct, zoneFinDemo, img)
                                         thumbnailDoc.getFirstThumbnail(thumbnail)
-                                        GlobalState.ScanDocument.insertScanPage(GlobalState.DocumentIndex, -1, 0, pageNumber, 1, docId, img, cryptImg, thumbnail)
+                                        GlobalState.ScanDocument.insertScanPage(GlobalState.DocumentIndex, -1, 0, pageNumber, 1, side, img, cryptImg, thumbnail)
                                         thumbnailDoc.dispose()
                                         thumbnailDoc = Nothing
                                     End If
