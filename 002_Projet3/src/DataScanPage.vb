@@ -1181,7 +1181,7 @@ Public Class DataScanPage
                 sSql.Append(dt.Rows(i)(DlgAnnotationParam.ReadResourceString(2051597114)))
             Next
             sIn = sSql.ToString
-            bool = remove(1, GlobalState.DocumentIndex, sIn)
+            bool = remove(1, GlobalState.ProjectId, sIn)
             GlobalState.Initialized = True
         Else
             bool = False
@@ -1212,7 +1212,7 @@ Public Class DataScanPage
                 sSql.Append(dt.Rows(i)(DlgAnnotationParam.ReadResourceString(2051597114)))
             Next
             sIn = sSql.ToString
-            bool = remove(1, GlobalState.DocumentIndex, sIn)
+            bool = remove(1, GlobalState.ProjectId, sIn)
             GlobalState.Initialized = True
         Else
             bool = False

@@ -27,7 +27,7 @@ Partial Public Class frmMain
         initPosition()
         setLbLang()
         ' Empty front/back pairs are removed before the page counts are refreshed.
-        GlobalState.ScanDocument.removeRectoVersoEmpty(GlobalState.DocumentIndex)
+        GlobalState.ScanDocument.removeRectoVersoEmpty(GlobalState.ProjectId)
         majNpPages()
     End Sub
 
@@ -45,7 +45,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub goViewPdf(ByVal sender As Object, ByVal e As EventArgs) Handles btnViewScan.Click, PictureBox4.Click
-        GlobalState.ScanDocument.verifPages(GlobalState.DocumentIndex)
+        GlobalState.ScanDocument.verifPages(GlobalState.ProjectId)
         GlobalState.PageViewMode = 1
 
         ' The page viewer is created once and kept in GlobalState, so later clicks refresh its
@@ -102,8 +102,8 @@ Partial Public Class frmMain
     ''' Shows the number of non-blank front and back pages of the project.
     ''' </summary>
     Private Sub majNpPages()
-        nbRecto = GlobalState.ScanDocument.getNbScanPage(GlobalState.DocumentIndex, 1, False)
-        nbVerso = GlobalState.ScanDocument.getNbScanPage(GlobalState.DocumentIndex, 2, False)
+        nbRecto = GlobalState.ScanDocument.getNbScanPage(GlobalState.ProjectId, 1, False)
+        nbVerso = GlobalState.ScanDocument.getNbScanPage(GlobalState.ProjectId, 2, False)
         GlobalState.StatusCallbackHandler(LbPageRecto, String.Empty, nbRecto)
         GlobalState.StatusCallbackHandler(lbPageVerso, String.Empty, nbVerso)
     End Sub
@@ -121,8 +121,8 @@ Partial Public Class frmMain
     ''' label follows the count of non-blank pages while the pages arrive.
     ''' </summary>
     Private Sub goScan(ByVal side As Integer, ByVal countLabel As Label)
-        Dim pages As Integer = GlobalState.ScanDocument.getNbScanPage(GlobalState.DocumentIndex, side, False)
-        ScanHelpers.RunScanSession(Me, Me.Handle, pages, side, GlobalState.ScanDocument.getNbScanPage(GlobalState.DocumentIndex, side, True), countLabel, String.Empty)
+        Dim pages As Integer = GlobalState.ScanDocument.getNbScanPage(GlobalState.ProjectId, side, False)
+        ScanHelpers.RunScanSession(Me, Me.Handle, pages, side, GlobalState.ScanDocument.getNbScanPage(GlobalState.ProjectId, side, True), countLabel, String.Empty)
         majNpPages()
     End Sub
 End Class

@@ -362,7 +362,7 @@ Partial Public Class frmPageView
         End If
 
         ScanHelpers.ApplyPdfTextStamp(bDoc)
-        idTScanDoc = dataDoc.insertScanDoc(GlobalState.DocumentIndex, name, bDoc)
+        idTScanDoc = dataDoc.insertScanDoc(GlobalState.ProjectId, name, bDoc)
         If idTScanDoc > 0 Then
             GlobalState.ScanDocument.setIdTScanDoc(pages, idTScanDoc)
         End If
@@ -381,8 +381,8 @@ Partial Public Class frmPageView
     ''' </summary>
     Private Sub importImages(ByVal fromDialog As Integer)
         Dim side As Integer = currentSide()
-        Dim pages As Integer = GlobalState.ScanDocument.getNbScanPage(GlobalState.DocumentIndex, side, False)
-        Dim failedFiles As ArrayList = ScanHelpers.PickFilesToList(Me, fromDialog, pages, side, GlobalState.ScanDocument.getNbScanPage(GlobalState.DocumentIndex, side, True), Nothing, String.Empty)
+        Dim pages As Integer = GlobalState.ScanDocument.getNbScanPage(GlobalState.ProjectId, side, False)
+        Dim failedFiles As ArrayList = ScanHelpers.PickFilesToList(Me, fromDialog, pages, side, GlobalState.ScanDocument.getNbScanPage(GlobalState.ProjectId, side, True), Nothing, String.Empty)
         If failedFiles.Count > 0 Then
             Dim dlg As New DlgListeValues()
             dlg.liste = failedFiles
@@ -416,7 +416,7 @@ Partial Public Class frmPageView
         dlgOpen.Dispose()
 
         Dim side As Integer = currentSide()
-        Dim pageNumber As Integer = GlobalState.ScanDocument.getNbScanPage(GlobalState.DocumentIndex, side, True) + 1
+        Dim pageNumber As Integer = GlobalState.ScanDocument.getNbScanPage(GlobalState.ProjectId, side, True) + 1
         Dim hasText As Boolean
         Dim idTScanPage As Integer
         Dim numPage As Integer
@@ -450,8 +450,8 @@ Partial Public Class frmPageView
     ''' </summary>
     Private Sub btnScan_Click(ByVal sender As Object, ByVal e As EventArgs)
         Dim side As Integer = currentSide()
-        Dim pages As Integer = GlobalState.ScanDocument.getNbScanPage(GlobalState.DocumentIndex, side, False)
-        ScanHelpers.RunScanSession(Me, Me.Handle, pages, side, GlobalState.ScanDocument.getNbScanPage(GlobalState.DocumentIndex, side, True), Nothing, String.Empty)
+        Dim pages As Integer = GlobalState.ScanDocument.getNbScanPage(GlobalState.ProjectId, side, False)
+        ScanHelpers.RunScanSession(Me, Me.Handle, pages, side, GlobalState.ScanDocument.getNbScanPage(GlobalState.ProjectId, side, True), Nothing, String.Empty)
         updateData()
     End Sub
 
@@ -529,7 +529,7 @@ Partial Public Class frmPageView
         End If
         Dim imgDoc As New Projet2LibScan.ImgDoc(zoneFct(), zoneFinDemo())
         If imgDoc.getImgCapture(pick.vBitmap, paperSize(), bImg) Then
-            addPage(bImg, side, GlobalState.ScanDocument.getNbScanPage(GlobalState.DocumentIndex, side, True) + 1)
+            addPage(bImg, side, GlobalState.ScanDocument.getNbScanPage(GlobalState.ProjectId, side, True) + 1)
             GlobalState.StartWorker()
         End If
         imgDoc.dispose()
@@ -591,7 +591,7 @@ Partial Public Class frmPageView
             If dlg.ShowDialog(Me) = DialogResult.OK Then
                 For side = 1 To 2
                     If (dgr1.SelectedRectoVerso And side) = side Then
-                        GlobalState.ScanDocument.MovePages(dlg.replaceEmptyPages, movedPages(side - 1).Count, side, dgr1.CursorUpDown, GlobalState.DocumentIndex, dgr1.RowOver + 1, movedPages(side - 1))
+                        GlobalState.ScanDocument.MovePages(dlg.replaceEmptyPages, movedPages(side - 1).Count, side, dgr1.CursorUpDown, GlobalState.ProjectId, dgr1.RowOver + 1, movedPages(side - 1))
                     End If
                 Next
             End If
@@ -711,7 +711,7 @@ Partial Public Class frmPageView
         Dim dlg As New DlgWaitPdfOcr(dataDoc.getPdfFile(CInt(item.Tag)))
         dlg.ShowDialog(Me)
         If Not IsNothing(dlg.m_bFilePdfOcr) AndAlso dlg.m_bFilePdfOcr.Length > 0 Then
-            dataDoc.insertScanDoc(GlobalState.DocumentIndex, item.Text, dlg.m_bFilePdfOcr)
+            dataDoc.insertScanDoc(GlobalState.ProjectId, item.Text, dlg.m_bFilePdfOcr)
             updateData()
         End If
         dlg.Dispose()
@@ -727,10 +727,10 @@ Partial Public Class frmPageView
             Exit Sub
         End If
         If withEmptyPages Then
-            GlobalState.ScanDocument.eraseScanPage(GlobalState.DocumentIndex, pages)
+            GlobalState.ScanDocument.eraseScanPage(GlobalState.ProjectId, pages)
         Else
-            GlobalState.ScanDocument.removeScanPage(GlobalState.DocumentIndex, pages)
-            GlobalState.ScanDocument.orderIndView(GlobalState.DocumentIndex)
+            GlobalState.ScanDocument.removeScanPage(GlobalState.ProjectId, pages)
+            GlobalState.ScanDocument.orderIndView(GlobalState.ProjectId)
         End If
         updateData()
     End Sub
@@ -747,7 +747,7 @@ Partial Public Class frmPageView
         If ids.Count = 0 Then
             Exit Sub
         End If
-        dataDoc.removeDocFile(GlobalState.DocumentIndex, String.Join(",", ids.ToArray()))
+        dataDoc.removeDocFile(GlobalState.ProjectId, String.Join(",", ids.ToArray()))
         For Each id As Object In ids
             GlobalState.ScanDocument.removeDocScanPage(CInt(id))
         Next
@@ -830,13 +830,13 @@ Partial Public Class frmPageView
     Public Sub updateData()
         viewReady = False
         lvDoc.Items.Clear()
-        If dataDoc.getScanDoc(GlobalState.DocumentIndex) Then
+        If dataDoc.getScanDoc(GlobalState.ProjectId) Then
             For Each row As DataRow In dataDoc.DocTable.Rows
                 lvDoc.Items.Add(CStr(row("nameDocAnote"))).Tag = row("id")
             Next
         End If
-        GlobalState.CurrentThumbnail.getScanPageThumbnail(GlobalState.DocumentIndex)
-        dataScan.getScanView(GlobalState.DocumentIndex)
+        GlobalState.CurrentThumbnail.getScanPageThumbnail(GlobalState.ProjectId)
+        dataScan.getScanView(GlobalState.ProjectId)
         dgr1.DataSource = dataScan.Table
         viewReady = True
     End Sub
@@ -922,7 +922,7 @@ Partial Public Class frmPageView
         Dim thumbnailDoc As New Projet2LibScan.ThundernailDoc(zoneFct(), zoneFinDemo(), bImg)
         thumbnailDoc.getFirstThumbnail(bThumbnail)
         thumbnailDoc.dispose()
-        Return GlobalState.ScanDocument.insertScanPage(GlobalState.DocumentIndex, -1, 0, pageNumber, 1, side, bImg, bJpeg, bThumbnail)
+        Return GlobalState.ScanDocument.insertScanPage(GlobalState.ProjectId, -1, 0, pageNumber, 1, side, bImg, bJpeg, bThumbnail)
     End Function
 
     ''' <summary>

@@ -39,7 +39,7 @@ Public MustInherit Class OnProgramDatabase
     Protected Sub New()
         GlobalState.PdfFilePath = db.ConnectionString
         GlobalState.ScanDocument = New DataScanPage(db.ConnectionString)
-        GlobalState.DocumentIndex = 1
+        GlobalState.ProjectId = 1
         GlobalState.PageViewForm = Nothing
         GlobalState.ProcessingFlag = Nothing
     End Sub

@@ -30,7 +30,7 @@ Namespace My
             End Try
             App.Views.GlobalState.ScanDocument = New DataScanPage(App.Views.GlobalState.PdfFilePath)
             ' The database holds the pages of one project.
-            App.Views.GlobalState.DocumentIndex = 1
+            App.Views.GlobalState.ProjectId = 1
             ' No worker has run yet, so the first StartWorker may start one.
             App.Views.GlobalState._workerIdle = True
             App.Views.GlobalState.ApplyCulture(Me, CStr(App.Views.GlobalState.ReadSetting(DlgAnnotationParam.ReadResourceString(2051597240), App.Views.ScanHelpers.DecryptLookupString(987060063), DlgAnnotationParam.ReadResourceString(2051596831))), _

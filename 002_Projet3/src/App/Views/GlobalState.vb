@@ -18,7 +18,7 @@ Namespace Global.App.Views
         Public ConfigKeyName As String = ScanHelpers.DecryptLookupString(987060118)
         Public PdfFilePath As String
         Public ScanDocument As Projet3.DataScanPage
-        Public DocumentIndex As Integer
+        Public ProjectId As Integer
         Public ProcessingFlag As Object
         Public WorkerStart As ThreadStart = AddressOf RunOcrWorker
         Public _workerThread As Thread
@@ -444,7 +444,7 @@ Namespace Global.App.Views
             ' Allowed only while the count is strictly below PageLimit, so a PageLimit of 0 blocks
             ' any non-negative count. At the limit, the dialog shows the limit in the message and
             ' False is returned.
-            If (ScanDocument.getNbScanPage(DocumentIndex, 3, False) < PageLimit) Then
+            If (ScanDocument.getNbScanPage(ProjectId, 3, False) < PageLimit) Then
                 Return True
             Else
                 Dim dv As New Projet3.DlgQuestion(title, Projet3.dlgInfoProgress.ReplaceText(message, Projet3.DlgAnnotationParam.ReadResourceString(2051596903), Projet3.dlgInfoProgress.GetPathPart(My.MyApplication.ConvertToString(PageLimit, 693, 736), 17, 108), 1, -1, CompareMethod.Binary, 408, 480), False)

@@ -97,7 +97,7 @@ Namespace Global.App.Views
                             If img IsNot Nothing Then
                                 If img.Length > 0 Then
                                     If isBlankPage Then
-                                        GlobalState.ScanDocument.insertScanPage(GlobalState.DocumentIndex, -1, 0, pageNumber, 0, side, Nothing, Nothing, Nothing)
+                                        GlobalState.ScanDocument.insertScanPage(GlobalState.ProjectId, -1, 0, pageNumber, 0, side, Nothing, Nothing, Nothing)
                                     Else
                                         totalPages += 1
                                         If totalDoc IsNot Nothing Then
@@ -107,7 +107,7 @@ Namespace Global.App.Views
                                         If TryOpenImageDoc(zoneFct, zoneFinDemo, imgDocId, img, 591, 836, cryptImg) Then
                                             thumbnailDoc = New ThundernailDoc(zoneFct, zoneFinDemo, img)
                                             thumbnailDoc.getFirstThumbnail(thumbnail)
-                                            GlobalState.ScanDocument.insertScanPage(GlobalState.DocumentIndex, -1, 0, pageNumber, 1, side, img, cryptImg, thumbnail)
+                                            GlobalState.ScanDocument.insertScanPage(GlobalState.ProjectId, -1, 0, pageNumber, 1, side, img, cryptImg, thumbnail)
                                             thumbnailDoc.dispose()
                                             thumbnailDoc = Nothing
                                             GlobalState.StartWorker()
@@ -217,7 +217,7 @@ Namespace Global.App.Views
                                     If TryOpenImageDoc(zoneFct, zoneFinDemo, imgDocId, img, 591, 836, cryptImg) Then
                                         thumbnailDoc = New ThundernailDoc(zoneFct, zoneFinDemo, img)
                                         thumbnailDoc.getFirstThumbnail(thumbnail)
-                                        GlobalState.ScanDocument.insertScanPage(GlobalState.DocumentIndex, -1, 0, pageNumber, 1, side, img, cryptImg, thumbnail)
+                                        GlobalState.ScanDocument.insertScanPage(GlobalState.ProjectId, -1, 0, pageNumber, 1, side, img, cryptImg, thumbnail)
                                         thumbnailDoc.dispose()
                                         thumbnailDoc = Nothing
                                     End If
