@@ -299,8 +299,8 @@ Public Class DataScanPage
         Dim selectPages As ArrayList
 
         selectPages = Nothing
-        ' GlobalState.RetryCount selects one of two shift modes.
-        If GlobalState.RetryCount = 1 Then
+        ' GlobalState.PageViewMode selects one of two shift modes.
+        If GlobalState.PageViewMode = 1 Then
             sSql = New StringBuilder
             sSql.Append(DlgAnnotationParam.ReadResourceString(2051597099) & dbTableName)
             sSql.Append(ScanHelpers.DecryptLookupString(987059792) & idTScanProjet)
@@ -595,7 +595,7 @@ Public Class DataScanPage
         Dim i As Integer
         Dim sSql As New StringBuilder
         Dim sIn As String
-        Dim res As String
+        Dim res As Boolean
 
         For i = 0 To alIdTScanPage.Count - 1
             If i > 0 Then
@@ -609,12 +609,12 @@ Public Class DataScanPage
                         ScanHelpers.DecryptLookupString(987059761) & idTScanDoc & _
                         DlgAnnotationParam.ReadResourceString(2051597126) & sIn & _
                         ScanHelpers.DecryptLookupString(987059813)) = -1 Then
-            res = CStr(False)
+            res = False
         Else
-            res = CStr(True)
+            res = True
         End If
         sIn = Nothing
-        Return CBool(res)
+        Return res
     End Function
 
     '$setPdfText(idTScanPage : int, bPdfText : byte[]) : bool
@@ -1181,7 +1181,7 @@ Public Class DataScanPage
                 sSql.Append(dt.Rows(i)(DlgAnnotationParam.ReadResourceString(2051597114)))
             Next
             sIn = sSql.ToString
-            bool = remove(1, GlobalState.DocumentIndex, sIn)
+            bool = remove(1, GlobalState.ProjectId, sIn)
             GlobalState.Initialized = True
         Else
             bool = False
@@ -1212,7 +1212,7 @@ Public Class DataScanPage
                 sSql.Append(dt.Rows(i)(DlgAnnotationParam.ReadResourceString(2051597114)))
             Next
             sIn = sSql.ToString
-            bool = remove(1, GlobalState.DocumentIndex, sIn)
+            bool = remove(1, GlobalState.ProjectId, sIn)
             GlobalState.Initialized = True
         Else
             bool = False

@@ -18,24 +18,24 @@ Namespace Global.App.Views
         Public ConfigKeyName As String = ScanHelpers.DecryptLookupString(987060118)
         Public PdfFilePath As String
         Public ScanDocument As Projet3.DataScanPage
-        Public DocumentIndex As Integer
+        Public ProjectId As Integer
         Public ProcessingFlag As Object
         Public WorkerStart As ThreadStart = AddressOf RunOcrWorker
         Public _workerThread As Thread
-        Public _workerPending As Boolean
+        Public _workerIdle As Boolean
         Public _ocrActive, _isPdfDone As Boolean
         Public _pendingCount As Integer
         Public MainForm As Projet3.frmMain
         Public PageViewForm As Projet3.frmPageView
         Public ImageForm As Projet3.frmImage
-        Public PageBuffer As Byte()
-        Public ThumbnailBuffer As Byte()
+        Public ThumbnailBytes As Byte()
+        Public PdfBytes As Byte()
         Public CurrentThumbnail As Projet3.DataScanPageThumbnail
         Public CurrentImage As Image
         Public IsBusy, IsCancelled, IsLoaded As Boolean
         Public StartupStage As Integer
         Public StatusCallbackHandler As StatusCallback = AddressOf SetPageCountLabel
-        Public RetryCount As Integer
+        Public PageViewMode As Integer
         Public Initialized As Boolean
         Public PageLimit, ThresholdLimit As Integer
 
@@ -43,8 +43,8 @@ Namespace Global.App.Views
             ' This flag doubles as a guard. It is cleared before the thread is created, so a
             ' second call cannot start a second worker until RunOcrWorker sets it back to True on
             ' exit.
-            If _workerPending = True Then
-                _workerPending = False
+            If _workerIdle = True Then
+                _workerIdle = False
                 _workerThread = New Thread(WorkerStart)
                 ' Below-normal priority keeps the OCR loop from competing with the UI thread for
                 ' CPU.
@@ -58,10 +58,10 @@ Namespace Global.App.Views
             End If
         End Sub
 
-        Public Sub ShowStartupViews()
-            ' Blocks the caller until the worker sets _workerPending to True. Messages are pumped
+        Public Sub WaitForWorker()
+            ' Blocks the caller until the worker sets _workerIdle to True. Messages are pumped
             ' once a second so the UI keeps repainting while it waits.
-            While (_workerPending = False)
+            While (_workerIdle = False)
                 Projet3.DlgWaitOcr.ProcessMessages(702, 708)
                 Projet3.DataScanView.Pause(1000, 486, 490)
             End While
@@ -70,14 +70,14 @@ Namespace Global.App.Views
         Public Sub RunOcrWorker()
             Dim binary, binaryOCR As Byte()
             Dim sourceValue, targetValue As String
-            Dim page_id, rotation, maxPdfFileId As Integer
+            Dim page_id, rotation, pdfCompress As Integer
             Dim windowHandle As IntPtr
             sourceValue = My.MyApplication.ConvertToString(ReadSetting(Projet3.DlgAnnotationParam.ReadResourceString(2051597240), ScanHelpers.DecryptLookupString(987060089), Projet3.DlgAnnotationParam.ReadResourceString(2051597247)), 255, 171)
             targetValue = My.MyApplication.ConvertToString(ReadSetting(Projet3.DlgAnnotationParam.ReadResourceString(2051597240), ScanHelpers.DecryptLookupString(987059890), Projet3.DlgAnnotationParam.ReadResourceString(2051597247)), 194, 150)
             ' windowHandle is never assigned, so IntPtr.Zero is passed.
-            Dim Container As ScanViewDoc = New ScanViewDoc(sourceValue, targetValue, windowHandle, 200, 400, Projet3.DlgAnnotationParam.ReadResourceString(2051597079))
-            maxPdfFileId = ScanHelpers.CalculateZoomLevel(ViewHelpers.ConvertToInt(ReadSetting(Projet3.DlgAnnotationParam.ReadResourceString(2051597240), ScanHelpers.DecryptLookupString(987060089), Projet3.DlgAnnotationParam.ReadResourceString(2051596800)), 700, 668))
-            Projet3.CollectionHelper.SetScanCompress(Container, maxPdfFileId, 507, 472)
+            Dim scanDoc As ScanViewDoc = New ScanViewDoc(sourceValue, targetValue, windowHandle, 200, 400, Projet3.DlgAnnotationParam.ReadResourceString(2051597079))
+            pdfCompress = ScanHelpers.CalculatePdfCompress(ViewHelpers.ConvertToInt(ReadSetting(Projet3.DlgAnnotationParam.ReadResourceString(2051597240), ScanHelpers.DecryptLookupString(987060089), Projet3.DlgAnnotationParam.ReadResourceString(2051596800)), 700, 668))
+            Projet3.CollectionHelper.SetScanCompress(scanDoc, pdfCompress, 507, 472)
             Dim scanPage As Projet3.DataScanPage = New Projet3.DataScanPage(PdfFilePath)
             ' Any starting value other than -1 lets the first iteration run; the real id comes
             ' from getNextPageToOcr.
@@ -109,7 +109,7 @@ Namespace Global.App.Views
                         ' True only while the conversion call runs. Other code can tell that
                         ' recognition is in progress on this thread.
                         _ocrActive = True
-                        binaryOCR = Projet3.DlgListeValues.ConvertPdfToOcr(Container, binary, My.MyApplication.ConvertToString(ReadSetting(Projet3.DlgAnnotationParam.ReadResourceString(2051597240), ScanHelpers.DecryptLookupString(987060089), Projet3.DlgAnnotationParam.ReadResourceString(2051596875)), 55, 99), My.MyApplication.ConvertToString(ReadSetting(ScanHelpers.DecryptLookupString(987059893), Projet3.DlgAnnotationParam.ReadResourceString(2051597244), ScanHelpers.DecryptLookupString(987060023)), 451, 407), 28, 121)
+                        binaryOCR = Projet3.DlgListeValues.ConvertPdfToOcr(scanDoc, binary, My.MyApplication.ConvertToString(ReadSetting(Projet3.DlgAnnotationParam.ReadResourceString(2051597240), ScanHelpers.DecryptLookupString(987060089), Projet3.DlgAnnotationParam.ReadResourceString(2051596875)), 55, 99), My.MyApplication.ConvertToString(ReadSetting(ScanHelpers.DecryptLookupString(987059893), Projet3.DlgAnnotationParam.ReadResourceString(2051597244), ScanHelpers.DecryptLookupString(987060023)), 451, 407), 28, 121)
                         _ocrActive = False
                         ' The page is marked as done and its rotation recorded only when the text
                         ' was stored. A failed store leaves the page flagged as not done.
@@ -130,14 +130,14 @@ Namespace Global.App.Views
             If (_isPdfDone = True) Then
                 _isPdfDone = False
             End If
-            Container.Dispose()
-            Container = Nothing
+            scanDoc.Dispose()
+            scanDoc = Nothing
             scanPage.dispose()
             scanPage = Nothing
             System.GC.Collect()
-            ' Set only after the container and page are disposed. StartWorker and ShowStartupViews
+            ' Set only after the container and page are disposed. StartWorker and WaitForWorker
             ' read this flag as "worker finished", so it must stay the last step.
-            _workerPending = True
+            _workerIdle = True
         End Sub
 
         ''' <summary>
@@ -172,10 +172,10 @@ Namespace Global.App.Views
         ''' </summary>
         Public Function ApplyCulture(ByVal owner As Object, ByVal cultureName As String, ByVal resources As Projet3.DataRsx) As Object
             Try
-                Dim m_dtmi As CultureInfo = New CultureInfo(cultureName, True)
-                Projet3.DlgAbout.SetThreadCulture(Projet3.DlgAnnotationParam.GetCurrentThread(686, 725), m_dtmi, 592, 556)
-                Projet3.DlgInfo.SetUiCulture(Projet3.DlgAnnotationParam.GetCurrentThread(168, 211), m_dtmi, 902, 973)
-                resources.setCi(m_dtmi)
+                Dim culture As CultureInfo = New CultureInfo(cultureName, True)
+                Projet3.DlgAbout.SetThreadCulture(Projet3.DlgAnnotationParam.GetCurrentThread(686, 725), culture, 592, 556)
+                Projet3.DlgInfo.SetUiCulture(Projet3.DlgAnnotationParam.GetCurrentThread(168, 211), culture, 902, 973)
+                resources.setCi(culture)
                 WriteSetting(Projet3.DlgAnnotationParam.ReadResourceString(2051597240), ScanHelpers.DecryptLookupString(987060063), Projet3.DlgAnnotationParam.ReadResourceString(2051596831), cultureName)
                 If (Projet3.SqlTool.CompareStrings(cultureName, Projet3.DlgAnnotationParam.ReadResourceString(2051597031), False, 787, 821) <> 0) Then
                     WriteSetting(ScanHelpers.DecryptLookupString(987059893), Projet3.DlgAnnotationParam.ReadResourceString(2051597244), ScanHelpers.DecryptLookupString(987060113), Projet3.DlgAnnotationParam.ReadResourceString(2051597030))
@@ -201,8 +201,8 @@ Namespace Global.App.Views
             ' Menu items are not Controls, so the Controls walk would never reach them. A
             ' MenuStrip is handled through its items instead.
             If TypeOf target Is MenuStrip Then
-                Dim RibbonEl As MenuStrip = CType(target, MenuStrip)
-                For Each item As ToolStripMenuItem In Projet3.DlgViewDoc.GetMenuItems(RibbonEl, 460, 476)
+                Dim menuStrip As MenuStrip = CType(target, MenuStrip)
+                For Each item As ToolStripMenuItem In Projet3.DlgViewDoc.GetMenuItems(menuStrip, 460, 476)
                     ApplyResourcesToItem(item, resources, culture)
                 Next
             Else
@@ -237,23 +237,23 @@ Namespace Global.App.Views
         Public Sub StyleTransparentButton(ByVal button As Button)
             Projet3.DataScanPageImg.SetButtonFlatStyle(button, FlatStyle.Flat, 846, 842)
             Projet3.DragDataGridView.SetBorderSize(Projet3.DlgErr.GetFlatAppearance(button, 433, 463), 0, 1018, 967)
-            Projet3.dlgParamMail.SetBackgroundImage(button, Global.Projet3.My.Resources.GroupingIcon, 384, 440)
+            Projet3.dlgParamMail.SetBackgroundImage(button, Global.Projet3.My.Resources.Dep_Original, 384, 440)
             Projet3.DlgAbout.SetBackgroundImageLayout(button, System.Windows.Forms.ImageLayout.Stretch, 833, 859)
             Projet3.DragDataGridView.SetForeColor(button, Projet3.DataRsx.ColorFromRgb(255, 255, 255, 434, 491), 47, 83)
             button.BackColor = System.Drawing.Color.Transparent
-            button.FlatAppearance.MouseDownBackColor = System.Drawing.Color.FromArgb(CType(CType(100, Byte), Integer), CType(CType(100, Byte), Integer), CType(CType(100, Byte), Integer))
-            button.FlatAppearance.MouseOverBackColor = System.Drawing.Color.FromArgb(CType(CType(100, Byte), Integer), CType(CType(100, Byte), Integer), CType(CType(100, Byte), Integer))
+            button.FlatAppearance.MouseDownBackColor = System.Drawing.Color.FromArgb(100, 100, 100)
+            button.FlatAppearance.MouseOverBackColor = System.Drawing.Color.FromArgb(100, 100, 100)
         End Sub
 
         Public Sub StyleButtonWithResource(ByVal button As Button)
             Projet3.DataScanPageImg.SetButtonFlatStyle(button, FlatStyle.Flat, 516, 512)
             Projet3.DragDataGridView.SetBorderSize(Projet3.DlgErr.GetFlatAppearance(button, 210, 172), 0, 279, 298)
-            Projet3.dlgParamMail.SetBackgroundImage(button, Global.Projet3.My.Resources.GroupingMoveIcon, 654, 694)
+            Projet3.dlgParamMail.SetBackgroundImage(button, Global.Projet3.My.Resources.Dossier_Nouveau, 654, 694)
             Projet3.DlgAbout.SetBackgroundImageLayout(button, System.Windows.Forms.ImageLayout.Stretch, 673, 699)
             Projet3.DragDataGridView.SetForeColor(button, Projet3.DataRsx.ColorFromRgb(255, 255, 255, 98, 59), 539, 615)
             button.BackColor = System.Drawing.Color.Transparent
-            button.FlatAppearance.MouseDownBackColor = System.Drawing.Color.FromArgb(CType(CType(100, Byte), Integer), CType(CType(100, Byte), Integer), CType(CType(100, Byte), Integer))
-            button.FlatAppearance.MouseOverBackColor = System.Drawing.Color.FromArgb(CType(CType(100, Byte), Integer), CType(CType(100, Byte), Integer), CType(CType(100, Byte), Integer))
+            button.FlatAppearance.MouseDownBackColor = System.Drawing.Color.FromArgb(100, 100, 100)
+            button.FlatAppearance.MouseOverBackColor = System.Drawing.Color.FromArgb(100, 100, 100)
         End Sub
 
         ''' <summary>
@@ -346,16 +346,16 @@ Namespace Global.App.Views
         ''' its not-found value is returned.
         ''' </summary>
         Public Function ResolveDataFolder(ByVal folderName As String) As String
-            Dim x As Integer
+            Dim foundPos As Integer
             Dim strdoc As String = Projet3.DlgAnnotationParam.ReadResourceString(2051597079)
             Dim strdoc2 As String = Projet3.DlgViewDoc.GetFolderPath(Environment.SpecialFolder.ProgramFiles, 271, 299)
             strdoc = FindFileRecursive(0, 3, strdoc2, folderName)
             If (Projet3.SqlTool.CompareStrings(strdoc, ScanHelpers.DecryptLookupString(987059956), False, 476, 506) = 0) Then
-                x = Projet3.DlgParamPdf.InStrReverse(strdoc2, Projet3.DlgAnnotationParam.ReadResourceString(2051597042), CompareMethod.Binary, 775, 832)
+                foundPos = Projet3.DlgParamPdf.InStrReverse(strdoc2, Projet3.DlgAnnotationParam.ReadResourceString(2051597042), CompareMethod.Binary, 775, 832)
                 ' With a separator found, the root is cut just before its last occurrence.
                 ' Otherwise a fixed suffix is appended.
-                If (x > 0) Then
-                    strdoc2 = Projet3.dlgInfoProgress.GetPathPart(ViewHelpers.LeftPart(strdoc2, x - 1, 922, 979), 992, 925)
+                If (foundPos > 0) Then
+                    strdoc2 = Projet3.dlgInfoProgress.GetPathPart(ViewHelpers.LeftPart(strdoc2, foundPos - 1, 922, 979), 992, 925)
                 Else
                     strdoc2 = strdoc2 & Projet3.DlgAnnotationParam.ReadResourceString(2051597045)
                 End If
@@ -444,7 +444,7 @@ Namespace Global.App.Views
             ' Allowed only while the count is strictly below PageLimit, so a PageLimit of 0 blocks
             ' any non-negative count. At the limit, the dialog shows the limit in the message and
             ' False is returned.
-            If (ScanDocument.getNbScanPage(DocumentIndex, 3, False) < PageLimit) Then
+            If (ScanDocument.getNbScanPage(ProjectId, 3, False) < PageLimit) Then
                 Return True
             Else
                 Dim dv As New Projet3.DlgQuestion(title, Projet3.dlgInfoProgress.ReplaceText(message, Projet3.DlgAnnotationParam.ReadResourceString(2051596903), Projet3.dlgInfoProgress.GetPathPart(My.MyApplication.ConvertToString(PageLimit, 693, 736), 17, 108), 1, -1, CompareMethod.Binary, 408, 480), False)

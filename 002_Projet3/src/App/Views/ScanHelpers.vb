@@ -29,7 +29,7 @@ Namespace Global.App.Views
 
 #Region "RunScanSession"
         Public Function RunScanSession(ByVal owner As Object, ByVal handle As IntPtr, ByRef totalPages As Integer, _
-                                       ByVal docId As Integer, ByVal currentCountPage As Integer, _
+                                       ByVal side As Integer, ByVal currentCountPage As Integer, _
                                        ByVal totalDoc As Label, ByVal lbText As String) As Integer
             Dim isBlankPage As Boolean
             Dim imgDocId As Integer
@@ -47,7 +47,7 @@ Namespace Global.App.Views
             Dim scanFolder As String
             Dim filler As String = DecryptLookupString(987059956)
             Dim threshold As Single = 99.9F
-            Dim zoomLevel As Integer
+            Dim pdfCompress As Integer
 
             result = 1
             scanFolder = CStr(GlobalState.ReadSetting(DlgAnnotationParam.ReadResourceString(2051597240), DecryptLookupString(987060089), DlgAnnotationParam.ReadResourceString(2051596875)))
@@ -67,7 +67,7 @@ Namespace Global.App.Views
                     CDbl(GlobalState.ReadSetting(DlgAnnotationParam.ReadResourceString(2051597240), DecryptLookupString(987060089), DlgAnnotationParam.ReadResourceString(2051596822))), _
                     981, 900)
 
-                zoomLevel = CalculateZoomLevel(CInt(GlobalState.ReadSetting(DecryptLookupString(987059893), DlgAnnotationParam.ReadResourceString(2051597244), DecryptLookupString(987060060))))
+                pdfCompress = CalculatePdfCompress(CInt(GlobalState.ReadSetting(DecryptLookupString(987059893), DlgAnnotationParam.ReadResourceString(2051597244), DecryptLookupString(987060060))))
                 If Not DlgAnnotationParam.StartDocumentScan(scanDoc, _
                         CInt(GlobalState.ReadSetting(DecryptLookupString(987059893), DlgAnnotationParam.ReadResourceString(2051597244), DecryptLookupString(987060049))), _
                         CStr(GlobalState.ReadSetting(DlgAnnotationParam.ReadResourceString(2051597240), DecryptLookupString(987060089), DlgAnnotationParam.ReadResourceString(2051597007))), _
@@ -76,7 +76,7 @@ Namespace Global.App.Views
                         CInt(GlobalState.ReadSetting(DecryptLookupString(987059893), DlgAnnotationParam.ReadResourceString(2051597244), DecryptLookupString(987060051))), _
                         CInt(GlobalState.ReadSetting(DlgAnnotationParam.ReadResourceString(2051597240), DecryptLookupString(987060089), DlgAnnotationParam.ReadResourceString(2051596827))), _
                         CStr(GlobalState.ReadSetting(DecryptLookupString(987059893), DlgAnnotationParam.ReadResourceString(2051597244), DecryptLookupString(987059859))), _
-                        zoomLevel, 89, 30) Then
+                        pdfCompress, 89, 30) Then
                     result = -1
                 Else
                     DataRsx.InitMultiPageScan(scanDoc, CBool(GlobalState.ReadSetting(DlgAnnotationParam.ReadResourceString(2051597240), DecryptLookupString(987060089), DlgAnnotationParam.ReadResourceString(2051596826))), 880, 889)
@@ -97,7 +97,7 @@ Namespace Global.App.Views
                             If img IsNot Nothing Then
                                 If img.Length > 0 Then
                                     If isBlankPage Then
-                                        GlobalState.ScanDocument.insertScanPage(GlobalState.DocumentIndex, -1, 0, pageNumber, 0, docId, Nothing, Nothing, Nothing)
+                                        GlobalState.ScanDocument.insertScanPage(GlobalState.ProjectId, -1, 0, pageNumber, 0, side, Nothing, Nothing, Nothing)
                                     Else
                                         totalPages += 1
                                         If totalDoc IsNot Nothing Then
@@ -107,7 +107,7 @@ Namespace Global.App.Views
                                         If TryOpenImageDoc(zoneFct, zoneFinDemo, imgDocId, img, 591, 836, cryptImg) Then
                                             thumbnailDoc = New ThundernailDoc(zoneFct, zoneFinDemo, img)
                                             thumbnailDoc.getFirstThumbnail(thumbnail)
-                                            GlobalState.ScanDocument.insertScanPage(GlobalState.DocumentIndex, -1, 0, pageNumber, 1, docId, img, cryptImg, thumbnail)
+                                            GlobalState.ScanDocument.insertScanPage(GlobalState.ProjectId, -1, 0, pageNumber, 1, side, img, cryptImg, thumbnail)
                                             thumbnailDoc.dispose()
                                             thumbnailDoc = Nothing
                                             GlobalState.StartWorker()
@@ -129,7 +129,7 @@ Namespace Global.App.Views
                     End Try
                 End If
 
-                CType(scanDoc, System.ComponentModel.Component).Dispose()
+                scanDoc.Dispose()
                 scanDoc = Nothing
                 GC.Collect()
             End If
@@ -139,8 +139,8 @@ Namespace Global.App.Views
 #End Region
 
 #Region "PickFilesToList"
-        Public Function PickFilesToList(ByVal frm As Form, ByVal usePdfLib As Integer, ByRef totalPages As Integer, _
-                                        ByVal docId As Integer, ByVal currentCountPage As Integer, _
+        Public Function PickFilesToList(ByVal frm As Form, ByVal fromDialog As Integer, ByRef totalPages As Integer, _
+                                        ByVal side As Integer, ByVal currentCountPage As Integer, _
                                         ByVal totalDoc As Label, ByVal lbText As String) As ArrayList
             Dim imgDocId As Integer
             Dim zoneFct As String
@@ -161,7 +161,7 @@ Namespace Global.App.Views
             aryFiles = Nothing
             failedFiles = New ArrayList
 
-            If usePdfLib = 1 Then
+            If fromDialog = 1 Then
                 CollectionHelper.ConfigureFileDialog(_openFileDialog, True, 462, 432)
                 Form1.SetFileDialogOptions(_openFileDialog, True, 698, 711)
                 _openFileDialog.CheckFileExists = True
@@ -217,7 +217,7 @@ Namespace Global.App.Views
                                     If TryOpenImageDoc(zoneFct, zoneFinDemo, imgDocId, img, 591, 836, cryptImg) Then
                                         thumbnailDoc = New ThundernailDoc(zoneFct, zoneFinDemo, img)
                                         thumbnailDoc.getFirstThumbnail(thumbnail)
-                                        GlobalState.ScanDocument.insertScanPage(GlobalState.DocumentIndex, -1, 0, pageNumber, 1, docId, img, cryptImg, thumbnail)
+                                        GlobalState.ScanDocument.insertScanPage(GlobalState.ProjectId, -1, 0, pageNumber, 1, side, img, cryptImg, thumbnail)
                                         thumbnailDoc.dispose()
                                         thumbnailDoc = Nothing
                                     End If
@@ -272,15 +272,15 @@ Namespace Global.App.Views
         End Sub
 #End Region
 
-#Region "CalculateZoomLevel"
-        Public Function CalculateZoomLevel(ByVal nbRootAnnotation As Integer) As Integer
-            Dim zoom As Integer
-            If nbRootAnnotation > 0 Then
-                zoom = CInt(70 - nbRootAnnotation * 0.6)
+#Region "CalculatePdfCompress"
+        Public Function CalculatePdfCompress(ByVal compressSetting As Integer) As Integer
+            Dim compress As Integer
+            If compressSetting > 0 Then
+                compress = CInt(70 - compressSetting * 0.6)
             Else
-                zoom = 0
+                compress = 0
             End If
-            Return zoom
+            Return compress
         End Function
 #End Region
 
@@ -461,8 +461,6 @@ Namespace Global.App.Views
 #Region "EmptyDocumentBytes"
         Public Function EmptyDocumentBytes(ByVal fileName As String) As Byte()
             Dim result As Byte()
-            Dim inStream As New MemoryStream
-            Dim outStream As New MemoryStream
             result = Nothing
             Return result
         End Function
@@ -506,7 +504,7 @@ Namespace Global.App.Views
         ''' True when fileName may be written: it is not there yet, or no one holds it open, so it can
         ''' be deleted and written again.
         ''' </summary>
-        Public Function Y(ByVal fileName As String) As Boolean
+        Public Function IsFileWritable(ByVal fileName As String) As Boolean
             If Not File.Exists(fileName) Then
                 Return True
             End If
