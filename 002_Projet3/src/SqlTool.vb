@@ -105,22 +105,22 @@ Public Class SqlTool
         Dim iresult As Integer
 
         Try
-            ' Form1.S0, Form1.S8 and Form1.SDoc run in turn on one connection. Any failure closes it and
+            ' Form1.CreateScanPageImgTable, Form1.CreateScanPageThumbnailTable and Form1.CreateScanDocTables run in turn on one connection. Any failure closes it and
             ' rethrows.
             initialisationConnection = OpenConnection()
 
             'creation de la table PageImg
-            cmd = New System.Data.SQLite.SQLiteCommand(Form1.S0, initialisationConnection)
+            cmd = New System.Data.SQLite.SQLiteCommand(Form1.CreateScanPageImgTable, initialisationConnection)
 
             icount = cmd.ExecuteScalar()
 
             'creation de la table Thumbnail
-            cmd = New System.Data.SQLite.SQLiteCommand(Form1.S8, initialisationConnection)
+            cmd = New System.Data.SQLite.SQLiteCommand(Form1.CreateScanPageThumbnailTable, initialisationConnection)
 
             icount = cmd.ExecuteScalar()
 
             'creation des tables des documents
-            cmd = New System.Data.SQLite.SQLiteCommand(Form1.SDoc, initialisationConnection)
+            cmd = New System.Data.SQLite.SQLiteCommand(Form1.CreateScanDocTables, initialisationConnection)
 
             icount = cmd.ExecuteScalar()
             cmd.Dispose()
