@@ -251,13 +251,13 @@ Public Class ViewDoc
     Public Sub setNewSize()
         ' The mode and zoom are read before resizing and reapplied after, so a custom zoom factor
         ' survives the resize; fit modes are reapplied against the new size.
-        Dim eZM As ViewerZoomMode
-        eZM = oGdViewer.ZoomMode
+        Dim zoomMode As ViewerZoomMode
+        zoomMode = oGdViewer.ZoomMode
         Dim actualZoom As Double = oGdViewer.Zoom
         Me.oGdViewer.Size = New Size(Me.Width, Me.Height)
 
-        Me.oGdViewer.ZoomMode = eZM
-        If eZM = GdPicture.ViewerZoomMode.ZoomModeCustom Then
+        Me.oGdViewer.ZoomMode = zoomMode
+        If zoomMode = GdPicture.ViewerZoomMode.ZoomModeCustom Then
             Me.oGdViewer.Zoom = actualZoom
         End If
 
@@ -1410,11 +1410,11 @@ Public Class ViewDoc
         ' Lower-cases, keeps a-z, 0-9 and a few symbols, folds accented letters to plain ones and
         ' turns every other character into %. Example: "Émile Zola" becomes "emile%zola".
         Dim oSB As New System.Text.StringBuilder
-        Dim tmps As String = LCase(s)
+        Dim lowerText As String = LCase(s)
         Dim c1 As Char
         Dim c2 As Char
-        For indLet As Integer = 1 To Len(tmps)
-            c1 = CType(Mid(tmps, indLet, 1), Char)
+        For indLet As Integer = 1 To Len(lowerText)
+            c1 = CType(Mid(lowerText, indLet, 1), Char)
             Select Case c1
                 Case "a"c To "z"c
                     oSB.Append(c1)

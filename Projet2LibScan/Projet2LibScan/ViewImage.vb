@@ -728,7 +728,7 @@ Public Class ViewImage
         Dim annot As GdPicture.Annotation
         Dim oText As GdPicture.AnnotationText
         Dim oColor As System.Drawing.Color
-        Dim oHight As GdPicture.AnnotationRectangleHighlighter
+        Dim oHighlight As GdPicture.AnnotationRectangleHighlighter
 
 
         ' Each colour is changed and then set back to its saved value, so the colours end as they
@@ -736,14 +736,14 @@ Public Class ViewImage
         For i = 0 To Me.oGdViewer.GetAnnotationCount - 1
             annot = oGdViewer.GetAnnotationFromIdx(i)
             If annot.GetAnnotationType = GdPicture.Annotation.GdPictureAnnotationType.AnnotationTypeRectangleHighlighter Then
-                oHight = oGdViewer.GetAnnotationFromIdx(i)
-                oColor = oHight.FillColor
+                oHighlight = oGdViewer.GetAnnotationFromIdx(i)
+                oColor = oHighlight.FillColor
                 If (oColor.Equals(System.Drawing.Color.Yellow)) Then
-                    oHight.FillColor = System.Drawing.Color.Blue
+                    oHighlight.FillColor = System.Drawing.Color.Blue
                 Else
-                    oHight.FillColor = System.Drawing.Color.Yellow
+                    oHighlight.FillColor = System.Drawing.Color.Yellow
                 End If
-                oHight.FillColor = oColor
+                oHighlight.FillColor = oColor
 
             Else
                 oText = Me.oGdViewer.GetAnnotationFromIdx(i)
@@ -844,15 +844,15 @@ Public Class ViewImage
     Public Function getHighlightBackColor(ByRef oColor As System.Drawing.Color) As Boolean
 
         Dim i As Integer
-        Dim oHight As GdPicture.AnnotationRectangleHighlighter
+        Dim oHighlight As GdPicture.AnnotationRectangleHighlighter
         Dim ocolor1 As Byte
 
         i = Me.oGdViewer.GetSelectedAnnotation
 
         If i >= 0 Then
-            oHight = Me.oGdViewer.GetAnnotationFromIdx(i)
-            ocolor1 = oHight.FillColor.R
-            oColor = Drawing.Color.FromArgb(ocolor1, oHight.FillColor.G, oHight.FillColor.B)
+            oHighlight = Me.oGdViewer.GetAnnotationFromIdx(i)
+            ocolor1 = oHighlight.FillColor.R
+            oColor = Drawing.Color.FromArgb(ocolor1, oHighlight.FillColor.G, oHighlight.FillColor.B)
             Return True
         Else
             Return False
@@ -893,14 +893,14 @@ Public Class ViewImage
     Public Sub setHighlightBackColor(ByVal oColor As System.Drawing.Color)
 
         Dim i As Integer
-        Dim oHight As GdPicture.AnnotationRectangleHighlighter
+        Dim oHighlight As GdPicture.AnnotationRectangleHighlighter
 
         i = Me.oGdViewer.GetSelectedAnnotation
 
-        oHight = Me.oGdViewer.GetAnnotationFromIdx(i)
+        oHighlight = Me.oGdViewer.GetAnnotationFromIdx(i)
 
         ' The alpha is always 255 here.
-        oHight.FillColor = System.Drawing.Color.FromArgb(oColor.R, oColor.G, oColor.B)
+        oHighlight.FillColor = System.Drawing.Color.FromArgb(oColor.R, oColor.G, oColor.B)
 
     End Sub
 
