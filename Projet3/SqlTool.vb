@@ -569,10 +569,10 @@ Public Class SqlTool
         Dim mySqlCmd As System.Data.SQLite.SQLiteCommand
 
         Dim indexCol As Integer
-        Dim sqlCmden As New System.Text.StringBuilder
+        Dim insertSql As New System.Text.StringBuilder
         Dim sqlCmdNoParm(dt.Columns.Count - 1) As String
-        Dim sqlCmden1 As System.Text.StringBuilder
-        Dim sqlCmden2 As System.Text.StringBuilder
+        Dim columnList As System.Text.StringBuilder
+        Dim valueList As System.Text.StringBuilder
         Dim PrmGet As System.Data.SQLite.SQLiteParameter
         Dim myDBConnection As System.Data.SQLite.SQLiteConnection
         Dim colId As Integer
@@ -584,8 +584,8 @@ Public Class SqlTool
             colId = 1
         End If
 
-        sqlCmden1 = New System.Text.StringBuilder
-        sqlCmden2 = New System.Text.StringBuilder
+        columnList = New System.Text.StringBuilder
+        valueList = New System.Text.StringBuilder
 
         ' With withId False the loop starts at column 1, so column 0 is left out and the
         ' database supplies its value. sqlCmdNoParm stays indexed by column number and slot 0
@@ -594,28 +594,28 @@ Public Class SqlTool
         For indexCol = colId To dt.Columns.Count - 1
 
             ' A comma goes before every name but the first.
-            If sqlCmden1.Length > 0 Then
-                sqlCmden1.Append(",")
-                sqlCmden2.Append(",")
+            If columnList.Length > 0 Then
+                columnList.Append(",")
+                valueList.Append(",")
             End If
 
             'etablir la commande insert
-            sqlCmden1.Append(dt.Columns(indexCol).ColumnName)
+            columnList.Append(dt.Columns(indexCol).ColumnName)
 
             sqlCmdNoParm(indexCol) = "@" & dt.Columns(indexCol).ColumnName
 
             'les valeurs de retour
-            sqlCmden2.Append(sqlCmdNoParm(indexCol))
+            valueList.Append(sqlCmdNoParm(indexCol))
         Next
 
-        sqlCmden.Append("Insert into " & dbTableName & " ( " & sqlCmden1.ToString & " ")
-        sqlCmden.Append(" ) VALUES ( " & sqlCmden2.ToString & " ) ")
+        insertSql.Append("Insert into " & dbTableName & " ( " & columnList.ToString & " ")
+        insertSql.Append(" ) VALUES ( " & valueList.ToString & " ) ")
 
         ' Opened before the Try, so a failure to open throws instead of returning False.
         myDBConnection = OpenConnection()
 
         Try
-            mySqlCmd = New System.Data.SQLite.SQLiteCommand(sqlCmden.ToString, myDBConnection)
+            mySqlCmd = New System.Data.SQLite.SQLiteCommand(insertSql.ToString, myDBConnection)
 
             ' Parameters are created once and only their values change for each row.
             For indexCol = colId To dt.Columns.Count - 1

@@ -348,18 +348,18 @@ Namespace Global.App.Views
         Public Function ResolveDataFolder(ByVal folderName As String) As String
             Dim foundPos As Integer
             Dim strdoc As String = Projet3.DlgAnnotationParam.ReadResourceString(2051597079)
-            Dim strdoc2 As String = Projet3.DlgViewDoc.GetFolderPath(Environment.SpecialFolder.ProgramFiles, 271, 299)
-            strdoc = FindFileRecursive(0, 3, strdoc2, folderName)
+            Dim searchRoot As String = Projet3.DlgViewDoc.GetFolderPath(Environment.SpecialFolder.ProgramFiles, 271, 299)
+            strdoc = FindFileRecursive(0, 3, searchRoot, folderName)
             If (Projet3.SqlTool.CompareStrings(strdoc, ScanHelpers.DecryptLookupString(987059956), False, 476, 506) = 0) Then
-                foundPos = Projet3.DlgParamPdf.InStrReverse(strdoc2, Projet3.DlgAnnotationParam.ReadResourceString(2051597042), CompareMethod.Binary, 775, 832)
+                foundPos = Projet3.DlgParamPdf.InStrReverse(searchRoot, Projet3.DlgAnnotationParam.ReadResourceString(2051597042), CompareMethod.Binary, 775, 832)
                 ' With a separator found, the root is cut just before its last occurrence.
                 ' Otherwise a fixed suffix is appended.
                 If (foundPos > 0) Then
-                    strdoc2 = Projet3.dlgInfoProgress.GetPathPart(ViewHelpers.LeftPart(strdoc2, foundPos - 1, 922, 979), 992, 925)
+                    searchRoot = Projet3.dlgInfoProgress.GetPathPart(ViewHelpers.LeftPart(searchRoot, foundPos - 1, 922, 979), 992, 925)
                 Else
-                    strdoc2 = strdoc2 & Projet3.DlgAnnotationParam.ReadResourceString(2051597045)
+                    searchRoot = searchRoot & Projet3.DlgAnnotationParam.ReadResourceString(2051597045)
                 End If
-                strdoc = FindFileRecursive(0, 3, strdoc2, folderName)
+                strdoc = FindFileRecursive(0, 3, searchRoot, folderName)
             End If
             Return strdoc
         End Function
@@ -371,7 +371,7 @@ Namespace Global.App.Views
         ''' </summary>
         Public Function FindFileRecursive(ByVal level As Integer, ByVal maxLevel As Integer, ByVal path As String, ByVal fileName As String) As String
             Dim m_dir As DirectoryInfo
-            Dim list1_entries As DirectoryInfo()
+            Dim dir_entries As DirectoryInfo()
             Dim file_entries As FileInfo()
             Dim result As String = ScanHelpers.DecryptLookupString(987059956)
             m_dir = New DirectoryInfo(path)
@@ -385,9 +385,9 @@ Namespace Global.App.Views
             If (Projet3.SqlTool.CompareStrings(result, ScanHelpers.DecryptLookupString(987059956), False, 965, 995) = 0) Then
                 level = level + 1
                 If (level <= maxLevel) Then
-                    list1_entries = Projet3.frmMls.GetDirectories(m_dir, 161, 187)
-                    If (list1_entries.Length > 0) Then
-                        For Each dirInfo1 As DirectoryInfo In list1_entries
+                    dir_entries = Projet3.frmMls.GetDirectories(m_dir, 161, 187)
+                    If (dir_entries.Length > 0) Then
+                        For Each dirInfo1 As DirectoryInfo In dir_entries
                             ' A subdirectory that throws, such as one the process cannot list, is
                             ' skipped and the search goes on with the next one. The top-level
                             ' directory is listed outside this Try, so it can still throw to the
